@@ -1,0 +1,61 @@
+Partial Class MainForm
+    Inherits DevComponents.DotNetBar.Office2007Form
+
+    Friend WithEvents Ilist_Buttons As System.Windows.Forms.ImageList
+    Friend WithEvents NotifyIcon1 As System.Windows.Forms.NotifyIcon
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents FilesPanelMenu As System.Windows.Forms.ContextMenu
+    Friend WithEvents tmrStartupDelay As System.Windows.Forms.Timer
+    Friend WithEvents tmrProcedureDelay As System.Windows.Forms.Timer
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents DotNetBarManager1 As DevComponents.DotNetBar.DotNetBarManager
+    Friend WithEvents DockSite4 As DevComponents.DotNetBar.DockSite
+    Friend WithEvents DockSite1 As DevComponents.DotNetBar.DockSite
+    Friend WithEvents DockSite2 As DevComponents.DotNetBar.DockSite
+    Friend WithEvents DockSite3 As DevComponents.DotNetBar.DockSite
+    Friend WithEvents DockSite5 As DevComponents.DotNetBar.DockSite
+    Friend WithEvents DockSite6 As DevComponents.DotNetBar.DockSite
+    Friend WithEvents DockSite7 As DevComponents.DotNetBar.DockSite
+    Friend WithEvents DockSite8 As DevComponents.DotNetBar.DockSite
+    Friend WithEvents StyleManager1 As DevComponents.DotNetBar.StyleManager
+    Friend WithEvents MainMenu As DevComponents.DotNetBar.Bar
+    Friend WithEvents mFile As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mEdit As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mDisplay As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mRedline As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mRedlineEdit As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mLinks As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mInfo As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mOptions As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mWindow As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents mHelp As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents FunctionBar As DevComponents.DotNetBar.Bar
+    Friend WithEvents RedlineBar As DevComponents.DotNetBar.Bar
+    Friend WithEvents LinkBar As DevComponents.DotNetBar.Bar
+    Friend WithEvents RedEntity As DevComponents.DotNetBar.Bar
+    Friend WithEvents ID_RE_LineStyle As DevComponents.DotNetBar.ComboBoxItem
+    Friend WithEvents ID_RE_FontStyle As DevComponents.DotNetBar.ComboBoxItem
+    Friend WithEvents ID_RE_Scale As DevComponents.DotNetBar.TextBoxItem
+    Friend WithEvents ID_RE_TextHeight As DevComponents.DotNetBar.TextBoxItem
+    Friend WithEvents ID_RE_Rotation As DevComponents.DotNetBar.ComboBoxItem
+    Friend WithEvents ID_RE_LineWidth As DevComponents.DotNetBar.ComboBoxItem
+    Friend WithEvents ID_RE_Color As DevComponents.DotNetBar.ComboBoxItem
+    Friend WithEvents ID_RE_Layer As DevComponents.DotNetBar.ComboBoxItem
+    Friend WithEvents ID_RE_FillType As DevComponents.DotNetBar.ComboBoxItem
+    Friend WithEvents barNavigation As DevComponents.DotNetBar.Bar
+    Friend WithEvents PanelDockContainer_Files As DevComponents.DotNetBar.PanelDockContainer
+    Friend WithEvents tbFiles As DevComponents.DotNetBar.DockContainerItem
+    Friend WithEvents StatusBar1 As DevComponents.DotNetBar.Bar
+    Friend WithEvents PanelDockContainer_LastViewed As DevComponents.DotNetBar.PanelDockContainer
+    Friend WithEvents tbLastViewed As DevComponents.DotNetBar.DockContainerItem
+    Friend WithEvents PanelDockContainer_Layers As DevComponents.DotNetBar.PanelDockContainer
+    Friend WithEvents PanelDockContainer_Groups As DevComponents.DotNetBar.PanelDockContainer
+    Friend WithEvents PanelDockContainer_Preview As DevComponents.DotNetBar.PanelDockContainer
+    Friend WithEvents PanelDockContainer_Views As DevComponents.DotNetBar.PanelDockContainer
+    Friend WithEvents tbGroups As DevComponents.DotNetBar.DockContainerItem
+    Friend WithEvents tbPreview As DevComponents.DotNetBar.DockContainerItem
+    Friend WithEvents tbViews As DevComponents.DotNetBar.DockContainerItem
+    Friend WithEvents tbLayers As DevComponents.DotNetBar.DockContainerItem
+    Friend WithEvents DockSite9 As DevComponents.DotNetBar.DockSite
+
+End Class
