@@ -83,8 +83,7 @@ Public Class Form1
     End Sub
 
     Private Sub lblActiveX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblActiveX.Click
-        If File.Exists(AppPath & "\activex32.exe") Then
-            ' Windows paths are case-insensitive, so this names the same file checked above.
+        If File.Exists(AppPath & "\ActiveX32.exe") Then
             Process.Start(AppPath & "\ActiveX32.exe")
         Else
             MsgBox("Could not find ActiveX32.exe!")

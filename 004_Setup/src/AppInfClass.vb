@@ -690,7 +690,7 @@ Public Class AppInfClass
     ''' default_imports lines need exactly three fields: file, section and value. Returns the number
     ''' of entries.
     ''' </summary>
-    Public Function GetFirstDefaultImport(ByVal INIFile As String, ByVal Section As String, ByVal Value As String) As Integer
+    Public Function GetFirstDefaultImport(ByRef INIFile As String, ByRef Section As String, ByRef Value As String) As Integer
         Dim mSect As SECTION_STRUCT
         Dim strTemp As String
         Dim ArrayOfValues(0) As String
@@ -729,7 +729,7 @@ Public Class AppInfClass
         GetFirstDefaultImport = UBound(INIentryArray)
     End Function
 
-    Public Function GetNextDefaultImport(ByVal INIFile As String, ByVal Section As String, ByVal Value As String) As Integer
+    Public Function GetNextDefaultImport(ByRef INIFile As String, ByRef Section As String, ByRef Value As String) As Integer
         mDataIndex = mDataIndex + 1
 
         If mDataIndex <= UBound(INIentryArray) Then
@@ -839,7 +839,7 @@ Public Class AppInfClass
 NextIndx:
         Next Indx
 
-        GetFileList = (UBound(ThisFileList) <> 0)
+        GetFileList = (UBound(ThisFileList) >= 0)
     End Function
 
     ''' <summary>
@@ -1256,8 +1256,8 @@ NextIndx:
     ''' <summary>
     ''' Returns the next meaningful line at mCurPointer and moves the cursor past it. Blank lines
     ''' are skipped, and so are lines whose first character after spaces and tabs is ";". Only CR LF
-    ''' ends a line, so text with bare LF endings reads as one long line. The result is "" when
-    ''' mCurPointer is 0, which is what an unknown section gives. It is the sentinel "Done" once
+    ''' ends a line, so text with bare LF endings reads as one long line. The result is the
+    ''' sentinel "Done" when mCurPointer is 0, which is what an unknown section gives, and once
     ''' mCurPointer reaches MaxPointer. Under Option Compare Text, a content line reading "done" in
     ''' any case cannot be told apart from the end.
     ''' </summary>
@@ -1269,7 +1269,7 @@ NextIndx:
 
         Try
             If mCurPointer = 0 Then
-                mGetNextLine = ""
+                mGetNextLine = "Done"
                 Exit Function
             End If
 

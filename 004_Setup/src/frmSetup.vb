@@ -614,6 +614,7 @@ Public Class frmSetup
     Dim LastMouseDown As New System.Drawing.Point(0, 0)
     Dim InstallBeginTickCount As Integer
     Dim CurrentProgressBar As ProgressBar
+    Dim iVC As InstallCRuntime
 
     Private WithEvents FrameworkBackgroundWorker As BackgroundWorker
     Private WithEvents VCRuntimeBackgroundWorker_Pro As BackgroundWorker

@@ -58,10 +58,10 @@ Public Class AppSettings
             Dim Buff As New Text.StringBuilder
             ' The first call passes size 0 only to learn the required length. The second call
             ' fills the buffer using that length.
-            Entries = FLUserGetTotalIniEntries(mThisObj, Buff, 0)
+            Entries = FLUserGetTotalIniEntriesInSection(mThisObj, Section, Buff, 0)
             If Entries > 0 Then
                 Buff.EnsureCapacity(Entries)
-                Entries = FLUserGetTotalIniEntries(mThisObj, Buff, Entries)
+                Entries = FLUserGetTotalIniEntriesInSection(mThisObj, Section, Buff, Entries)
                 ' A buffer of two characters or fewer counts as no entries and is not parsed as
                 ' XML.
                 If Buff.Length > 2 Then

@@ -351,9 +351,9 @@ Public Class FilesFilterObject
             Dim Temp As String = ""
             Try
                 Dim x As Integer
-                ' Only Value(1) onward are joined, and element 0 is never sent. For example, {x,
-                ' ".dwg", ".dxf"} sends ".dwg|.dxf".
-                For x = 1 To UBound(Value)
+                ' Every element from index 0 is joined; empty slots at the start add nothing. For
+                ' example, {".dwg", ".dxf"} and {Nothing, ".dwg", ".dxf"} both send ".dwg|.dxf".
+                For x = 0 To UBound(Value)
                     If Temp <> "" Then Temp = Temp & "|"
                     Temp = Temp & Value(x)
                 Next x

@@ -12,7 +12,7 @@ Friend Module DataStub
     ''' <summary>
     ''' Receives viewer events by channel and number; the default ignores them all.
     ''' </summary>
-    Public Sub Data_FLEvent(ByVal ChannelNo As Integer, ByVal EventNumber As Integer, ByVal EventData As Integer)
+    Public Sub Data_FLEvent(ByVal ChannelNo As Integer, ByVal EventNumber As Integer, ByVal EventData As IntPtr)
 
 
     End Sub

@@ -98,7 +98,7 @@ Public Class MailDialog
 
         Try
             ' Get the redline path
-            If FLUser.ReadInt("RedPathSet", defVal:=0) = 1 Then
+            If FLUser.ReadInt("RedPathSet", DefaultValue:=0) = 1 Then
                 ' A saved folder is used only when RedPathSet is 1; otherwise the drawing's own
                 ' folder is used.
                 strTempRedFile = FLUser.ReadString("RedPath", "")

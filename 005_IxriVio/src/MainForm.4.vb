@@ -218,9 +218,9 @@ Partial Public Class MainForm
                 Dim mItem10 As New DevComponents.DotNetBar.ButtonItem
                 With mItem10
                     .Category = "Function"
-                    .GlobalName = "ID_Configuration"
+                    .GlobalName = "ID_Config"
                     .ImageIndex = 11
-                    .Name = "ID_Configuration"
+                    .Name = "ID_Config"
                     .Text = "Configuration"
                     .Tooltip = "Configuration"
                 End With

@@ -670,12 +670,12 @@ Partial Public Class MainForm
 
                     FirstFLWindowIsOpen = True
 
-                ElseIf gVars.UseStandbyMode And iID = 10 Then
+                ElseIf gVars.UseStandbyMode And iID = -10 Then
                     'opening window failed, try to get into standby
                     DebugOutput("tmrProcedureDelay_Tick, failed to open window, entering standby")
                     EnterStandByMode()
                 Else
-                    ' This is reached when OpenGalriNexWindow returns zero or less.
+                    ' This is reached for any other result of zero or less.
                     CloseApplication()
                 End If
             End If

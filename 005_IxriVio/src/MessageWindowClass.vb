@@ -92,6 +92,15 @@ Public Class MessageWindowClass
         SEARCH_TASK_ABORTED = 16002
         SEARCH_TASK_UPDATE = 16003
         SEARCH_TASK_ADDITEM = 16004
+        NEW_COMMANDLINE = FL_Another_App
+        FL_BitMap_Task_Completed = Bitmap_Task_Completed
+        FL_BitMap_Task_Aborted = Bitmap_Task_Aborted
+        FL_BitMap_Task_Update = Bitmap_Task_Update
+        FL_BitMap_Task_Release = Bitmap_Task_Kill
+        FL_Send_Catalog_Task_Window = Bitmap_Task_Handle
+        FL_ProcessNextEventQueue = FL_Event_Finished
+        FL_IdleApp = 15566
+        FL_InLoop = 15567
     End Enum
 
 

@@ -542,7 +542,9 @@ Partial Module Module1
 
 
     End Function
+#If False Then ' also declared in Module1.vb, whose copy is built
     Public IncmDockBarPopUp As Boolean
+#End If
 
 
     Private Sub TabBarContextMenu_PopupShowing(ByVal sender As Object, ByVal e As EventArgs)

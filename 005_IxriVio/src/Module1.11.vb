@@ -17,7 +17,24 @@ Partial Module Module1
         PreviewTab
         PreviewBitmap
         DBMS
+        VT_None
+        VT_Default
+        VT_Direct
+        VT_LoadFileorLink
+        VT_OpenFileKey
+        vtDrawing
+        NotSet
+        VT_Files = FileList
+        VT_Decide = FileList
+        VT_CMDLINE = CommandLine
+        VT_LastViewed = LastViewed
+        VT_FLD = LastViewed
+        VT_Groups = Groups
+        vtListOfFiles = Groups
+        M_ActiveX = PreviewTab
+        View = PreviewBitmap
     End Enum
+#If False Then ' also declared in Module1.vb, whose copy is built
     ''' <summary>
     ''' The numbers are explicit, so members can be reordered without changing what a stored value
     ''' means.
@@ -39,6 +56,7 @@ Partial Module Module1
         Win81 = 13
         Win10 = 14
     End Enum
+#End If
 
     Public Structure ColorNames
         Dim ColorName As String
@@ -46,6 +64,7 @@ Partial Module Module1
         Dim RGB As String
     End Structure
 
+#If False Then ' also declared in Module1.10.vb, whose copy is built
     Public Structure File_Type_Info
         Dim DisplayString As String
         Dim FileTypeIndex As Integer
@@ -54,6 +73,7 @@ Partial Module Module1
         Dim IsVector As Boolean
         Dim IsRaster As Boolean
     End Structure
+#End If
 
 
     ''' <summary>
@@ -339,6 +359,7 @@ Partial Module Module1
         Dim LogFolder As String 'The full path of the FL15\FL_Logs folder
         Dim LoginSuccessful As Boolean
         Dim MaxNumberOfWindows As Integer
+        Dim MessageConsts As MESSAGE_CONSTS
         Dim MinDockContainerWidth As Integer
         Dim NET_FrameworkVersion As String
         Dim OpenFilesInNewWindow As Boolean
@@ -385,6 +406,16 @@ Partial Module Module1
         Dim TickCount As Integer '02.19.2020
         Dim Version As Integer 'The version setting for PictureDB .used in PasswordDialog
         Dim ViewTrigger As VT
+
+        ''' <summary>
+        ''' The messages the file search thread posts to MsgWindow.
+        ''' </summary>
+        Enum MESSAGE_CONSTS
+            SEARCHDONE = SearchThreadClass.MSG_TYPE.TASK_COMPETED
+            USERABORT = SearchThreadClass.MSG_TYPE.TASK_ABORTED
+            SEARCHUPDATELABEL = SearchThreadClass.MSG_TYPE.TASK_UPDATE
+            SEARCHACCEPTFILE = SearchThreadClass.MSG_TYPE.TASK_ADDITEM
+        End Enum
     End Structure
 
 

@@ -4,6 +4,7 @@ Imports Ionic.Zip
 
 Partial Module Module1
 
+#If False Then ' also declared in Module1.vb, whose copy is built
     Public frmMain As MainForm
     Public gChannel As Integer
     Public DirPanel As Directory_Panel
@@ -29,6 +30,7 @@ Partial Module Module1
     Public Property FL_Wind_Collection As GalriNexWindowCollection
     Public Property MsgWindow As MessageWindowClass
     Public Property DDEobj As DDEServerClass
+#End If
 
     Public Function CreateZipFile(FileList() As String, ByRef ZipFile As String) As Boolean
 
@@ -430,7 +432,7 @@ Partial Module Module1
                         ' empty state after they are opened.
                         If UBound(gListOfFiles) > 0 Then
                             For z = 1 To UBound(gListOfFiles)
-                                ViewFile(gListOfFiles(z))
+                                ViewFile(gListOfFiles(z), VT.CommandLine)
                             Next
                         End If
                         ReDim gListOfFiles(0)
@@ -443,7 +445,7 @@ Partial Module Module1
                     ' wParam is the catalog task index. The preview is rebuilt only when that
                     ' task's folder is the one being shown. Otherwise the user is told and the
                     ' task is just removed.
-                    If PreviewObj.CurrentFolder = PreviewObj.item(i) Then
+                    If PreviewObj.CurrentFolder = PreviewObj.CatalogTaskFolder(i) Then
                         Dim AllfilesInFolder As String()
                         ReDim AllfilesInFolder(0)
                         PreviewObj.RemoveCatalogTask(i)
@@ -451,14 +453,14 @@ Partial Module Module1
                         DirPanel.GetAllFilesInList(AllfilesInFolder)
                         PreviewObj.DisplayBitmapsForThisFolder(DirPanel.CurrentPath, AllfilesInFolder, DirPanel.SelectedFiles)
                     Else
-                        MsgboxA("Folder: " & PreviewObj.item(i) & " has been cataloged." & vbNewLine & " You may now preview this folder.")
+                        MsgboxA("Folder: " & PreviewObj.CatalogTaskFolder(i) & " has been cataloged." & vbNewLine & " You may now preview this folder.")
                         PreviewObj.RemoveCatalogTask(i)
                     End If
                 Case MessageWindowClass.MSG_TYPE.FL_BitMap_Task_Aborted
                     Dim i As Integer
                     i = CType(wParam, IntPtr).ToInt32
                     DebugOutput("**** Bitmap_Task_Aborted, Indx: " & i)
-                    If PreviewObj.CurrentFolder = PreviewObj.item(i) Then
+                    If PreviewObj.CurrentFolder = PreviewObj.CatalogTaskFolder(i) Then
                         Dim AllfilesInFolder As String()
                         ReDim AllfilesInFolder(0)
                         PreviewObj.RemoveCatalogTask(i)
@@ -466,22 +468,22 @@ Partial Module Module1
                         DirPanel.GetAllFilesInList(AllfilesInFolder)
                         PreviewObj.DisplayBitmapsForThisFolder(DirPanel.CurrentPath, AllfilesInFolder, DirPanel.SelectedFiles)
                     Else
-                        MsgboxA("Cataloging for Folder: " & PreviewObj.item(i) & " has been aborted." & vbNewLine & " An error occured, so you will have to try again later.")
+                        MsgboxA("Cataloging for Folder: " & PreviewObj.CatalogTaskFolder(i) & " has been aborted." & vbNewLine & " An error occured, so you will have to try again later.")
                         PreviewObj.RemoveCatalogTask(i)
                     End If
                 Case MessageWindowClass.MSG_TYPE.FL_BitMap_Task_Update
                     Dim i As Integer
                     i = CType(wParam, IntPtr).ToInt32
                     DebugOutput("Bitmap_Task_Update, Indx: " & i)
-                    If PreviewObj.CurrentFolder = PreviewObj.item(i) Then
+                    If PreviewObj.CurrentFolder = PreviewObj.CatalogTaskFolder(i) Then
                         ' lParam carries the progress value for task i.
                         PreviewObj.CatalogTaskPercentComplete(i) = lParam.ToInt32
                         PreviewObj.TaskProgress = lParam.ToInt32
                     Else
-                        DebugOutput(PreviewObj.item(i) & " is not current, Indx: " & i)
+                        DebugOutput(PreviewObj.CatalogTaskFolder(i) & " is not current, Indx: " & i)
                         ' When a task reports progress but its folder entry is empty, its window
                         ' is told to release it. Tasks with a zero handle are skipped.
-                        If (PreviewObj.item(i) = "") Then
+                        If (PreviewObj.CatalogTaskFolder(i) = "") Then
                             Dim iptr As IntPtr
                             iptr = PreviewObj.CatalogTaskWindowHandle(i)
                             If Not iptr.Equals(IntPtr.Zero) Then

@@ -1,9 +1,11 @@
 Imports DevComponents.DotNetBar
 Imports DevComponents.DotNetBar.Rendering
 Partial Module Module1
+#If False Then ' also declared in Module1.vb, whose copy is built
     Public StatusBar As StatusBarHandler
     Public flPerm As FL_PERMISSIONS
     Public RestoringFromStandby As Boolean
+#End If
 
     Public Sub CompareFilesProc()
         Try

@@ -14,6 +14,7 @@ Imports PictureDBLibrary
 
 Partial Module Module1
 
+#If False Then ' also declared in Module1.vb, whose copy is built
     Public FLEVENT_Delegate As EventCallBackEx
     Public FLCOORDS_Delegate As CoordsCallBack
     Public RightClickContextObj As RightClickAction
@@ -22,6 +23,7 @@ Partial Module Module1
     Public AppIsActive As Boolean
     Public WithEvents FL_Wind_Collection As GalriNexWindowCollection
     Public WithEvents GroupsObj As GroupsClass
+#End If
 
     Public Sub PrintListOfDrawings(Optional ByVal ThisChannel As Integer = 0, Optional ByVal ListOfFiles() As String = Nothing)
 

@@ -4,6 +4,7 @@ Imports DevComponents.DotNetBar
 
 Partial Module Module1
 
+#If False Then ' also declared in Module1.vb, whose copy is built
     Public LastViewedObj As LastViewedClass
 
     Public LayerObj As LayersClass
@@ -13,6 +14,7 @@ Partial Module Module1
     Public RedlineEntitiesObj As RedlineEntityControl.RedlineEntityControl
 
     Private InCreatePreviewObject As Boolean
+#End If
 
     Public Sub CreateDirPanel()
         Try

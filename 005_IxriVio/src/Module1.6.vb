@@ -8,10 +8,12 @@ Imports Microsoft.Win32
 
 Partial Module Module1
 
+#If False Then ' also declared in Module1.vb, whose copy is built
     Public LastArcUsed As String
     Public FL_BG_Exceptions As BG_Exception()
     Public DemoHasExported As Boolean
     Public LoadingToolDefinition As Boolean
+#End If
 
 #Region "GLOBAL VARIABLES"
 

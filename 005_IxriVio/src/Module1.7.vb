@@ -280,7 +280,7 @@ Partial Module Module1
             ' Save GalriNex Usage Tracking Data
             FLUser.WriteInt("cDrawLink", gVars.FLUseTracking.DrawLink)
             FLUser.WriteInt("cFollowLink", gVars.FLUseTracking.FollowLink)
-            FLUser.WriteInt("cDrawRedline", gVars.FLUseTracking.FollowLink)
+            FLUser.WriteInt("cDrawRedline", gVars.FLUseTracking.DrawRedline)
             FLUser.WriteInt("cCL_Print", gVars.FLUseTracking.CL_Print)
             FLUser.WriteInt("cCL_View", gVars.FLUseTracking.CL_View)
             FLUser.WriteInt("cExport", gVars.FLUseTracking.Export)

@@ -9,6 +9,7 @@ Imports System.Text
 Imports System.Runtime.InteropServices
 
 Partial Module Module1
+#If False Then ' also declared in Module1.vb, whose copy is built
     <DllImport("user32.dll", CharSet:=CharSet.Unicode)>
     Public Function PostMessage(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer
     End Function
@@ -19,6 +20,7 @@ Partial Module Module1
 
     Private FL_EventQ As Queue
     Public WithEvents MsgWindow As MessageWindowClass
+#End If
 
     ''' <summary>
     ''' Called from ProcessNextEvent. For events 2, 24, 25 and 43 this handler owns the unmanaged
@@ -334,7 +336,7 @@ Partial Module Module1
                 Case 54 'FL_EVENT_ASYNC_BEGIN_COMPLETE
                 Case 55 'FL_EVENT_ASYNC_BATCH_COMPLETE
             End Select
-            DataStub.Data_FLEvent(ChannelNo, EventNumber, EventData.ToInt32)
+            DataStub.Data_FLEvent(ChannelNo, EventNumber, EventData)
         Catch ex As Exception
             HandleError(True, ex, , "FL_Event_Handler")
         End Try

@@ -160,7 +160,7 @@ Partial Public Class OptionsForm
             ' PCPsettings.
             SetFLConfig(gChannel, 25, PCPsettings.UsePCP, PCPsettings.PcpFile)
 
-            RevertToPreviousSettings()
+            DynamicSettings.RevertToPreviousSettings()
         Catch ex As Exception
             HandleError(True, ex, "", "btnCancel_Click")
         Finally

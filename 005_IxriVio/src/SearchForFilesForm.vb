@@ -116,19 +116,19 @@ Public Class SearchForFilesForm
             Dim ibrowse As New DevComponents.Editors.ComboItem
             ibrowse.Text = "My Computer"
             ibrowse.Tag = "All"
-            ibrowse.Image = Folderimages.Item(FolderImageClass.FolderType.MYCOMPUTER)
+            ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.MYCOMPUTER)
             ThisCombo.Items.Add(ibrowse)
 
             ibrowse = New DevComponents.Editors.ComboItem
             ibrowse.Text = "My Documents"
             ibrowse.Tag = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-            ibrowse.Image = Folderimages.Item(FolderImageClass.FolderType.MYDOCUMENTS)
+            ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.MYDOCUMENTS)
             ThisCombo.Items.Add(ibrowse)
 
             ibrowse = New DevComponents.Editors.ComboItem
             ibrowse.Text = "Desktop"
             ibrowse.Tag = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-            ibrowse.Image = Folderimages.Item(FolderImageClass.FolderType.DESKTOP)
+            ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.DESKTOP)
             ThisCombo.Items.Add(ibrowse)
 
             TheseDrives = Directory.GetLogicalDrives
@@ -160,7 +160,7 @@ Public Class SearchForFilesForm
                         Title += " (" + Path + ")"
                         ibrowse = New DevComponents.Editors.ComboItem
                         ibrowse.Text = Title
-                        ibrowse.Image = Folderimages.Item(FolderImageClass.FolderType.HARDDRIVE)
+                        ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.HARDDRIVE)
                         ibrowse.Tag = Path
                         ThisCombo.Items.Add(ibrowse)
                         Continue For
@@ -177,7 +177,7 @@ Public Class SearchForFilesForm
                         Title += " (" + Path + ")"
                         ibrowse = New DevComponents.Editors.ComboItem
                         ibrowse.Text = Title
-                        ibrowse.Image = Folderimages.Item(FolderImageClass.FolderType.HARDDRIVE)
+                        ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.HARDDRIVE)
                         ibrowse.Tag = Path
                         ThisCombo.Items.Add(ibrowse)
                         Continue For
@@ -196,7 +196,7 @@ Public Class SearchForFilesForm
                         End If
                         ibrowse = New DevComponents.Editors.ComboItem
                         ibrowse.Text = Title
-                        ibrowse.Image = Folderimages.Item(FolderImageClass.FolderType.MAPPEDDRIVE)
+                        ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.MAPPEDDRIVE)
                         ibrowse.Tag = Path
                         ThisCombo.Items.Add(ibrowse)
                         Continue For
@@ -219,7 +219,7 @@ Public Class SearchForFilesForm
                 Title += " (" + Path + ")"
                 ibrowse = New DevComponents.Editors.ComboItem
                 ibrowse.Text = Title
-                ibrowse.Image = Folderimages.Item(FolderImageClass.FolderType.CDROM)
+                ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.CDROM)
                 ibrowse.Tag = Path
                 ThisCombo.Items.Add(ibrowse)
             Next
@@ -242,7 +242,7 @@ Public Class SearchForFilesForm
                 ibrowse = New DevComponents.Editors.ComboItem
                 ibrowse.Text = CurrentPath.Substring(CurrentPath.LastIndexOf("\") + 1)
                 ibrowse.Tag = CurrentPath
-                ibrowse.Image = Folderimages.Item(FolderImageClass.FolderType.FOLDERCLOSED)
+                ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.FOLDERCLOSED)
                 ThisCombo.Items.Add(ibrowse)
                 ThisCombo.SelectedItem = ibrowse
             End If
@@ -265,7 +265,7 @@ Public Class SearchForFilesForm
                         Dim ibrowseitem As New DevComponents.Editors.ComboItem
                         ibrowseitem.Text = iBrowse.SelectedPath.Substring(iBrowse.SelectedPath.LastIndexOf("\") + 1)
                         ibrowseitem.Tag = iBrowse.SelectedPath
-                        ibrowseitem.Image = Folderimages.Item(FolderImageClass.FolderType.FOLDERCLOSED)
+                        ibrowseitem.Image = Folderimages.FolderImage(FolderImageClass.FolderType.FOLDERCLOSED)
                         cboLookIn.Items.Add(ibrowseitem)
                         cboLookIn.SelectedItem = ibrowseitem
                     End If

@@ -308,7 +308,7 @@ Partial Module Tools
         Dim CommandFontList As ListBox
         Dim commandnamesstring As String
         Dim fnt As FontFamily
-        Dim Font As ComboItem
+        Dim Font As DevComponents.Editors.ComboItem
         Dim x As Integer
 
         Try
@@ -325,7 +325,7 @@ Partial Module Tools
             'Fill combo
             Ctool.Items.Clear()
             For x = 0 To CommandFontList.Items.Count - 1
-                Font = New ComboItem
+                Font = New DevComponents.Editors.ComboItem
                 commandnamesstring = CommandFontList.Items.Item(x).ToString()
                 Font.Text = commandnamesstring
                 ' Each font gets a Tag of 1, which marks it as a basic Windows font.
@@ -340,7 +340,7 @@ Partial Module Tools
     End Sub
 
     Public Sub SetByLayerColor(ByVal Ctool As ComboBoxItem, Optional ByVal CurLayerName As String = Nothing)
-        Dim thisItem As ComboItem
+        Dim thisItem As DevComponents.Editors.ComboItem
         Dim colorname As StringBuilder
         Dim intColor As Integer
         Dim layer As StringBuilder

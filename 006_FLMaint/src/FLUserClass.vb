@@ -87,8 +87,8 @@ Public Class FLUserClass
         Else
             mUseRegistry = False
             mFieldSection = "GALRINEX" & GalriNexVersion.ToString
-            ' The file name has no extension; version 7 ends the path in " v7".
-            mIniFile = TempPath & "\dordevel software\galrinex v" & GalriNexVersion.ToString
+            ' The settings file is FLUser.ini in the versioned folder, e.g. "...\galrinex v15\FLUser.ini".
+            mIniFile = TempPath & "\dordevel software\galrinex v" & GalriNexVersion.ToString & "\FLUser.ini"
         End If
     End Sub
 

@@ -104,12 +104,12 @@ Module Module1
                 If File.Exists(NewXMLName) Then DeleteFile(NewXMLName)
                 NewDotNetBarName = TempPath & "DevComponents.DotNetBar2.dll"
                 If File.Exists(NewDotNetBarName) Then DeleteFile(NewDotNetBarName)
-                NewIonicName = TempPath & "Ionic.Zip.Reduced.dll"
+                NewIonicName = TempPath & "DotNetZip.dll"
                 If File.Exists(NewIonicName) Then DeleteFile(NewIonicName)
                 Try
                     CopyFile(ExeName, NewExeName)
                     CopyFile(AppPath & "\DevComponents.DotNetBar2.dll", NewDotNetBarName)
-                    CopyFile(AppPath & "\Ionic.Zip.Reduced.dll", NewIonicName)
+                    CopyFile(AppPath & "\DotNetZip.dll", NewIonicName)
                     If File.Exists(AppPath & "\" & Path.GetFileName(ExeName) & ".config") Then
                         CopyFile(AppPath & "\" & Path.GetFileName(ExeName) & ".config", NewXMLName)
                     End If
@@ -125,7 +125,8 @@ Module Module1
                     Params = Params & "ADMIN"
                 End If
                 If Params <> "" Then Params = Params & "|"
-                Params = Params & "FLPATH=" & AppPath & "\"
+                'no closing \ here: before the closing quote it would escape it; ParseCommandLine adds it
+                Params = Params & "FLPATH=" & AppPath
                 'pass params w/o an extra "
                 Params = """" & Params & """"
 
@@ -290,8 +291,8 @@ Module Module1
         BatFileStr &= "if exist """ & ThisPath & ExeName & """ goto Repeat" & vbCrLf
         BatFileStr &= "del """ & ThisPath & "DevComponents.DotNetBar2.dll""" & vbCrLf
         BatFileStr &= "if exist """ & ThisPath & "DevComponents.DotNetBar2.dll"" goto Repeat" & vbCrLf
-        BatFileStr &= "del """ & ThisPath & "Ionic.Zip.Reduced.dll""" & vbCrLf
-        BatFileStr &= "if exist """ & ThisPath & "Ionic.Zip.Reduced.dll"" goto Repeat" & vbCrLf
+        BatFileStr &= "del """ & ThisPath & "DotNetZip.dll""" & vbCrLf
+        BatFileStr &= "if exist """ & ThisPath & "DotNetZip.dll"" goto Repeat" & vbCrLf
         BatFileStr &= "del """ & ThisPath & "flmaintremove.bat"""
         FileName = ThisPath & "flmaintremove.bat"
         Dim fs As FileStream = Nothing
@@ -508,6 +509,7 @@ Module Module1
             If GetUpdateSiteInfo(UpdateURL) = False Then
                 'just put up usual message here and end
                 CloseAndRemoveMe()
+                Exit Sub
             End If
 
 
@@ -932,6 +934,7 @@ Module Module1
             If FLData.SerialNumber = 0 Then
                 MsgboxA("This update program must be run from a valid GalriNex installation!", AppTitle, MsgBoxStyle.Exclamation)
                 CloseAndRemoveMe()
+                Return ("")
             End If
             'Now, make up our URL for the update server
             PostParams = "SN=" & FLData.SerialNumber.ToString()
@@ -1328,7 +1331,7 @@ Module Module1
             Dim dom As New Xml.XmlDocument
             dom.XmlResolver = Nothing
             dom.LoadXml(ListFileBuffer)
-            ReDim ListOfFiles(0)
+            If Not Append Then ReDim ListOfFiles(0)
 
             DebugOutput("in CreateListOfFilesToCheckFromXML")
             'we want to set needdownload to false if the db dll's and the dgn dlls are in the fldir

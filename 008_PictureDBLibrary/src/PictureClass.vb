@@ -115,6 +115,9 @@ Public Class PictureClass
         OPEN4DENY_NONE = 0
         OPEN4DENY_RW = 1
         OPEN4DENY_WRITE = 2
+        None = OPEN4DENY_NONE
+        ReadWrite = OPEN4DENY_RW
+        Read_Only = OPEN4DENY_WRITE
     End Enum
 
     ''' <summary>
@@ -131,6 +134,9 @@ Public Class PictureClass
         COULD_NOT_LOAD_C4DLL
         COULD_NOT_INITIALIZE_DBCLASS
         COULD_NOT_CREATE_DBFOLDER
+        eNoError = 0
+        eBitmapOutOfDate = BITMAP_OUT_OF_DATE
+        Out_Of_Date = BITMAP_OUT_OF_DATE
     End Enum
 #End Region
 #End Region

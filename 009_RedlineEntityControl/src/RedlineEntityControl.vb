@@ -740,7 +740,7 @@ Public Class RedlineEntityControl
                 '
                 ' Create a new Comment Group, check if successful.
                 '
-                If CreateRedlineGroup(mChannel, CItem.CommentName, mUserName, CItem.CommentText, 0, 0) = 1 Then
+                If CreateRedlineGroup(mChannel, CItem.CommentName, CItem.UserName, CItem.CommentText, 0, 0) = 1 Then
                     If RefreshNow Then
                         RefreshList()
                     End If
@@ -997,8 +997,10 @@ Public Class RedlineEntityControl
 
             While lRet >= 1
                 HandleStr = Handle.ToString
-                ' Only SYMBOL entities set a symbol name, so it is cleared for each entity.
+                ' Only SYMBOL entities set a symbol name, and only known types set a type name,
+                ' so both are cleared for each entity.
                 SymbolName = ""
+                TypeName = ""
                 '
                 ' Get the layer name and color for this item.
                 '
@@ -1587,6 +1589,7 @@ Public Class RedlineEntityControl
                     Item.Color = GetColorForThisFLColor(Item.ColorIndex)
                 End If
                 Item.ItemType = ListTreeItem.Item_Type.Entity
+                Item.SymbolName = EntityRow("SymbolName").ToString
                 Item.UserName = EntityRow("UserName").ToString
                 Item.DateCreatedStr = EntityRow("Date").ToString
                 Item.CommentName = EntityRow("CommentName").ToString
@@ -1676,6 +1679,7 @@ Public Class RedlineEntityControl
                 Item.ItemType = ListTreeItem.Item_Type.Entity
                 Item.GroupIsVisible = CBool(EntityRow("CommentIsOn"))
                 Item.LayerIsVisible = CBool(EntityRow("LayerIsOn"))
+                Item.SymbolName = EntityRow("SymbolName").ToString
                 Item.UserName = EntityRow("UserName").ToString
                 Item.DateCreatedStr = EntityRow("Date").ToString
                 Item.CommentName = EntityRow("CommentName").ToString
@@ -2499,6 +2503,7 @@ Public Class RedlineEntityControl
                 mEntityContextMenu.SubItems("cmShowEntity").Visible = False
             Else
                 mEntityContextMenu.SubItems("cmShowEntity").Text = MenuText
+                mEntityContextMenu.SubItems("cmShowEntity").Visible = True
             End If
             mEntityContextMenu.SubItems("cmZoomToEntity").Enabled = True
             ' Zoom needs exactly one selected entity, and every selected entity must be
@@ -3295,7 +3300,7 @@ Public Class RedlineEntityControl
                     For Each ListItem In L.SelectedItems
                         Node = CType(ListItem.Tag, ListTreeItem)
                         If Node.ItemType <> ListTreeItem.Item_Type.Entity Then
-                            lstEntities.Items(jLoop).Selected = False
+                            ListItem.Selected = False
                         End If
                     Next
                     SelectRedlineEntitiesByTag(mChannel, "", 0)

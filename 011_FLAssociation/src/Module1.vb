@@ -156,7 +156,7 @@ Module Module1
         ElseIf IsSilentInstall Then
             Dim SilentList() As String, OldClass As String, Ext As String
             ReDim SilentList(-1)
-            SilentList = SilentExtList.Split(CChar(","))
+            If SilentExtList <> "" Then SilentList = SilentExtList.Split(CChar(","))
             For Each Ext In SilentList
                 If Ext <> "" Then
                     FLReg.AddGalriNexAssossiation(Ext, MyEXEPath)
@@ -270,6 +270,11 @@ Module Module1
                 End If
             End If
             If NewEXEPath <> "" Then MyEXEPath = NewEXEPath
+            ' The version and viewer folder then come from here, as the folder scan would set them.
+            If NewVersion <> "" Then
+                FLVersion = CInt(Val(NewVersion))
+                If MyEXEPath <> "" Then FLPath = System.IO.Path.GetDirectoryName(MyEXEPath) & "\" Else FLPath = AppPath & "\"
+            End If
         End If
 
     End Sub

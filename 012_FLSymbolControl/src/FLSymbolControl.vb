@@ -24,6 +24,7 @@ Partial Public Class FLSymbolControl
         Bottom = 1
         Right = 2
         Left = 3
+        None = 4 'No settings bar
     End Enum
     ''' <summary>
     ''' The values are degrees and are passed straight to the placement calls.
@@ -37,6 +38,7 @@ Partial Public Class FLSymbolControl
     Public Enum Symbol_Type As Byte
         Redline = 0
         Link = 1
+        Both = Redline 'The host's name: lists and places the redline symbols
     End Enum
     Public Enum PlacementMode As Byte
         DrawBoundingBox = 0
@@ -401,7 +403,6 @@ Partial Public Class FLSymbolControl
                         ' FromHbitmap makes its own copy, which is why the GDI handle can be
                         ' released with DeleteObject once the image is built.
                         Dim symbolImage As System.Drawing.Image = System.Drawing.Image.FromHbitmap(ImageBitmap)
-                        symbolImage.Save(System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) & "\test.png")
                         ' Nothing, an empty colour, means no border. The rectangle is one pixel
                         ' short each way so the right and bottom edges fall inside the image: a
                         ' 35x35 image gets a rectangle from (0,0) sized 34x34.
@@ -596,6 +597,7 @@ Partial Public Class FLSymbolControl
     Private Sub mSetOptionsPanelSizeLocation()
         'Handles setting the size and location of the option panel
         Try
+            Me.mpnlOptions.Visible = (Me.mSettingsBarLocation <> SettingsLocation.None)
             Select Case Me.mSettingsBarLocation
                 Case SettingsLocation.Bottom
                     Me.mpnlOptions.Dock = System.Windows.Forms.DockStyle.Bottom
@@ -1878,9 +1880,7 @@ Partial Public Class FLSymbolControl
                     Else
                         Stat = SetFLConfig(mChannel, 28, 1, frmConfig.txtSymbolFile.Text)
                     End If
-                    ' Here a status of 0 is taken as success, unlike the rename and lookup calls
-                    ' in this file, which expect 1.
-                    If Stat = 0 Then
+                    If Stat = 1 Then
                         frmConfig.ImageConfigChanged = True
                         mSymbolFile = frmConfig.txtSymbolFile.Text
                     Else
@@ -1922,11 +1922,11 @@ Partial Public Class FLSymbolControl
         Me.DebugOutput("in RefreshSymbols")
 
         Try
-            ' Without OverrideSuspend = True this method does nothing. Passing True also clears
+            ' While suspended, only OverrideSuspend = True refreshes. Passing True also clears
             ' any suspension.
             If OverrideSuspend Then
                 Me.mSuspendRefresh = False
-            Else
+            ElseIf Me.mSuspendRefresh Then
                 Exit Sub
             End If
             'Refresh symbols on current channel
