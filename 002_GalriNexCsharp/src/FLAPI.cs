@@ -162,6 +162,7 @@ public enum fl_cmd
 	FILE_PRINT =		          7, //	Print	Displays a Print dialog if enabled by fl_status.SUPPORTS_VECTOR_PRINT
 	FILE_PRINT_SETUP =  	     24, //	Print Setup	Displays a Print Setup program if enabled by fl_status.SUPPORTS_VECTOR_PRINT
 	FILE_EXPORT =		         68, //	Export To..	Displays a GalriNex dialog for Exporting DWGs into different formats or another DWG
+	FILE_MODIFY_ATTRIBS =	    178, //	Modify Attributes	Block attribute edit mode: a block insert picked next gets its attribute values edited (this header's own number)
 	FILE_SEARCH = 	   	        126, //	Search...	Performs search for converted CAD files based on .FLSEARCH settings
 	FILE_OVERLOOK_ON =	        490, //	OverLook ON	Turn the mature powerful OverLook feature on for file windows (hwnd > 0)
 	FILE_OVERLOOK_OFF = 	    491, //	OverLook OFF	Turn the mature powerful OverLook feature off
@@ -319,6 +320,30 @@ public enum fl_cmd
 	OPT_SYSTEM_COLOR_ON =       62, //	System Color on vectors	Color of vectors are dictated by the device being used (monochrome, vga color, high resolution color, etc.)
 	HELP_ABOUT_DIALOG =         9, //	About GalriNex	Displays version information, compatibility and callback notes	
     };/* end of fl_command */
+
+public enum FLLinkInfo      // DataType of GetLinkData / SetLinkData
+{
+    FLLinkICC =          1, // Caption color index (MakeLink's Color)
+    FLLinkLHideCaption = 3, // 1 when the caption is hidden, else 0
+    FLLinkLBboxOutLine = 4, // 1 when the outline is hidden, else 0
+    FLLinkStrURL =       6, // The link's target (URL or file)
+    FLLinkStrCaption =   7, // The caption text
+};
+
+public enum FLLinkGeometry  // Shape of a link made by MakeLink (its PlineFlag)
+{
+    FLLinkBoxProgram =    0,
+    FLLinkLineProgram =   1,
+    FLLinkCircleProgram = 2,
+    FLLinkCloudProgram =  3,
+    FLLinkSymbolProgram = 4,
+};
+
+public enum FLLinkOptions   // Flags added into MakeLink's HideFlag
+{
+    FLLinkLBboxOutline = 1, // Hide the outline
+    FLLinkLHidecaption = 2, // Hide the caption
+};
 
     #endregion
 

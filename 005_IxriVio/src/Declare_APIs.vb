@@ -27,6 +27,7 @@ Module Declare_APIs
 
     Public Declare Function AddRedlineReference Lib "flengine.dll" (ByVal Channel As Integer, ByVal FileName As String, ByVal CreateFlag As Integer) As Integer
     Public Declare Function BypassContextMenu Lib "flengine.dll" (ByVal Channel As Integer, ByVal MenuIndex As Integer, ByVal YesNo As Integer) As Integer
+    Public Declare Function CloseDwgWindow Lib "flengine.dll" (ByVal Channel As Integer) As Integer
     Public Declare Function CloseEmbeddedOverLookWindow Lib "flengine.dll" () As Integer
     Public Declare Function CompareFiles Lib "flengine.dll" (ByVal CompareChannel As Integer, ByVal Channel1 As Integer, ByVal Channel2 As Integer, ByVal Color1 As Integer, ByVal Color2 As Integer, ByVal UseDialog As Integer) As Integer
     Public Declare Function DeleteLinkEntity Lib "flengine.dll" (ByVal Channel As Integer, ByVal Handle As Integer, ByVal EraseFlag As Integer) As Integer
@@ -78,6 +79,7 @@ Module Declare_APIs
     Public Declare Function InsertRedSymbol Lib "flengine.dll" (ByVal Channel As Integer, ByVal Tag As String, ByVal SymbolName As String, ByVal SymbolScale As Double, ByVal ColorIndexOrRGB As String, ByVal Rotation As Double, ByVal OverwritePriority As Integer) As Integer
     Public Declare Function LinkHistoryGetFirst Lib "flengine.dll" (ByVal Channel As Integer, ByVal FileName As System.Text.StringBuilder, ByVal strlen As Integer) As Integer
     Public Declare Function LinkHistoryGetNext Lib "flengine.dll" (ByVal Channel As Integer, ByVal FileName As System.Text.StringBuilder, ByVal strlen As Integer) As Integer
+    Public Declare Function MouseClickAction Lib "flengine.dll" (ByVal Channel As Integer, ByVal MouseButtonNum As Integer, ByVal TypeAction As Integer, ByVal SubAction As Integer, ByVal ThirdParam As Integer, ByVal MenuString As String) As Integer
     Public Declare Function MoveSelectedLinks Lib "flengine.dll" (ByVal Channel As Integer) As Integer
     Public Declare Function MoveSelectedRedlineEntities Lib "flengine.dll" (ByVal Channel As Integer) As Integer
     Public Declare Function OpenDwgWindow Lib "flengine.dll" (ByVal hParent As IntPtr, ByVal Channel As Integer, ByVal Xpos As Integer, ByVal Ypos As Integer, ByVal Width As Integer, ByVal Height As Integer) As IntPtr

@@ -429,7 +429,7 @@ Partial Module Module1
             ' Automatic sizing applies only in full scale mode, and only when the user scale
             ' factor is still 1. Any other factor is used as is. If either size query fails, the
             ' factor stays at the user value.
-            If SymbolObj.SymbolPlacementMode = FLSymbolControl.FLSymbolControl.PlacementMode.fullscale Then
+            If SymbolObj.SymbolPlacementMode = FLSymbolControl.FLSymbolControl.PlacementMode.FixedSize Then
                 ScaleFactor = SymbolObj.SymbolScaleFactor
                 If ScaleFactor = 1 Then
 

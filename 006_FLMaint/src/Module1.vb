@@ -58,7 +58,8 @@ Module Module1
     End Enum
     Public FLClassName As String
     Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal fieldsection As String, ByVal inifield As String, ByVal DefaultStr As String, ByVal Answer As String, ByVal Size As Int32, ByVal UserIni As String) As Integer
-    Private Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Int32
+    'the window name goes as a plain char* (Nothing as NULL, which Mono's VB string marshalling refuses)
+    Private Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As Int32
     Public frmMember As New MemberForm
     Private frmMain As New MainForm
     Public Sub Main()
@@ -329,6 +330,8 @@ Module Module1
             Application.Exit()
         Catch ex As Exception
             HandleError(False, ex,, "CloseAndRemoveMe")
+            'the program ends even when the removal batch could not be started
+            Application.Exit()
         End Try
     End Sub
     Private Sub SingleUserMain()
@@ -688,7 +691,11 @@ Module Module1
                     End If
                     'after backing up, we then move the updated files to their program locations, deleting the update
                     DebugOutput("Before Copy: " & FilesToCheck(FileIDX).LocalFolder & FilesToCheck(FileIDX).FileName)
-                    CopyFile(LocalDownloadDir & FilesToCheck(FileIDX).LocalFolder & FilesToCheck(FileIDX).FileName, ProgramDir & FilesToCheck(FileIDX).LocalFolder & FilesToCheck(FileIDX).FileName)
+                    'a file that could not be replaced stays in the Updates folder
+                    If Not CopyFile(LocalDownloadDir & FilesToCheck(FileIDX).LocalFolder & FilesToCheck(FileIDX).FileName, ProgramDir & FilesToCheck(FileIDX).LocalFolder & FilesToCheck(FileIDX).FileName) Then
+                        ErrorOccured = True
+                        Continue For
+                    End If
                     DeleteFile(LocalDownloadDir & FilesToCheck(FileIDX).LocalFolder & FilesToCheck(FileIDX).FileName)
                 Catch ex As Exception
                     HandleError(False, ex,, "ReplaceOriginalFiles")

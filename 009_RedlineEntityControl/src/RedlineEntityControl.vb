@@ -598,9 +598,10 @@ Public Class RedlineEntityControl
                             ' Add this item to the current list.
                             '
                             ReDim Preserve GetCommentStatusFromList(UBound(GetCommentStatusFromList) + 1)
-                            GetCommentStatusFromList(UBound(GetCommentStatusFromList)) = CItem
-                            GetCommentStatusFromList(UBound(GetCommentStatusFromList)).IsExpanded = nItem.Expanded
+                            ' Indexing the function's own name would call it again, so the item is
+                            ' stored through SetValue.
                             CItem.IsExpanded = nItem.Expanded
+                            GetCommentStatusFromList.SetValue(CItem, UBound(GetCommentStatusFromList))
                         End If
                     End If
                 End If
@@ -636,9 +637,10 @@ Public Class RedlineEntityControl
                             ' Add this item to the current list.
                             '
                             ReDim Preserve GetLayerStatusFromList(UBound(GetLayerStatusFromList) + 1)
-                            GetLayerStatusFromList(UBound(GetLayerStatusFromList)) = LItem
-                            GetLayerStatusFromList(UBound(GetLayerStatusFromList)).IsExpanded = nItem.Expanded
+                            ' Indexing the function's own name would call it again, so the item is
+                            ' stored through SetValue.
                             LItem.IsExpanded = nItem.Expanded
+                            GetLayerStatusFromList.SetValue(LItem, UBound(GetLayerStatusFromList))
                         End If
                     End If
                 End If

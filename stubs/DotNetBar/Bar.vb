@@ -290,7 +290,6 @@ Namespace DevComponents.DotNetBar
                 mStrip.Stretch = True
                 If Font IsNot Nothing Then mStrip.Font = Font
                 If Images IsNot Nothing Then mStrip.ImageList = Images
-                Dim pr As New ToolStripProfessionalRenderer()
                 AddHandler mStrip.Paint, Sub(s, e) RaiseEvent PostRender(Me, New RenderBarEventArgs(Me, e.Graphics, mStrip.ClientRectangle))
                 BaseItem.BuildViews(mItems, mStrip.Items, TypeOf mStrip Is MenuStrip)
                 Controls.Add(mStrip)
@@ -312,6 +311,18 @@ Namespace DevComponents.DotNetBar
                                     End Sub
                 mTabs.Items.Add(b)
             Next
+            If sel IsNot Nothing AndAlso sel.CanClose <> eDockContainerClose.No Then
+                Dim closeButton As New ToolStripButton("x") With {.Alignment = ToolStripItemAlignment.Right, .ToolTipText = "Close"}
+                AddHandler closeButton.Click, Sub(s, e) CloseDockTab(sel)
+                mTabs.Items.Add(closeButton)
+            End If
+        End Sub
+
+        ''' <summary>The user closes a dock tab: it hides, and the manager raises DockTabClosed.</summary>
+        Friend Sub CloseDockTab(item As DockContainerItem)
+            item.Visible = False
+            Dim mgr = Owner
+            If mgr IsNot Nothing Then mgr.RaiseDockTabClosed(Me, item)
         End Sub
 
         Protected Overrides Sub OnLayout(levent As LayoutEventArgs)
@@ -321,7 +332,7 @@ Namespace DevComponents.DotNetBar
                 mStrip.Bounds = r
             ElseIf mTabs IsNot Nothing Then
                 Dim visibleCount = DockItems().Where(Function(d) d.Visible).Count()
-                Dim showTabs = visibleCount > 1 OrElse (visibleCount = 1 AndAlso Not CloseSingleTab AndAlso False)
+                Dim showTabs = visibleCount > 0
                 mTabs.Visible = showTabs
                 Dim content = r
                 If showTabs Then
@@ -371,7 +382,7 @@ Namespace DevComponents.DotNetBar
         End Property
 
         Friend Function Bars() As List(Of Bar)
-            Return Controls.OfType(Of Bar)().ToList()
+            Return Controls.OfType(Of Bar)().OrderBy(Function(b) b.SiteSeq).ToList()
         End Function
 
         Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
@@ -400,6 +411,14 @@ Namespace DevComponents.DotNetBar
             Fit()
         End Sub
 
+        Private Function DocIndex(b As Bar) As Integer
+            For i = 0 To mDoc.Documents.Count - 1
+                Dim bc = TryCast(mDoc.Documents(i), DocumentBarContainer)
+                If bc IsNot Nothing AndAlso bc.Bar Is b Then Return i
+            Next
+            Return Integer.MaxValue
+        End Function
+
         Private Function DocSize(b As Bar) As Size
             If mDoc IsNot Nothing Then
                 For Each c In mDoc.Documents
@@ -419,6 +438,7 @@ Namespace DevComponents.DotNetBar
                 Dim horizontalSite = (Dock = DockStyle.Top OrElse Dock = DockStyle.Bottom)
                 Dim verticalSite = (Dock = DockStyle.Left OrElse Dock = DockStyle.Right)
                 Dim docLayout = mDoc IsNot Nothing AndAlso mDoc.Documents.Count > 0
+                If docLayout Then vis = vis.OrderBy(Function(b) DocIndex(b)).ThenBy(Function(b) b.SiteSeq).ToList()
                 For i = 0 To vis.Count - 1
                     Dim b = vis(i)
                     Dim sz = DocSize(b)
@@ -437,9 +457,10 @@ Namespace DevComponents.DotNetBar
                         b.Dock = If(verticalSite, DockStyle.Left, If(Dock = DockStyle.Bottom, DockStyle.Bottom, DockStyle.Top))
                     End If
                 Next
-                If Not docLayout AndAlso (horizontalSite OrElse verticalSite) Then
-                    ' Lower DockLine (then earlier added) lies nearer the form's edge.
-                    Dim order = vis.OrderBy(Function(b) b.DockLine).ThenBy(Function(b) b.SiteSeq).ToList()
+                If horizontalSite OrElse verticalSite Then
+                    ' Docking goes from the last child to the first: the first bar (lower DockLine, then
+                    ' earlier added; or first in the document container) lies nearest the form's edge.
+                    Dim order = If(docLayout, vis, vis.OrderBy(Function(b) b.DockLine).ThenBy(Function(b) b.SiteSeq).ToList())
                     For i = 0 To order.Count - 1
                         Controls.SetChildIndex(order(i), Controls.Count - 1 - i)
                     Next
@@ -575,10 +596,6 @@ Namespace DevComponents.DotNetBar
             Return mList.Count - 1
         End Function
 
-        Public Sub Remove(item As BaseItem)
-            mList.Remove(item)
-        End Sub
-
         Public Function Contains(name As String) As Boolean
             Return Item(name) IsNot Nothing
         End Function
@@ -633,10 +650,6 @@ Namespace DevComponents.DotNetBar
             If Not Extra.Contains(bar) Then Extra.Add(bar)
             bar.mOwner = mOwner
             Return Count - 1
-        End Function
-
-        Public Function Contains(name As String) As Boolean
-            Return Item(name) IsNot Nothing
         End Function
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator

@@ -64,9 +64,42 @@ Namespace DevComponents.DotNetBar
             If AutoExpandOnClick AndAlso mSubItems.Count > 0 Then Expand()
         End Sub
 
+        Private mPressed As Boolean
+
         Protected Overrides Sub OnMouseDown(mevent As MouseEventArgs)
             If FocusOnLeftMouseButtonDown AndAlso mevent.Button = MouseButtons.Left Then Focus()
+            If mevent.Button = MouseButtons.Left Then mPressed = True : Invalidate()
             MyBase.OnMouseDown(mevent)
+        End Sub
+
+        Protected Overrides Sub OnMouseUp(mevent As MouseEventArgs)
+            mPressed = False
+            Invalidate()
+            MyBase.OnMouseUp(mevent)
+        End Sub
+
+        ''' <summary>Draws itself (face, image, text centred without padding) so text fits low buttons.</summary>
+        Protected Overrides Sub OnPaint(pevent As PaintEventArgs)
+            Dim g = pevent.Graphics
+            ControlPaint.DrawButton(g, ClientRectangle, If(Not Enabled, ButtonState.Inactive, If(mPressed, ButtonState.Pushed, ButtonState.Normal)))
+            Dim r = ClientRectangle
+            r.Inflate(-3, -2)
+            Dim img = Image
+            If img IsNot Nothing Then
+                If String.IsNullOrEmpty(Text) Then
+                    g.DrawImage(img, r.X + (r.Width - img.Width) \ 2, r.Y + (r.Height - img.Height) \ 2, img.Width, img.Height)
+                Else
+                    g.DrawImage(img, r.X, r.Y + (r.Height - img.Height) \ 2, img.Width, img.Height)
+                    r = New Rectangle(r.X + img.Width + 2, r.Y, Math.Max(0, r.Width - img.Width - 2), r.Height)
+                End If
+            End If
+            TextRenderer.DrawText(g, Text, Font, r, If(Enabled, ForeColor, SystemColors.GrayText),
+                                  TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPadding Or TextFormatFlags.SingleLine Or TextFormatFlags.EndEllipsis)
+            If Focused AndAlso ShowFocusCues Then
+                Dim fr = ClientRectangle
+                fr.Inflate(-3, -3)
+                ControlPaint.DrawFocusRectangle(g, fr)
+            End If
         End Sub
     End Class
 End Namespace
@@ -79,8 +112,8 @@ Namespace DevComponents.DotNetBar.Controls
 
         Public ReadOnly Property BackgroundStyle As New ElementStyle
         Public Property Style As eDotNetBarStyle = eDotNetBarStyle.Office2007
-        Public Property CheckValueChecked As Object = "Y"
-        Public Property CheckValueUnchecked As Object = "N"
+        Private Const CheckValueChecked As String = "Y"
+        Private Const CheckValueUnchecked As String = "N"
 
         Public Property CheckBoxStyle As eCheckBoxStyle
             Get
@@ -129,7 +162,6 @@ Namespace DevComponents.DotNetBar.Controls
     Public Class TextBoxX
         Inherits TextBox
         Public ReadOnly Property Border As New ElementStyle
-        Public Property WatermarkText As String = ""
 
         Public Sub InvalidateNonClient()
             Invalidate()
@@ -142,7 +174,7 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property DisableInternalDrawing As Boolean
     End Class
 
-    ''' <summary>Panel with a caption (Text) drawn along its top edge.</summary>
+    ''' <summary>Panel with a caption (Text) in a title strip above its client area, and a thin frame.</summary>
     Public Class GroupPanel
         Inherits Panel
         Public ReadOnly Property Style As New ElementStyle
@@ -153,27 +185,66 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property DrawTitleBox As Boolean = True
         Public Property DisabledBackColor As Color = Color.Empty
 
-        Public Sub New()
-            SetStyle(ControlStyles.ResizeRedraw, True)
-            Padding = New Padding(3, 18, 3, 3)
-        End Sub
-
         Public Overrides Property Text As String
             Get
                 Return MyBase.Text
             End Get
             Set(value As String)
+                Dim hadTitle = TitleHeight() > 0
                 MyBase.Text = value
-                Invalidate()
+                If IsHandleCreated AndAlso hadTitle <> (TitleHeight() > 0) Then RecreateHandle()
             End Set
         End Property
 
-        Protected Overrides Sub OnPaint(e As PaintEventArgs)
-            MyBase.OnPaint(e)
-            Dim r = ClientRectangle
-            r.Width -= 1 : r.Height -= 1
-            If r.Width > 0 AndAlso r.Height > 0 Then ControlPaint.DrawBorder(e.Graphics, ClientRectangle, SystemColors.ControlDark, ButtonBorderStyle.Solid)
-            If Not String.IsNullOrEmpty(Text) Then TextRenderer.DrawText(e.Graphics, Text, Font, New Point(4, 2), ForeColor)
+        Private Function TitleHeight() As Integer
+            Return If(String.IsNullOrEmpty(MyBase.Text), 0, Font.Height + 4)
+        End Function
+
+        <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential)>
+        Private Structure RECT
+            Public Left, Top, Right, Bottom As Integer
+        End Structure
+
+        ''' <summary>The title and frame lie outside the client area (WM_NCCALCSIZE), drawn on WM_NCPAINT.</summary>
+        Protected Overrides Sub WndProc(ByRef m As Message)
+            MyBase.WndProc(m)
+            If m.Msg = &H83 AndAlso m.WParam <> IntPtr.Zero AndAlso m.LParam <> IntPtr.Zero Then
+                Dim r = CType(Runtime.InteropServices.Marshal.PtrToStructure(m.LParam, GetType(RECT)), RECT)
+                r.Left += 1 : r.Right -= 1 : r.Bottom -= 1
+                r.Top += Math.Max(1, TitleHeight())
+                Runtime.InteropServices.Marshal.StructureToPtr(r, m.LParam, False)
+            ElseIf m.Msg = &H85 Then
+                PaintFrame(m)
+            End If
+        End Sub
+
+        Private Sub PaintFrame(ByRef m As Message)
+            ' Mono gives a whole-window Graphics through its platform layer.
+            Dim xp = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI")
+            If xp Is Nothing Then Return
+            Dim flags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+            Dim st = xp.GetMethod("PaintEventStart", flags)
+            Dim en = xp.GetMethod("PaintEventEnd", flags)
+            If st Is Nothing OrElse en Is Nothing Then Return
+            Dim args As Object() = {m, Handle, False}
+            Dim pe = TryCast(st.Invoke(Nothing, args), PaintEventArgs)
+            If pe Is Nothing Then Return
+            Try
+                Dim g = pe.Graphics
+                Dim th = TitleHeight()
+                Dim back As Control = Me
+                While back.BackColor.A < 255 AndAlso back.Parent IsNot Nothing
+                    back = back.Parent
+                End While
+                Using bg As New SolidBrush(If(back.BackColor.A < 255, SystemColors.Control, back.BackColor))
+                    g.FillRectangle(bg, 0, 0, Width, Math.Max(1, th))
+                End Using
+                g.DrawRectangle(SystemPens.ControlDark, 0, 0, Width - 1, Height - 1)
+                If th > 0 Then TextRenderer.DrawText(g, Text, Font, New Rectangle(3, 1, Width - 6, th - 2), ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.EndEllipsis)
+            Finally
+                Dim endArgs As Object() = If(en.GetParameters().Length = 4, New Object() {args(0), Handle, False, pe}, New Object() {args(0), Handle, False})
+                en.Invoke(Nothing, endArgs)
+            End Try
         End Sub
     End Class
 End Namespace
@@ -183,8 +254,6 @@ Namespace DevComponents.DotNetBar
     Public Class PanelEx
         Inherits Panel
         Public ReadOnly Property Style As New ItemStyle
-        Public ReadOnly Property StyleMouseOver As New ItemStyle
-        Public ReadOnly Property StyleMouseDown As New ItemStyle
         Public Property ColorSchemeStyle As eDotNetBarStyle = eDotNetBarStyle.Office2007
         Public Property ColorScheme As New ColorScheme
         Public Property CanvasColor As Color = SystemColors.Control
@@ -212,7 +281,7 @@ Namespace DevComponents.DotNetBar
             If String.IsNullOrEmpty(Text) Then Return
             Using sf As New StringFormat()
                 sf.Alignment = Style.Alignment
-                sf.LineAlignment = Style.LineAlignment
+                sf.LineAlignment = StringAlignment.Center
                 Using b As New SolidBrush(ForeColor)
                     e.Graphics.DrawString(Text, Font, b, New RectangleF(2, 2, Math.Max(0, Width - 4), Math.Max(0, Height - 4)), sf)
                 End Using
@@ -281,17 +350,8 @@ Namespace DevComponents.DotNetBar
     Public Class SuperTooltipInfo
         Public Property HeaderText As String = ""
         Public Property BodyText As String = ""
-        Public Property FooterText As String = ""
         Public Property HeaderVisible As Boolean = True
-        Public Property FooterVisible As Boolean
         Public Property CustomSize As Size = Size.Empty
-        Public Sub New()
-        End Sub
-        Public Sub New(headerText As String, footerText As String, bodyText As String, bodyImage As Image, footerImage As Image, color As Integer)
-            Me.HeaderText = headerText
-            Me.FooterText = footerText
-            Me.BodyText = bodyText
-        End Sub
     End Class
 
     ''' <summary>Help balloons: the text set for a control, shown at a point on request.</summary>
@@ -316,7 +376,7 @@ Namespace DevComponents.DotNetBar
             If info Is Nothing Then mInfos.Remove(c) Else mInfos(c) = info
         End Sub
 
-        Public Function GetSuperTooltip(c As Object) As SuperTooltipInfo
+        Private Function GetSuperTooltip(c As Object) As SuperTooltipInfo
             Dim i As SuperTooltipInfo = Nothing
             mInfos.TryGetValue(c, i)
             Return i
@@ -364,12 +424,6 @@ Namespace DevComponents.Editors
         Public Property Text As String = ""
         Public Property Tag As Object
         Public Property Image As Image
-        Public Property Value As Object
-        Public Sub New()
-        End Sub
-        Public Sub New(text As String)
-            Me.Text = text
-        End Sub
         Public Overrides Function ToString() As String
             Return Text
         End Function

@@ -235,15 +235,6 @@ Namespace DevComponents.DotNetBar
             End Get
         End Property
 
-        Public ReadOnly Property Displayed As Boolean
-            Get
-                For Each v In mViews
-                    If Not v.IsDisposed AndAlso v.Visible Then Return True
-                Next
-                Return False
-            End Get
-        End Property
-
         Public Overridable Sub Focus()
             For Each v In mViews
                 If Not v.IsDisposed Then v.Select()
@@ -261,12 +252,8 @@ Namespace DevComponents.DotNetBar
             For Each s As BaseItem In mSubItems
                 c.mSubItems.Add(s.Copy())
             Next
-            CopyExtra(c)
             Return c
         End Function
-
-        Friend Overridable Sub CopyExtra(c As BaseItem)
-        End Sub
 
         Friend Sub SetParent(owner As Object)
             mParent = TryCast(owner, BaseItem)
@@ -366,6 +353,8 @@ Namespace DevComponents.DotNetBar
                 If vs.Count = 0 Then Continue For
                 If it.BeginGroup AndAlso target.Count > 0 Then target.Add(New ToolStripSeparator())
                 For Each v In vs
+                    ' Mono's host disposes its control even from the finalizer: hosts are only disposed explicitly.
+                    If TypeOf v Is ToolStripControlHost Then GC.SuppressFinalize(v)
                     If v.Tag Is Nothing Then it.AddView(v)
                     target.Add(v)
                 Next
@@ -380,7 +369,8 @@ Namespace DevComponents.DotNetBar
                 target.Remove(v)
                 Dim it = TryCast(v.Tag, BaseItem)
                 If it IsNot Nothing Then it.mViews.Remove(v)
-                If Not TypeOf v Is ToolStripControlHost Then v.Dispose()
+                ' A detached host keeps its control alive: no dispose, and no finalizer to dispose it later.
+                If TypeOf v Is ToolStripControlHost Then GC.SuppressFinalize(v) Else v.Dispose()
             Next
         End Sub
     End Class
@@ -450,17 +440,6 @@ Namespace DevComponents.DotNetBar
             cms.Show(p)
         End Sub
 
-        Public Sub PopupMenu(x As Integer, y As Integer)
-            PopupMenu(New Point(x, y))
-        End Sub
-
-        Public Sub ClosePopup()
-            For Each v In mViews.ToArray()
-                Dim dd = TryCast(v, ToolStripDropDownItem)
-                If dd IsNot Nothing AndAlso Not dd.IsDisposed Then dd.HideDropDown()
-            Next
-        End Sub
-
         ''' <summary>Wires a drop-down view: PopupShowing and a fresh list of sub items as it opens.</summary>
         Friend Sub WireDropDown(dd As ToolStripDropDownItem)
             dd.DropDown = New MenuPanel()
@@ -498,7 +477,6 @@ Namespace DevComponents.DotNetBar
         Public Property AutoCheckOnClick As Boolean
         Public Property AutoExpandOnClick As Boolean
         Public Property ImagePosition As eImagePosition
-        Public Property ButtonStyle As Integer
 
         Public Property Checked As Boolean
             Get
@@ -671,9 +649,6 @@ Namespace DevComponents.DotNetBar
             If Font IsNot Nothing Then v.Font = Font
             If Not BackColor.IsEmpty Then v.BackColor = BackColor
             v.Padding = New Padding(PaddingLeft, 0, 0, 0)
-        End Sub
-
-        Friend Overrides Sub CopyExtra(c As BaseItem)
         End Sub
     End Class
 

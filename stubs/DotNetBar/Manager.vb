@@ -188,10 +188,6 @@ Namespace DevComponents.DotNetBar
             Return AllItems().FirstOrDefault(Function(i) String.Equals(i.Name, itemName, StringComparison.OrdinalIgnoreCase))
         End Function
 
-        Public Function GetItem(itemName As String, searchSubItems As Boolean) As BaseItem
-            Return GetItem(itemName)
-        End Function
-
         ''' <summary>All items of that name.</summary>
         Public Function GetItems(itemName As String) As ArrayList
             Return New ArrayList(AllItems().Where(Function(i) String.Equals(i.Name, itemName, StringComparison.OrdinalIgnoreCase)).ToList())

@@ -486,6 +486,7 @@ Namespace DevComponents.DotNetBar
     ''' <summary>Tabs (SuperTabItems) along one side; the selected tab's panel fills the rest.</summary>
     Public Class SuperTabControl
         Inherits Control
+        Implements ISupportInitialize
         Private ReadOnly mTabs As SubItemsCollection
         Private ReadOnly mStrip As New ToolStrip With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.None, .CanOverflow = False}
         Private mSelected As SuperTabItem
@@ -496,6 +497,13 @@ Namespace DevComponents.DotNetBar
         Public Sub New()
             mTabs = New SubItemsCollection(Me)
             Controls.Add(mStrip)
+        End Sub
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+            TabsChanged()
         End Sub
 
         Public ReadOnly Property Tabs As SubItemsCollection
@@ -707,6 +715,7 @@ Namespace DevComponents.DotNetBar.Controls
         Public Event ValueChanged As EventHandler
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             Controls.Add(mTrack)
             AddHandler mTrack.ValueChanged, Sub(s, e) RaiseEvent ValueChanged(Me, EventArgs.Empty)
         End Sub

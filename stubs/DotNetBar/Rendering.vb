@@ -45,16 +45,6 @@ Namespace DevComponents.DotNetBar
         End Property
 
         Public Property MetroColorParameters As Metro.ColorTables.MetroColorGeneratorParameters
-
-        Public Shared Property Style As eStyle
-            Get
-                Return sStyle
-            End Get
-            Set(value As eStyle)
-                sStyle = value
-                Rendering.GlobalManager.Renderer.ApplyStyle(sStyle, sTint)
-            End Set
-        End Property
     End Class
 End Namespace
 
@@ -63,13 +53,10 @@ Namespace DevComponents.DotNetBar.Rendering
         Private Shared sRenderer As New Office2007Renderer
         Private Sub New()
         End Sub
-        Public Shared Property Renderer As Office2007Renderer
+        Public Shared ReadOnly Property Renderer As Office2007Renderer
             Get
                 Return sRenderer
             End Get
-            Set(value As Office2007Renderer)
-                sRenderer = value
-            End Set
         End Property
     End Class
 
@@ -105,7 +92,6 @@ Namespace DevComponents.DotNetBar.Rendering
     Public Class LinearGradientColorTable
         Public Property Start As Color
         Public Property [End] As Color
-        Public Property GradientAngle As Integer = 90
         Public Sub New()
         End Sub
         Public Sub New(start As Color, [end] As Color)
@@ -120,7 +106,6 @@ Namespace DevComponents.DotNetBar.Rendering
         Public Property TopBackgroundHighlight As LinearGradientColorTable
         Public Property BottomBackgroundHighlight As LinearGradientColorTable
         Public Property OuterBorder As LinearGradientColorTable
-        Public Property InnerBorder As LinearGradientColorTable
         Public Property Text As Color
     End Class
 
@@ -157,31 +142,25 @@ Namespace DevComponents.DotNetBar.Rendering
     Public Class Office2007CheckBoxColorTable
         Public Property [Default] As Office2007CheckBoxStateColorTable
         Public Property MouseOver As Office2007CheckBoxStateColorTable
-        Public Property Pressed As Office2007CheckBoxStateColorTable
         Public Property Disabled As Office2007CheckBoxStateColorTable
     End Class
 
     Public Class Office2007ComboBoxStateColorTable
         Public Property Border As Color
-        Public Property Background As Color
     End Class
 
     Public Class Office2007ComboBoxColorTable
-        Public Property [Default] As Office2007ComboBoxStateColorTable
         Public Property DefaultStandalone As Office2007ComboBoxStateColorTable
-        Public Property MouseOver As Office2007ComboBoxStateColorTable
     End Class
 
     Public Class Office2007FormStateColorTable
         Public Property BorderColors As Color()
         Public Property CaptionTopBackground As LinearGradientColorTable
-        Public Property CaptionBottomBackground As LinearGradientColorTable
         Public Property CaptionText As Color
     End Class
 
     Public Class Office2007FormColorTable
         Public Property BackColor As Color
-        Public Property TextColor As Color
         Public Property Active As Office2007FormStateColorTable
         Public Property Inactive As Office2007FormStateColorTable
     End Class
@@ -189,9 +168,7 @@ Namespace DevComponents.DotNetBar.Rendering
     Public Class Office2007BarColorTable
         Public Property ToolbarTopBackground As LinearGradientColorTable
         Public Property ToolbarBottomBackground As LinearGradientColorTable
-        Public Property ToolbarBottomBorder As Color
         Public Property StatusBarTopBorder As Color
-        Public Property StatusBarTopBorderLight As Color
     End Class
 
     Public Class Office2007TabItemStateColorTable
@@ -213,14 +190,11 @@ Namespace DevComponents.DotNetBar.Rendering
 
     Public Class Office2007RibbonTabItemStateColorTable
         Public Property Text As Color
-        Public Property Background As LinearGradientColorTable
     End Class
 
     Public Class Office2007RibbonTabItemColorTable
         Public Property Name As String = ""
         Public Property [Default] As Office2007RibbonTabItemStateColorTable
-        Public Property Selected As Office2007RibbonTabItemStateColorTable
-        Public Property MouseOver As Office2007RibbonTabItemStateColorTable
     End Class
 
     Public Class Office2007RibbonTabItemColorTableCollection
@@ -298,34 +272,28 @@ Namespace DevComponents.DotNetBar.Rendering
             Next
             RibbonTabItemColors.Add(New Office2007RibbonTabItemColorTable With {
                 .Name = "Default",
-                .Default = New Office2007RibbonTabItemStateColorTable With {.Text = Text, .Background = Grad(Face, Face)},
-                .Selected = New Office2007RibbonTabItemStateColorTable With {.Text = Text, .Background = Grad(Light, Face)},
-                .MouseOver = New Office2007RibbonTabItemStateColorTable With {.Text = Text, .Background = Grad(Light, Accent)}})
+                .Default = New Office2007RibbonTabItemStateColorTable With {.Text = Text}})
 
             CheckBoxItem = New Office2007CheckBoxColorTable With {
                 .Default = CheckState(Border, Text),
                 .MouseOver = CheckState(Blend(Border, Accent, 0.5), Text),
-                .Pressed = CheckState(Accent, Text),
                 .Disabled = CheckState(SystemColors.GrayText, SystemColors.GrayText)}
             ComboBox = New Office2007ComboBoxColorTable With {
-                .Default = New Office2007ComboBoxStateColorTable With {.Border = Border, .Background = Window},
-                .DefaultStandalone = New Office2007ComboBoxStateColorTable With {.Border = Border, .Background = Window},
-                .MouseOver = New Office2007ComboBoxStateColorTable With {.Border = Accent, .Background = Window}}
+                .DefaultStandalone = New Office2007ComboBoxStateColorTable With {.Border = Border}}
             Form = New Office2007FormColorTable With {
-                .BackColor = Face, .TextColor = Text,
-                .Active = New Office2007FormStateColorTable With {.BorderColors = New Color() {Dark, Border, Face, Light}, .CaptionTopBackground = Grad(Light, Face), .CaptionBottomBackground = Grad(Face, Dark), .CaptionText = Text},
-                .Inactive = New Office2007FormStateColorTable With {.BorderColors = New Color() {Face, Border, Light, Light}, .CaptionTopBackground = Grad(Light, Light), .CaptionBottomBackground = Grad(Light, Face), .CaptionText = SystemColors.GrayText}}
+                .BackColor = Face,
+                .Active = New Office2007FormStateColorTable With {.BorderColors = New Color() {Dark, Border, Face, Light}, .CaptionTopBackground = Grad(Light, Face), .CaptionText = Text},
+                .Inactive = New Office2007FormStateColorTable With {.BorderColors = New Color() {Face, Border, Light, Light}, .CaptionTopBackground = Grad(Light, Light), .CaptionText = SystemColors.GrayText}}
             Bar = New Office2007BarColorTable With {
                 .ToolbarTopBackground = Grad(Light, Face), .ToolbarBottomBackground = Grad(Face, Dark),
-                .ToolbarBottomBorder = Border, .StatusBarTopBorder = Border, .StatusBarTopBorderLight = Light}
+                .StatusBarTopBorder = Border}
             TabControl = New Office2007TabColorTable With {
                 .TabBackground = Grad(Face, Face), .TabPanelBackground = Grad(Light, Face), .TabPanelBorder = Border,
                 .Default = TabState(Face, Dark, Text),
                 .MouseOver = TabState(Light, Accent, Text),
                 .Selected = TabState(Window, Light, Text)}
             LegacyColors = New ColorScheme With {
-                .PanelBackground = Light, .PanelBackground2 = Face, .PanelText = Text, .PanelBorder = Border,
-                .BarBackground = Light, .BarBackground2 = Face, .BarDockedBorder = Border, .BarDockedBackground = Face, .ItemText = Text}
+                .PanelBackground = Light, .PanelBackground2 = Face, .PanelText = Text, .PanelBorder = Border}
             StyleClasses = New ElementStyleCollection(Me)
         End Sub
 
@@ -339,7 +307,7 @@ Namespace DevComponents.DotNetBar.Rendering
             Return New Office2007ButtonItemStateColorTable With {
                 .TopBackground = Grad(top, Blend(top, bottom, 0.5)), .BottomBackground = Grad(Blend(top, bottom, 0.5), bottom),
                 .TopBackgroundHighlight = Grad(Light, top), .BottomBackgroundHighlight = Grad(bottom, Light),
-                .OuterBorder = Grad(Border, Border), .InnerBorder = Grad(Light, Light), .Text = textColor}
+                .OuterBorder = Grad(Border, Border), .Text = textColor}
         End Function
         Private Function CheckState(border As Color, textColor As Color) As Office2007CheckBoxStateColorTable
             Return New Office2007CheckBoxStateColorTable With {

@@ -6,7 +6,6 @@ Namespace DevComponents.DotNetBar
     Public Class ColorEx
         Public Property Color As Color = Color.Empty
         Public Property ColorSchemePart As eColorSchemePart = eColorSchemePart.None
-        Public Property Alpha As Integer = 255
     End Class
 
     ''' <summary>Panel style (PanelEx.Style, ExpandablePanel.TitleStyle).</summary>
@@ -18,12 +17,8 @@ Namespace DevComponents.DotNetBar
         Public ReadOnly Property ForeColor As New ColorEx
         Public Property GradientAngle As Integer = 90
         Public Property Border As eBorderType = eBorderType.None
-        Public Property BorderWidth As Integer = 1
         Public Property Alignment As StringAlignment = StringAlignment.Near
-        Public Property LineAlignment As StringAlignment = StringAlignment.Center
         Public Property CornerDiameter As Integer = 4
-        Public Property CornerType As eCornerType = eCornerType.Square
-        Public Property WordWrap As Boolean
     End Class
 
     ''' <summary>Element style (GroupPanel.Style, BackgroundStyle, TextBoxX.Border, style classes).</summary>
@@ -62,26 +57,6 @@ Namespace DevComponents.DotNetBar
         Public Property PanelText As Color = SystemColors.ControlText
         Public Property PanelBorder As Color = SystemColors.ControlDark
         Public Property ItemDesignTimeBorder As Color = Color.Black
-        Public Property BarBackground As Color = SystemColors.Control
-        Public Property BarBackground2 As Color = SystemColors.ControlLight
-        Public Property BarDockedBorder As Color = SystemColors.ControlDark
-        Public Property BarDockedBackground As Color = SystemColors.Control
-        Public Property ItemText As Color = SystemColors.ControlText
 
-        ''' <summary>The colour a scheme part stands for.</summary>
-        Public Function GetColor(part As eColorSchemePart) As Color
-            Select Case part
-                Case eColorSchemePart.PanelBackground : Return PanelBackground
-                Case eColorSchemePart.PanelBackground2 : Return PanelBackground2
-                Case eColorSchemePart.PanelText : Return PanelText
-                Case eColorSchemePart.PanelBorder : Return PanelBorder
-                Case eColorSchemePart.BarBackground : Return BarBackground
-                Case eColorSchemePart.BarBackground2 : Return BarBackground2
-                Case eColorSchemePart.BarDockedBorder : Return BarDockedBorder
-                Case eColorSchemePart.BarDockedBackground : Return BarDockedBackground
-                Case eColorSchemePart.ItemText : Return ItemText
-            End Select
-            Return Color.Empty
-        End Function
     End Class
 End Namespace

@@ -454,10 +454,28 @@ static void append(char **buf, size_t *len, const char *s)
 /* The entries of the store's section as <INI><E><K>key</K><V>value</V></E>...</INI>. With size 0
    (or no buffer) it answers the characters needed, terminator included; else it fills the buffer
    and answers the characters written. No entries answer 0. */
+static int total_entries(Store *s, const char *section, WCHAR16 *out, int size);
+
 EXPORT int FLUserGetTotalIniEntries(void *p, WCHAR16 *out, int size)
 {
     Store *s = obj(p, K_STORE_GALRINEX);
     if (!s) return 0;
+    return total_entries(s, s->section, out, size);
+}
+
+/* The same, for a section named by the caller. */
+EXPORT int FLUserGetTotalIniEntriesInSection(void *p, const WCHAR16 *wsection, WCHAR16 *out, int size)
+{
+    Store *s = obj(p, K_STORE_GALRINEX);
+    if (!s || !wsection) return 0;
+    char *section = w2u(wsection);
+    int r = total_entries(s, section, out, size);
+    free(section);
+    return r;
+}
+
+static int total_entries(Store *s, const char *section, WCHAR16 *out, int size)
+{
     pthread_mutex_lock(&lock);
     Ini ini;
     int a, b, count = 0;
@@ -465,7 +483,7 @@ EXPORT int FLUserGetTotalIniEntries(void *p, WCHAR16 *out, int size)
     size_t len = 0;
     ini_read(s->path, &ini);
     append(&xml, &len, "<INI>");
-    if (ini_section(&ini, s->section, &a, &b))
+    if (ini_section(&ini, section, &a, &b))
         for (int i = a; i < b; i++) {
             const char *k, *v;
             size_t n = key_of(ini.line[i], &k, &v);

@@ -124,8 +124,8 @@ Public Class SetupTests
             Assert.Equal("OK", f.lblCancelButton.Text)
             f.chkRunNow.Checked = True
             Pkg.Click(f, f.lblCancelButton)
-            Pkg.Pump(Function() p.Ran().Contains("inst\viewer.exe"))
-            Assert.Contains("inst\viewer.exe", p.Ran())
+            Pkg.Pump(Function() p.Ran().Contains("viewer.exe"))
+            Assert.Matches("inst.viewer\.exe", p.Ran())
             Assert.True(f.IsDisposed)
         End Using
     End Sub

@@ -146,11 +146,11 @@ namespace GalriNexCsharp
             try
             {
                 //Unload the GalriNex library - if loaded
-                if (Program.FL_Start.FLEngineHndl > 0)
+                if (Program.FL_Start.FLEngineHndl != IntPtr.Zero)
                 {
                     // Resources are released while the library is still loaded, because its
                     // exports cannot be called after FreeLibrary. Both steps run only when the
-                    // stored handle is positive.
+                    // stored handle is set.
                     FLAPI.FLFreeResources();
                     W32.FreeLibrary(Program.FL_Start.FLEngineHndl);
                 }                
@@ -654,7 +654,7 @@ namespace GalriNexCsharp
             // command runs. This call uses SendFLCommand with a trailing 0 rather than the
             // WithHelp wrapper used elsewhere.
             Program.ExtractMode = 2;
-            int Result = FLAPI.SendFLCommand(Program.gChannel, FLAPI.fl_cmd.FILE_MODIFY_ATTRIBS, 0);
+            int Result = FLAPI.SendFLCommand(Program.gChannel, (int)FLAPI.fl_cmd.FILE_MODIFY_ATTRIBS, 0);
 
         }
         /// <summary>

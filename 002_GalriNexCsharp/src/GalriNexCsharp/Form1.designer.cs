@@ -191,6 +191,7 @@ namespace GalriNexCsharp
             this.LaunchGalriNexToolStripMenuItem.Name = "LaunchGalriNexToolStripMenuItem";
             this.LaunchGalriNexToolStripMenuItem.Size = new System.Drawing.Size(163, 22);
             this.LaunchGalriNexToolStripMenuItem.Text = "Launch GalriNex";
+            this.LaunchGalriNexToolStripMenuItem.Click += new System.EventHandler(this.btnLaunchGalriNex_Click);
             //
             // ExitToolStripMenuItem
             //

@@ -24,6 +24,9 @@ namespace GalriNexCsharp {
 
         private int LinkHandle = 0;
 
+        // Activated fires again each time the dialog regains focus; it is filled on the first only.
+        private bool FirstActivate = true;
+
         public MakeLinkForm() {
             InitializeComponent();
             // Required for Windows Form Designer support
@@ -249,6 +252,9 @@ namespace GalriNexCsharp {
         private void MakeLinkForm_Activated(object sender, EventArgs e) {
             StringBuilder recvStr = new StringBuilder(256);
 
+            if (!FirstActivate)
+                return;
+            FirstActivate = false;
 
             // Link Types
             Combo1.Items.Add("Box");
@@ -362,8 +368,8 @@ namespace GalriNexCsharp {
                     rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkICC, fontSize.ToString());
                     rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkStrCaption, caption);
                     rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkStrURL, url);
-                    rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkLBboxOutLine, Check1.CheckState.ToString());
-                    rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkLHideCaption, Check2.CheckState.ToString());
+                    rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkLBboxOutLine, (Check1.CheckState == CheckState.Checked) ? "1" : "0");
+                    rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkLHideCaption, (Check2.CheckState == CheckState.Checked) ? "1" : "0");
                     break;
                 
             }

@@ -31,7 +31,7 @@ namespace GalriNexCsharp
         #region Public Variables
 
         public static FLAPI.EventCallBackEx myDelegate;
-        public int FLEngineHndl;
+        public IntPtr FLEngineHndl;
 
         #endregion // Public Variables
 
@@ -307,6 +307,7 @@ namespace GalriNexCsharp
             {
                 SendError(this, new GalriNexErrorArgs("Could not find GalriNex!"));
                     Application.Exit();
+                    return false;
             }
 
 
@@ -315,7 +316,7 @@ namespace GalriNexCsharp
             EngFilename = mGalriNexDir + "fleng32.dll";
             FLEngineHndl = W32.LoadLibrary(EngFilename);
 
-            if (FLEngineHndl < 32)
+            if (FLEngineHndl.ToInt64() < 32)
             {
                 SendError(this, new GalriNexErrorArgs("Failed to load the GalriNex Engine!"));
                 return false;
@@ -568,9 +569,9 @@ public class W32
 
     //If using our standard loadlibrary call.
     [DllImport("kernel32.dll")]
-    public static extern int LoadLibrary(string libraryName);
+    public static extern IntPtr LoadLibrary(string libraryName);
 
     [DllImport("kernel32.dll")]
-    public static extern bool FreeLibrary(int hModule);
+    public static extern bool FreeLibrary(IntPtr hModule);
 
 }
