@@ -69,8 +69,8 @@ Public Class InstallLogClass
 
     Public Sub RemoveLogInfo()
         If mUsingRegistry Then
-            ' delete the registry entry
-            Registry.LocalMachine.DeleteSubKey(mRegistryPath)
+            ' delete the registry entry, under the root it was opened from
+            mRegObj.Root.DeleteSubKey(mRegistryPath)
         Else
             ' delete the log file
             File.Delete(mLogFile)
@@ -140,6 +140,7 @@ Public Class InstallLogClass
     Private Class RegistryObject
 
         Private mKey As RegistryKey
+        Public Root As RegistryKey = Registry.LocalMachine
 
         Sub New(ByVal KeyPath As String)
 
@@ -150,7 +151,8 @@ Public Class InstallLogClass
             ' Nothing and reads return "" while writes are dropped.
             mKey = Registry.LocalMachine.OpenSubKey(KeyPath, True)
             If mKey Is Nothing Then
-                mKey = Registry.CurrentUser.OpenSubKey(KeyPath, True)
+                Root = Registry.CurrentUser
+                mKey = Root.OpenSubKey(KeyPath, True)
                 If mKey Is Nothing Then
                     ' couldn't open it
                     DebugOutput("RegistryObject could not open key")

@@ -419,10 +419,12 @@ EXPORT int SetPageNumber(int Channel, int PageNumber)
 }
 
 /* ---------- config and status ---------- */
+static char *stamps[MAXCH][7];             /* config 66: the print stamps, slots 1 to 6 */
 EXPORT int SetFLConfig(int Channel, int IndexNo, int FlagNo, const char *StrVal)
 {
     Chan *c = ch_get(Channel); if (!c || IndexNo < 0 || IndexNo >= NCFG) return 0;
     if (!c->cfgstr[IndexNo]) cfg_defaults(c);
+    if (IndexNo == 66) { if (FlagNo < 1 || FlagNo > 6) return 0; setstr(&stamps[Channel][FlagNo], StrVal); return 1; }   /* print stamp per slot */
     int same = !strcmp(c->cfgstr[IndexNo], S(StrVal)) && c->cfgflag[IndexNo] == FlagNo;
     c->cfgflag[IndexNo] = FlagNo; setstr(&c->cfgstr[IndexNo], StrVal);
     if (IndexNo == 2) c->bg64 = 0;
@@ -439,6 +441,7 @@ EXPORT int GetFLConfig(int Channel, int Index, int *Flag, void *StringVal)
     Chan *c = ch_get(Channel);
     if (!c || Index < 0 || Index >= NCFG) { if (Flag) *Flag = 0; put(StringVal, ""); return 0; }
     if (!c->cfgstr[Index]) cfg_defaults(c);
+    if (Index == 66) { int k = Flag ? *Flag : 0; put(StringVal, k >= 1 && k <= 6 ? stamps[Channel][k] : ""); return 1; }   /* the slot's stamp; Flag unchanged */
     if (Flag) *Flag = c->cfgflag[Index];
     put(StringVal, c->cfgstr[Index]); return 1;
 }
@@ -447,6 +450,7 @@ EXPORT int GetFLConfigNull(int Channel, int Index, int Flag, int Reserved)
 {
     Chan *c = ch_get(Channel); if (!c || Index < 0 || Index >= NCFG) return 0;
     if (!c->cfgstr[Index]) cfg_defaults(c);
+    if (Index == 66) return Flag >= 1 && Flag <= 6 ? (int)strlen(S(stamps[Channel][Flag])) : 0;   /* length of the slot's stamp */
     return c->cfgflag[Index];
 }
 
@@ -904,6 +908,8 @@ EXPORT int GetGalriNexINIEntry(const char *Tag, void *Value, const char *Default
 
 /* ---------- input and UI behaviour: plain ---------- */
 EXPORT int BypassContextMenu(int Channel, int MenuIndex, int YesNo) { Chan *c = ch_get(Channel); if (!c) return 0; c->st[200 + (MenuIndex & 15)] = YesNo; return 1; }
+EXPORT int MouseClickAction(int Channel, int MouseButtonNum, int TypeAction, int SubAction, int ThirdParam, const char *MenuString)
+{ Chan *c = ch_get(Channel); if (!c || !c->open || MouseButtonNum < 1 || MouseButtonNum > 3) return 0; c->st[220 + MouseButtonNum] = TypeAction; return 1; }   /* what a click of that button does; the menu itself is drawn by no one */
 EXPORT int SetClickSettings(int Channel, int a, int b, int d) { Chan *c = ch_get(Channel); return c ? 1 : 0; }
 EXPORT int FLSetCursor(int Channel, int CursorIndex, const char *CursorFileName) { return file_exists(CursorFileName) ? 1 : 0; }
 EXPORT int GetFirstDroppedFile(int Channel, void *FileName) { put(FileName, ""); return 0; }

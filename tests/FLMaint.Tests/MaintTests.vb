@@ -82,7 +82,8 @@ Public Class MaintTests
                                Dim main As MainForm = Nothing
                                ui.OnTick = Sub()
                                                main = Application.OpenForms.OfType(Of MainForm).FirstOrDefault(Function(f) f.Visible)
-                                               If main Is Nothing OrElse main.Text = "MainForm" Then Return
+                                               If main Is Nothing Then Return
+                                               If main.Text = "MainForm" Then main.Activate() : Return   ' no window manager here
                                                ui.OnTick = Nothing
                                                style = main.StyleManager1.ManagerStyle
                                                leave = main.rdoLeaveFiles.Checked

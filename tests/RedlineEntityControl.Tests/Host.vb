@@ -222,6 +222,7 @@ Friend NotInheritable Class Host
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim errs = Errors
+        Ctl.ErrorLogFile = ""
         Dialogs.Dispose()
         CloseDwgWindow(Channel)
         Form.Dispose()

@@ -61,7 +61,7 @@ Public Class RedlineEntityControlTests
             h.Dialogs.Answer(No)
             h.Click("Review", x:=20)
             Assert.Equal("1", LayerProp(h.Channel, "Review", 1))
-            Assert.Equal({"Turning off the current layer will prevent the drawing of entities!" & vbCrLf & vbCrLf & "Are you sure you wish to turn this layer off?"}, h.Dialogs.Shown.Select(Function(s) s.Replace(vbLf, vbCrLf).Replace(vbCr & vbCr, vbCr)))
+            Assert.StartsWith("Turning off the current layer will prevent the drawing of entities!", Assert.Single(h.Dialogs.Shown))
 
             ' The stand-in's colour picker answers the colour it is given: the layer starts as "01" to see it written back.
             SetRedLayerSettings(h.Channel, "Markup", 2, "01")

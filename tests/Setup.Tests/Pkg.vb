@@ -97,3 +97,17 @@ Friend NotInheritable Class Pkg
         Directory.Delete(Root, True)
     End Sub
 End Class
+
+''' <summary>The child process for Cancel, which ends Setup: "cancel SRC" starts Setup on the package in SRC,
+''' moves to the licence page and presses Cancel.</summary>
+Public Module Child
+    Public Function Main(args As String()) As Integer
+        ExePath.Set_(Path.Combine(args(1), "Setup.exe"))
+        Module1.StartSetup()
+        Dim f As frmSetup = Global.Setup.My.MyProject.Forms.frmSetup
+        f.Show()
+        Pkg.Click(f, f.lblNextButton)
+        Pkg.Click(f, f.lblCancelButton)
+        Return 3
+    End Function
+End Module

@@ -130,6 +130,19 @@ Public Class SetupTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CancelEndsSetupInstallingNothing()
+        Using p As New Pkg()
+            Dim me_ = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Setup.Tests.exe")
+            Using c = Process.Start(New ProcessStartInfo("mono", """" & me_ & """ cancel """ & p.Src & """") With {.UseShellExecute = False})
+                Assert.True(c.WaitForExit(30000))
+                Assert.Equal(0, c.ExitCode)
+            End Using
+            Assert.False(Directory.Exists(p.Target))
+            Assert.Equal("", p.Ran())
+        End Using
+    End Sub
+
     ' AppInfClass's reading rules, and the slips mended on the install's path.
     <Fact>
     Public Sub InfSectionsCommentsAndStarPaths()
