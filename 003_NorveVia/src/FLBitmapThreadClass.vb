@@ -77,6 +77,7 @@ Public Class FLBitmapThreadClass
             If retVal > -1 Then
                 LogMyProgress("Before GetDwgBitMap")
                 retVal = GetDwgBitMap(mFLChannel, mBMPHandle)
+                mSearchString = GetTextFromFile()
             Else
             End If
             LogMyProgress("Posting Complete message - mMainHwnd: " & mMainHwnd.ToString)
@@ -138,7 +139,8 @@ Public Class FLBitmapThreadClass
                                         LogMyProgress("Value: " & AttrVal.ToString)
                                         'prepare the next string.
                                         If AttrVal.ToString <> "" Then
-                                            Layer = AttrVal
+                                            ' A copy: AttrVal is cleared for the next attribute below.
+                                            Layer = New StringBuilder(AttrVal.ToString)
                                         End If
                                         Attrib.Length = 0
                                         AttrVal.Length = 0

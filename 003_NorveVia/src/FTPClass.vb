@@ -3,8 +3,8 @@ Imports System.Runtime.InteropServices
 Imports System.IO
 
 ''' <summary>
-''' Thin wrapper over the WinINet FTP calls. Handles are held as Integer and buffers are passed
-''' through ToInt32, so the class only works in a 32-bit process. Every failure is reported to the
+''' Thin wrapper over the WinINet FTP calls. Handles are held as Integer; the find buffers are
+''' passed as pointers, so a 64-bit process can use them too. Every failure is reported to the
 ''' user in a message box, and the method returns False ("" for CurrentDirectory).
 ''' </summary>
 Public Class FTPClass
@@ -50,7 +50,7 @@ Public Class FTPClass
         Dim dwLowDateTime As Integer
         Dim dwHighDateTime As Integer
     End Structure
-    Private Declare Function InternetCloseHandle Lib "wininet" (ByRef hInet As Integer) As Integer
+    Private Declare Function InternetCloseHandle Lib "wininet" (ByVal hInet As Integer) As Integer
     Private Declare Function InternetConnect Lib "wininet.dll" Alias _
     "InternetConnectA" (ByVal hInternetSession As Integer, _
     ByVal sServerName As String, ByVal nServerPort As Integer, _
@@ -90,16 +90,16 @@ Public Class FTPClass
     ByVal lpszLocalFile As String, ByVal lpszNewRemoteFile As String, _
     ByVal dwFlags As Integer, ByVal dwContext As Integer) As Boolean
     Private Declare Function InternetGetLastResponseInfo Lib "wininet.dll" Alias _
-    "InternetGetLastResponseInfoA" (ByVal lpdwError As Integer, _
+    "InternetGetLastResponseInfoA" (ByRef lpdwError As Integer, _
     ByVal lpszBuffer As System.Text.StringBuilder, ByRef lpdwBufferLength As Integer) As Boolean
     Private Declare Function FtpFindFirstFile Lib "wininet.dll" Alias _
         "FtpFindFirstFileA" (ByVal hFtpSession As Integer, _
-        ByVal lpszSearchFile As String, ByVal lpFindFileData As Integer, _
+        ByVal lpszSearchFile As String, ByVal lpFindFileData As IntPtr, _
         ByVal dwFlags As Integer, ByVal dwContent As Integer) As Integer
 
     Private Declare Function InternetFindNextFile Lib "wininet.dll" Alias _
         "InternetFindNextFileA" (ByVal hFind As Integer, _
-        ByVal lpvFindData As Integer) As Integer
+        ByVal lpvFindData As IntPtr) As Integer
     Private Declare Function GetLastError Lib "kernel32" () As Integer
     Private Declare Function FormatMessage Lib "kernel32" Alias _
         "FormatMessageA" (ByVal dwFlags As Integer, ByVal lpSource As Integer, _
@@ -243,7 +243,7 @@ Public Class FTPClass
         If FileMask = "" Then FileMask = "*.*"
         ' 320 bytes covers the 318-byte ANSI WIN32_FIND_DATA.
         Buffer = Marshal.AllocHGlobal(320)
-        m_hFind = FtpFindFirstFile(m_hConnection, FileMask, Buffer.ToInt32(), 0, 0)
+        m_hFind = FtpFindFirstFile(m_hConnection, FileMask, Buffer, 0, 0)
         ' A zero handle means nothing matched or the call failed. The buffer is released on both
         ' paths.
         If m_hFind = 0 Then
@@ -255,7 +255,7 @@ Public Class FTPClass
             FileAttributes = Marshal.ReadInt32(Buffer, 0)
             FILETIME.dwLowDateTime = Marshal.ReadInt32(Buffer, 20)
             FILETIME.dwHighDateTime = Marshal.ReadInt32(Buffer, 24)
-            FileName = Marshal.PtrToStringAnsi(New IntPtr(Buffer.ToInt32 + 44))
+            FileName = Marshal.PtrToStringAnsi(IntPtr.Add(Buffer, 44))
             ' The name is already copied into a managed string, so the buffer can be freed here.
             Marshal.FreeHGlobal(Buffer)
             Return True
@@ -269,7 +269,7 @@ Public Class FTPClass
         Dim Buffer As IntPtr
         Dim FILETIME As FILETIME
         Buffer = Marshal.AllocHGlobal(320)
-        If InternetFindNextFile(m_hFind, Buffer.ToInt32()) = 0 Then
+        If InternetFindNextFile(m_hFind, Buffer) = 0 Then
             InternetCloseHandle(m_hFind)
             Marshal.FreeHGlobal(Buffer)
             Return False
@@ -277,7 +277,7 @@ Public Class FTPClass
             FileAttributes = Marshal.ReadInt32(Buffer, 0)
             FILETIME.dwLowDateTime = Marshal.ReadInt32(Buffer, 20)
             FILETIME.dwHighDateTime = Marshal.ReadInt32(Buffer, 24)
-            FileName = Marshal.PtrToStringAnsi(New IntPtr(Buffer.ToInt32 + 44))
+            FileName = Marshal.PtrToStringAnsi(IntPtr.Add(Buffer, 44))
             Marshal.FreeHGlobal(Buffer)
             Return True
         End If

@@ -15,6 +15,7 @@ Public Class MessageWindowClass
     Private hInstance As IntPtr
 
     Private mWindowHandle As IntPtr
+    Private mOwner As Control
 
     Public Event MessageReceived(ByVal Message As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr)
 
@@ -149,6 +150,11 @@ Public Class MessageWindowClass
 
     Public Sub New()
 
+        ' The user32 stand-in runs the window procedure on the posting thread. A message posted from
+        ' another thread is handed to the thread that made this window, where Windows queues it.
+        mOwner = New Control
+        mOwner.CreateControl()
+
         'Let this object be a receiver of messages
         hInstance = Runtime.InteropServices.Marshal.GetHINSTANCE( _
            GetType(MessageWindowClass).Module)
@@ -206,6 +212,10 @@ Public Class MessageWindowClass
         'Receives the messages.
 
         If Message > 1100 Then
+            If mOwner.InvokeRequired Then
+                mOwner.BeginInvoke(New WndProcDelgate(AddressOf WndProc), hWnd, Message, wParam, lParam)
+                Return IntPtr.Zero
+            End If
             ' wParam is logged as the index the sender refers to.
             LogObj.LogProgress("    WndProc - RaiseEvent MessageReceived: " & Message.ToString & " for index: " & wParam.ToString, False)
             ' Handlers run inside the window procedure, on the thread that created the window,

@@ -396,9 +396,20 @@ Module Module1
     End Sub
 
     ''' <summary>
-    ''' Ends the message loop and so the process; TaskItems queued by messages are not run here.
+    ''' Runs the next queued task that was not canceled (its folder joined FolderItems when the task
+    ''' arrived). With none left it ends the message loop and so the process.
     ''' </summary>
     Private Sub CheckForAnotherTask()
+        Do While TaskIndex < UBound(TaskItems)
+            TaskIndex += 1
+            If Not TaskItems(TaskIndex).Canceled Then
+                LogObj.LogProgress("CheckForAnotherTask - running task: " + TaskIndex.ToString)
+                CatalogIndex = TaskItems(TaskIndex).CatalogIndex
+                NeedToClose = False
+                CatalogNow(True)
+                Exit Sub
+            End If
+        Loop
         LogObj.LogProgress("CheckForAnotherTask - closing form")
         Application.Exit()
     End Sub
@@ -813,15 +824,16 @@ Module Module1
 
         Try
             PictureBackgroundColor = CType(CType(frmMain.cboBackgroundColor.SelectedItem, DevComponents.Editors.ComboItem).Tag, Byte)
-            If PictureBackgroundColor = 7 Then
+            ' The flag is the palette index the background combo holds: 0 black, 7 white, 8 gray.
+            If PictureBackgroundColor = 8 Then
                 ' Gray
-                SetFLConfig(Channel, 2, 0, "")
-            ElseIf PictureBackgroundColor = 8 Then
+                SetFLConfig(Channel, 2, 8, "")
+            ElseIf PictureBackgroundColor = 0 Then
                 ' Black
-                SetFLConfig(Channel, 2, 2, "")
+                SetFLConfig(Channel, 2, 0, "")
             Else
                 ' We default to White for anything else, just in case.
-                SetFLConfig(Channel, 2, 1, "")
+                SetFLConfig(Channel, 2, 7, "")
             End If
 
             BitmapSize = CType(CType(frmMain.cboBitmapSize.SelectedItem, DevComponents.Editors.ComboItem).Tag, Size)
@@ -1241,6 +1253,12 @@ Module Module1
             If ftpObj Is Nothing Then ftpObj = New FTPClass()
             ' Add a trailing / if needed
             If Not Folder.EndsWith("/") Then Folder += "/"
+            ' Server and login come from the folder: ftp://[user[:password]@]host/path, anonymous
+            ' without a user.
+            Dim FolderUri As New Uri(Folder)
+            FTPUrlStr = FolderUri.Host
+            FTPUserName = Uri.UnescapeDataString(FolderUri.UserInfo.Split(":"c)(0))
+            FTPPassword = Uri.UnescapeDataString(Mid(FolderUri.UserInfo, Len(FolderUri.UserInfo.Split(":"c)(0)) + 2))
 
             FilterStr = LCase(FilterStr)
             Dim filters() As String = FilterStr.Split(","c)
@@ -1264,7 +1282,7 @@ Module Module1
         Dim i As Integer
 
         Try
-            If ThisFolder <> "" Then ftpObj.CurrentDirectory = ThisFolder
+            If ThisFolder <> "" Then ftpObj.CurrentDirectory = Uri.UnescapeDataString(New Uri(ThisFolder).AbsolutePath)
             FolderList = New String(0) {}
 
             FileName = ""
@@ -1294,7 +1312,7 @@ Module Module1
                         End If
                     ElseIf dwFileAttributes = 16 And IncludeSubFolders Then
                         ReDim Preserve FolderList(UBound(FolderList) + 1)
-                        FolderList(UBound(FolderList)) = "ftp://" + FTPUrlStr + FileName
+                        FolderList(UBound(FolderList)) = FileName
                     End If
                 End If
                 ' DoEvents keeps the window responsive while listing.
@@ -1528,6 +1546,8 @@ Module Module1
                     Else
                         item.SubItems.Add("False").ForeColor = Color.Red
                     End If
+                    ' Column 2 holds the last catalog date that Finish updates.
+                    item.SubItems.Add(FolderItems(i).LastUpdated)
                     frmMain.listView1.Items.Add(item)
                 End If
             Next i
@@ -1677,12 +1697,16 @@ Module Module1
                 Exit Function
             End If
             Channel = TempChannel
-            If PictureBackgroundColor = 7 Then
+            ' The flag is the palette index the background combo holds: 0 black, 7 white, 8 gray.
+            If PictureBackgroundColor = 8 Then
                 ' Gray
+                SetFLConfig(Channel, 2, 8, "")
+            ElseIf PictureBackgroundColor = 0 Then
+                ' Black
                 SetFLConfig(Channel, 2, 0, "")
             Else
                 ' White
-                SetFLConfig(Channel, 2, 1, "")
+                SetFLConfig(Channel, 2, 7, "")
             End If
 
             SetFLConfig(Channel, Declare_APIs.FL_CFG_CODE.cusflmaxbitmaps, 1, "")

@@ -116,7 +116,7 @@ Module Declare_APIs
     Public Declare Function FLColorTest Lib "flengine.dll" (ByVal hWndParent As IntPtr) As Integer
 
     'Windows
-    Public Declare Unicode Function LoadLibrary Lib "kernel32" Alias "LoadLibraryW" (ByVal FLLib As String) As IntPtr
+    Public Declare Function LoadLibrary Lib "kernel32" Alias "LoadLibraryA" (ByVal FLLib As String) As IntPtr
     Public Declare Function FreeLibrary Lib "kernel32" (ByVal LibHandle As IntPtr) As Integer
     Public Declare Function GetParent Lib "user32.dll" (ByVal hWnd As IntPtr) As IntPtr
     Public Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Integer

@@ -89,7 +89,7 @@ Public Class MAPI
             mAttachments.Clear()
             mSubject = ""
             mMessageBodyText = ""
-            Return MAPILogon(mHwnd, Nothing, Nothing, MAPI_LOGON_UI, 0, mSession) = SUCCESS_SUCCESS
+            Return MAPILogon(mHwnd, "", "", MAPI_LOGON_UI, 0, mSession) = SUCCESS_SUCCESS
         Catch ex As Exception
             HandleError(True, ex, "", "MAPI.BeginSession")
             Return False

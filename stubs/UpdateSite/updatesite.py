@@ -10,7 +10,8 @@
 #   POST /_control/down      the site is down for service: every other request answers 503
 #   POST /_control/reset     back to "not a member" (and up)
 #   GET  /_control/log       the requests received so far, one "METHOD URL" a line
-# Usage: python3 updatesite.py [--port N]; prints "PORT <n>" once listening; ends when stdin closes.
+# Usage: python3 updatesite.py [--port N] [--stdin]; prints "PORT <n>" once listening; with --stdin it ends
+# when its standard input closes (the tests start it so, and it goes with them).
 import os
 import sys
 import threading
@@ -97,7 +98,7 @@ def main():
             pass
         os._exit(0)
 
-    if not sys.stdin.isatty():
+    if "--stdin" in sys.argv:
         threading.Thread(target=watch_stdin, daemon=True).start()
     server.serve_forever()
 

@@ -358,3 +358,141 @@ EXPORT void *LoadImageA(void *inst, intptr_t id, int type, int cx, int cy, int f
     return bmp;
 }
 EXPORT void *LoadImage(void *inst, intptr_t id, int type, int cx, int cy, int flags) { return LoadImageA(inst, id, type, cx, cy, flags); }
+
+/* DDEML: instances, string handles and service names kept in this process. No other program's DDE
+   reaches this desktop, so a conversation is made only with a server registered here. */
+#define DMLERR_NO_ERROR 0
+#define DMLERR_INVALIDPARAMETER 0x4006
+#define XTYP_CONNECT 0x1062
+#define DNS_REGISTER 1
+#define DNS_UNREGISTER 2
+
+typedef int32_t (*PFNCALLBACK)(int32_t type, int32_t fmt, int32_t hconv, int32_t hsz1, int32_t hsz2, void *hdata,
+                               int32_t data1, int32_t data2);
+typedef struct DdeName { int32_t hsz; struct DdeName *next; } DdeName;
+typedef struct DdeInst { intptr_t id; PFNCALLBACK cb; DdeName *names; struct DdeInst *next; } DdeInst;
+typedef struct DdeStr { char *s; int32_t hsz; int refs; struct DdeStr *next; } DdeStr;
+
+static DdeInst *dde_insts;
+static DdeStr *dde_strs;
+static intptr_t dde_next_inst = 1;
+static int32_t dde_next_hsz = 0xC000, dde_next_conv = 0x1000;
+
+static DdeInst *dde_inst(intptr_t id)
+{
+    for (DdeInst *i = dde_insts; i; i = i->next) if (i->id == id) return i;
+    return NULL;
+}
+
+EXPORT short DdeInitialize(intptr_t *pid, PFNCALLBACK cb, int32_t cmd, int32_t res)
+{
+    if (!pid || !cb || *pid) return DMLERR_INVALIDPARAMETER;   /* re-initialising is not done here */
+    DdeInst *i = calloc(1, sizeof *i);
+    pthread_mutex_lock(&lock);
+    i->id = dde_next_inst++;
+    i->cb = cb;
+    i->next = dde_insts;
+    dde_insts = i;
+    pthread_mutex_unlock(&lock);
+    *pid = i->id;
+    return DMLERR_NO_ERROR;
+}
+
+/* The instance ends, and with it its registered names. */
+EXPORT int DdeUninitialize(intptr_t id)
+{
+    pthread_mutex_lock(&lock);
+    DdeInst *i = NULL;
+    for (DdeInst **pi = &dde_insts; *pi; pi = &(*pi)->next)
+        if ((*pi)->id == id) { i = *pi; *pi = i->next; break; }
+    pthread_mutex_unlock(&lock);
+    if (!i) return 0;
+    while (i->names) { DdeName *n = i->names; i->names = n->next; free(n); }
+    free(i);
+    return 1;
+}
+
+/* String handles are shared by all instances, one per string (case-insensitive), counted. */
+EXPORT int32_t DdeCreateStringHandle(intptr_t id, const char *s, int32_t codepage)
+{
+    pthread_mutex_lock(&lock);
+    int32_t h = 0;
+    if (dde_inst(id) && s) {
+        DdeStr *d = dde_strs;
+        while (d && (d->refs == 0 || ci_cmp(d->s, s) != 0)) d = d->next;
+        if (!d) {
+            d = calloc(1, sizeof *d);
+            d->s = strdup(s);
+            d->hsz = dde_next_hsz++;
+            d->next = dde_strs;
+            dde_strs = d;
+        }
+        d->refs++;
+        h = d->hsz;
+    }
+    pthread_mutex_unlock(&lock);
+    return h;
+}
+
+EXPORT int DdeFreeStringHandle(intptr_t id, int32_t hsz)
+{
+    pthread_mutex_lock(&lock);
+    DdeStr *d = dde_strs;
+    while (d && (d->hsz != hsz || d->refs == 0)) d = d->next;
+    int ok = dde_inst(id) && d;
+    if (ok) d->refs--;            /* the entry stays, so a freed handle is never reused */
+    pthread_mutex_unlock(&lock);
+    return ok;
+}
+
+/* Registers, or unregisters (hsz 0: all), the instance's service names. */
+EXPORT intptr_t DdeNameService(intptr_t id, int32_t hsz, int32_t reserved, int32_t cmd)
+{
+    pthread_mutex_lock(&lock);
+    DdeInst *i = dde_inst(id);
+    intptr_t r = 0;
+    if (i && (cmd & DNS_REGISTER) && hsz) {
+        DdeName *n = calloc(1, sizeof *n);
+        n->hsz = hsz;
+        n->next = i->names;
+        i->names = n;
+        r = 1;
+    } else if (i && (cmd & DNS_UNREGISTER)) {
+        for (DdeName **pn = &i->names; *pn;)
+            if (!hsz || (*pn)->hsz == hsz) { DdeName *n = *pn; *pn = n->next; free(n); }
+            else pn = &(*pn)->next;
+        r = 1;
+    }
+    pthread_mutex_unlock(&lock);
+    return r;
+}
+
+/* A conversation with the first other instance that registered the service (hsz 0: any) and
+   accepts XTYP_CONNECT (hsz1 topic, hsz2 service); 0 when none does. */
+EXPORT int32_t DdeConnect(intptr_t id, int32_t service, int32_t topic, void *context)
+{
+    pthread_mutex_lock(&lock);
+    int n = 0;
+    for (DdeInst *i = dde_insts; i; i = i->next) n++;
+    PFNCALLBACK *cbs = malloc(sizeof *cbs * (n + 1));
+    int32_t *names = malloc(sizeof *names * (n + 1));
+    n = 0;
+    DdeInst *me = dde_inst(id);
+    for (DdeInst *i = dde_insts; me && i; i = i->next)
+        for (DdeName *nm = i->names; i != me && nm; nm = nm->next)
+            if (!service || nm->hsz == service) { cbs[n] = i->cb; names[n++] = nm->hsz; break; }
+    pthread_mutex_unlock(&lock);
+    int32_t conv = 0;
+    for (int k = 0; k < n && !conv; k++)
+        if (cbs[k](XTYP_CONNECT, 0, 0, topic, names[k], NULL, 0, 0)) {
+            pthread_mutex_lock(&lock);
+            conv = dde_next_conv++;
+            pthread_mutex_unlock(&lock);
+        }
+    free(cbs);
+    free(names);
+    return conv;
+}
+
+/* Data handles come only from clients' transactions, and no client sends any here. */
+EXPORT int32_t DdeGetData(void *hdata, char *dst, int32_t max, int32_t off) { return 0; }

@@ -18,7 +18,7 @@ Friend NotInheritable Class Site
         Do Until File.Exists(Path.Combine(dir, "stubs", "UpdateSite", "updatesite.py"))
             dir = Path.GetDirectoryName(dir.TrimEnd("/"c))
         Loop
-        Dim psi As New ProcessStartInfo("python3", """" & Path.Combine(dir, "stubs", "UpdateSite", "updatesite.py") & """") With {
+        Dim psi As New ProcessStartInfo("python3", """" & Path.Combine(dir, "stubs", "UpdateSite", "updatesite.py") & """ --stdin") With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True}
         Dim p = Process.Start(psi)
         Port = CInt(p.StandardOutput.ReadLine().Split(" "c)(1))

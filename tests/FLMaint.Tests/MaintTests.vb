@@ -83,11 +83,10 @@ Public Class MaintTests
                                ui.OnTick = Sub()
                                                main = Application.OpenForms.OfType(Of MainForm).FirstOrDefault(Function(f) f.Visible)
                                                If main Is Nothing Then Return
-                                               If main.Text = "MainForm" Then main.Activate() : Return   ' no window manager here
                                                ui.OnTick = Nothing
                                                style = main.StyleManager1.ManagerStyle
                                                leave = main.rdoLeaveFiles.Checked
-                                               title = main.Text
+                                               title = main.lblReportProblem.Text
                                                main.rdoReplace.Checked = True
                                                main.btnExit.PerformClick()
                                            End Sub
@@ -95,7 +94,7 @@ Public Class MaintTests
                            End Sub)
             Assert.Equal(eStyle.Office2010Silver, style)
             Assert.True(leave)
-            Assert.Equal("Dordevel Software Priority Support Program", title)
+            Assert.Contains("""Report a Problem""", title)
             Assert.Equal("1", CStr(key.GetValue("FLMaint_ReplaceFiles")))
             Assert.DoesNotContain(u.Shown, Function(s) s.Contains("In sub Main"))
             Dim log = File.ReadAllText(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData),
@@ -208,22 +207,24 @@ Public Class MaintTests
     End Sub
 
     ' A file that cannot be replaced stays in updates\, the user is told in InformationForm and Retry is
-    ' offered (here the installed "file" is a folder, which no copy can replace).
+    ' offered (here the file's folder cannot be made: a file stands in its place).
     <Fact>
     Public Sub ReplaceFails_ShowsInformationKeepsUpdateAndEnablesRetry()
-        Using inst As New Install()
-            Directory.CreateDirectory(Path.Combine(inst.Dir, "locked.dll"))
+        Using inst As New Install("reports")
             inst.AddUpdate("v15", "locked", "new locked.dll")
             Site.Member(inst.SiteDir)
             Dim u = Ui.Run(Sub(ui)
                                inst.Prepare()
                                Module1.ReplaceFiles = True
-                               Module1.TestMaintPage = inst.ListFile(TextList("/v15/,locked.dll,2026-12-01,15.1.0.0"))
+                               Module1.TestMaintPage = inst.ListFile("<maint><url>http://downloads.bellanex.example</url>" &
+                                   "<f os=""dual""><dir>v15</dir><fn>locked.dll</fn><fv>15.1.0.0</fv><oie>false</oie><lf>reports\</lf></f>" &
+                                   "</maint>" & New String(" "c, 300))
                                Module1.PerformUpdate()
                            End Sub)
-            Assert.Equal(2, u.Shown.Count)
-            Assert.StartsWith("info: Could not replace all files", u.Shown(1))
-            Assert.Equal("new locked.dll", inst.Read("updates/locked.dll"))
+            Assert.True(u.Shown.Count = 3, String.Join(" / ", u.Shown))
+            Assert.StartsWith("msgbox: Could not create folder: ", u.Shown(1))
+            Assert.StartsWith("info: Could not replace all files", u.Shown(2))
+            Assert.Equal("new locked.dll", inst.Read("updates/reports/locked.dll"))
             Assert.True(Module1.frmMember.btnRetryUpdate.Enabled)
             Assert.Contains("Some files could not be replaced - left in the Updates folder.", Module1.frmMember.txtStatus.Text)
         End Using

@@ -12,6 +12,8 @@ Friend Module Ground
         If mHome Is Nothing Then
             mHome = Path.Combine(Path.GetTempPath(), "ixrivio-tests-" & Process.GetCurrentProcess().Id.ToString)
             Directory.CreateDirectory(mHome)
+            AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf RemoveHome
+            AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf RemoveHome
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(mHome, "config"))
             Environment.SetEnvironmentVariable("MAPI_OUTBOX", Path.Combine(mHome, "Outbox"))
             gVars.AppPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
@@ -21,6 +23,13 @@ Friend Module Ground
         End If
         Return mHome
     End Function
+
+    Private Sub RemoveHome(sender As Object, e As EventArgs)
+        Try
+            If Directory.Exists(mHome) Then Directory.Delete(mHome, True)
+        Catch ex As Exception
+        End Try
+    End Sub
 
     ''' <summary>Runs act on the UI thread's next tick while the dialog started by show is open.</summary>
     Function WithDialog(show As Func(Of DialogResult), ParamArray acts As Action()) As DialogResult

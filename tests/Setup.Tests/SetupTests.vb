@@ -115,6 +115,28 @@ Public Class SetupTests
         End Using
     End Sub
 
+    ' The INF's [Uninstall] asking for a registry entry: the key is made and named on Uninstall.exe's command line.
+    <Fact>
+    Public Sub UninstallEntryInTheRegistryNamesItsKey()
+        Dim key = "SetupTest" & Guid.NewGuid().ToString("N")
+        Dim entry = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & key
+        Using p As New Pkg(Pkg.Inf("fldemo", "inisection=" & key).Replace("adduninstalltoregistry=0", "adduninstalltoregistry=1"))
+            Try
+                Dim f = p.Start()
+                Pkg.Click(f, f.lblNextButton) : Pkg.Click(f, f.lblNextButton)
+                Pkg.Pump(Function() Pkg.Shown(f) = "pnlFinish")
+                Dim k = If(Microsoft.Win32.Registry.LocalMachine.OpenSubKey(entry), Microsoft.Win32.Registry.CurrentUser.OpenSubKey(entry))
+                Assert.Equal("fldemo", k.GetValue("ProductType"))
+                Assert.Equal("""" & p.Target & "\Uninstall.exe"" """ & key & """", k.GetValue("UninstallString"))
+                Assert.False(File.Exists(Path.Combine(p.Target, "uninstall.ini")))
+            Finally
+                For Each root In {Microsoft.Win32.Registry.LocalMachine, Microsoft.Win32.Registry.CurrentUser}
+                    If root.OpenSubKey(entry) IsNot Nothing Then root.DeleteSubKey(entry)
+                Next
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FinishWithRunNowStartsTheInstalledProgram()
         Using p As New Pkg(Pkg.Inf("fldemo"))
