@@ -396,14 +396,17 @@ Module Module1
     End Sub
 
     ''' <summary>
-    ''' Runs the next queued task that was not canceled (its folder joined FolderItems when the task
-    ''' arrived). With none left it ends the message loop and so the process.
+    ''' Runs the next queued task that was not canceled, on its own command line. With none left it
+    ''' ends the message loop and so the process.
     ''' </summary>
     Private Sub CheckForAnotherTask()
         Do While TaskIndex < UBound(TaskItems)
             TaskIndex += 1
             If Not TaskItems(TaskIndex).Canceled Then
                 LogObj.LogProgress("CheckForAnotherTask - running task: " + TaskIndex.ToString)
+                ' Only this task's folder: FolderItems still holds the earlier ones.
+                ReDim FolderItems(0)
+                ParseCommandLine(TaskItems(TaskIndex).CommandLine)
                 CatalogIndex = TaskItems(TaskIndex).CatalogIndex
                 NeedToClose = False
                 CatalogNow(True)

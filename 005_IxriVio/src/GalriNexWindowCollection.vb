@@ -121,7 +121,10 @@ Public Class GalriNexWindowCollection
         Return 0
     End Function
 
-    ''' <summary>The bar of document tabs, made in the dock site on first use.</summary>
+    ''' <summary>
+    ''' The bar of document tabs, made in the dock site on first use. It is not one of the manager's
+    ''' own bars, so the layout the manager saves never holds the drawing windows.
+    ''' </summary>
     Private ReadOnly Property DocumentBar() As Bar
         Get
             If mDocBar Is Nothing Then
@@ -130,7 +133,6 @@ Public Class GalriNexWindowCollection
                 mDocBar.LayoutType = eLayoutType.DockContainer
                 mDocBar.DockTabAlignment = eTabStripAlignment.Top
                 mDocBar.CanHide = False
-                If mManager IsNot Nothing Then mManager.Bars.Add(mDocBar)
                 If mDockSite IsNot Nothing Then mDockSite.Controls.Add(mDocBar)
             End If
             Return mDocBar

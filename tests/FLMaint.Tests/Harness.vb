@@ -173,6 +173,7 @@ Friend NotInheritable Class Install
         Module1.FLVersion = 15
         Module1.FLClassName = "FL15_MSGWINDOW"
         Module1.IsDebug = True
+        Module1.ReplaceFiles = False
         Module1.TestMaintPage = ""
         Module1.InfoText = ""
         Module1.GoToLocation = ""
