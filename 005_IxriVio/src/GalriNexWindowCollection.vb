@@ -97,11 +97,12 @@ Public Class GalriNexWindowCollection
                 Child.Controls.Add(Panel)
                 If mForm IsNot Nothing AndAlso mForm.IsMdiContainer Then Child.MdiParent = mForm
                 Wind.ParentPanel = Panel
-                Child.Show()
+                ' The viewer's window is made before the form shows, so the form's first Resize
+                ' and Activated already find their channel.
                 Result = Wind.OpenGalriNexWindow(Child, 0, 0, Child.ClientSize.Width, Child.ClientSize.Height)
                 If Result < 1 Then
                     Child.Tag = "ForcedClose"
-                    Child.Close()
+                    Child.Dispose()
                 End If
             End If
 
@@ -113,6 +114,7 @@ Public Class GalriNexWindowCollection
             Wind.IsCompare = IsCompare
             mWindows(Result) = Wind
             Item(Result) = "Window " & Result.ToString
+            If Wind.ParentForm IsNot Nothing Then Wind.ParentForm.Show()
             Return Result
         Catch ex As Exception
             Module1.HandleError(True, ex, "", "GalriNexWindowCollection.OpenWindow")

@@ -63,6 +63,7 @@ Public Class MaintTests
                 Assert.Contains("EXE: " & Path.Combine(tmp, "fl_maint.exe"), File.ReadAllText(log))
             Finally
                 copy.Kill()
+                copy.WaitForExit(5000)
             End Try
         End Using
     End Sub

@@ -85,7 +85,14 @@ Public Class Ground
         AppThread.Start()
         Dim watcher As New Thread(AddressOf Watch) With {.IsBackground = True}
         watcher.Start(AppThread)
-        Assert.True(ready.WaitOne(20000), "the window did not start")
+        ' No window manager runs under Xvfb: the test activates the window, as one would.
+        WaitFor(Function() Module1.frmMain IsNot Nothing AndAlso Module1.frmMain.IsHandleCreated, "the window")
+        Do Until ready.WaitOne(200)
+            Try
+                OnUI(Sub() Module1.frmMain.Activate())
+            Catch
+            End Try
+        Loop
     End Sub
 
     ''' <summary>Waits for the message loop to end (the program exits or its window closes).</summary>
