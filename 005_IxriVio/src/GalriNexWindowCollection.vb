@@ -96,10 +96,10 @@ Public Class GalriNexWindowCollection
                 Panel.Dock = DockStyle.Fill
                 Child.Controls.Add(Panel)
                 If mForm IsNot Nothing AndAlso mForm.IsMdiContainer Then Child.MdiParent = mForm
-                Wind.ParentPanel = Panel
-                ' The viewer's window is made before the form shows, so the form's first Resize
-                ' and Activated already find their channel.
-                Result = Wind.OpenGalriNexWindow(Child, 0, 0, Child.ClientSize.Width, Child.ClientSize.Height)
+                ' The viewer's window lies in a panel filling the form, made before the form shows,
+                ' so the form's first Resize and Activated already find their channel.
+                Result = Wind.OpenGalriNexWindow(Panel, 0, 0, Child.ClientSize.Width, Child.ClientSize.Height)
+                Wind.ParentForm = Child
                 If Result < 1 Then
                     Child.Tag = "ForcedClose"
                     Child.Dispose()
@@ -147,7 +147,7 @@ Public Class GalriNexWindowCollection
             If mDockSite Is Nothing Then Exit Sub
             DocumentBar.Visible = True
             mDockSite.Visible = True
-            If mDocBar.SelectedDockContainerItem IsNot Nothing Then mDocBar.SelectedDockContainerItem = mDocBar.SelectedDockContainerItem
+            mDocBar.RecalcLayout()
         Catch ex As Exception
             Module1.HandleError(True, ex, "", "GalriNexWindowCollection.RestoreTabs")
         End Try
@@ -336,10 +336,10 @@ Public Class GalriNexWindowCollection
         Return 0
     End Function
 
-    ''' <summary>The viewer's own window inside the form or panel whose handle is given.</summary>
+    ''' <summary>The viewer's own window inside the ChildForm or panel whose handle is given.</summary>
     Public Function HandleForThisWindow(ByVal ParentHandle As IntPtr) As IntPtr
         For Each Wind As GalriNexWindow In mWindows.Values
-            If Wind.ParentHandle = ParentHandle Then Return Wind.FLWindowHandle
+            If Wind.ParentHandle = ParentHandle OrElse (Wind.ParentForm IsNot Nothing AndAlso Wind.ParentForm.Handle = ParentHandle) Then Return Wind.FLWindowHandle
         Next
         Return IntPtr.Zero
     End Function

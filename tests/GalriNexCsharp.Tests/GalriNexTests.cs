@@ -73,10 +73,9 @@ namespace GalriNexCsharp.Tests
         public void Start_StopsAfterOneMessage_WhenViewerNotFound()
         {
             using (Ground g = new Ground(viewerInIni: false))
-            using (Dialogs d = new Dialogs())
             {
                 Assert.False(g.Start());
-                Assert.Equal(new[] { "Could not find GalriNex!" }, d.Shown);
+                Assert.Equal(new[] { "Could not find GalriNex!" }, g.Dialogs.Shown);
                 Assert.Equal(0, FLAPI.GetFLStatus(1, 100));
             }
         }
@@ -99,14 +98,12 @@ namespace GalriNexCsharp.Tests
             using (Ground g = new Ground())
             {
                 string a = g.Dxf("a.dxf", Drawing), b = g.Dxf("b plan.dxf", Drawing);
-                using (new Dialogs(Dialogs.OpenFile(a), Dialogs.OpenFile(b)))
-                {
-                    Assert.True(g.Start());
-                    Program.MainFrm.btnOpen.PerformClick();
-                    Assert.Equal(a, Ground.DwgName());
-                    Program.MainFrm.OpenToolStripMenuItem.PerformClick();
-                    Assert.Equal(b, Ground.DwgName());
-                }
+                g.Dialogs.Answer(Dialogs.OpenFile(a), Dialogs.OpenFile(b));
+                Assert.True(g.Start());
+                Program.MainFrm.btnOpen.PerformClick();
+                Assert.Equal(a, Ground.DwgName());
+                Program.MainFrm.OpenToolStripMenuItem.PerformClick();
+                Assert.Equal(b, Ground.DwgName());
                 Program.MainFrm.LaunchGalriNexToolStripMenuItem.PerformClick();
                 Assert.Equal("fl15.exe|" + b, g.Ran());
             }
@@ -234,21 +231,19 @@ namespace GalriNexCsharp.Tests
                 Assert.True(g.Start());
                 FLAPI.DrawDwgFile(Program.gChannel, g.Dxf("a.dxf", Drawing));
                 string[] shown = null;
-                using (new Dialogs(
+                g.Dialogs.Answer(
                     Fill("http://plant/pump", "Pump", "3", false, true, "Box"),
-                    form => { MakeLinkForm m = (MakeLinkForm)form; shown = new[] { m.Text1.Text, m.Text2.Text, m.Text3.Text, m.Check1.Checked.ToString(), m.Check2.Checked.ToString(), m.mAddLink.Text }; Fill("http://plant/valve", "Valve", "5", true, false, null)(form); }))
-                {
-                    Program.MainFrm.mMakeLinkAPI.PerformClick();
-                    int h = FLAPI.GetLinkHandle(Program.gChannel);
-                    Assert.Equal("http://plant/pump|Pump|3|1", LinkData(h));
+                    form => { MakeLinkForm m = (MakeLinkForm)form; shown = new[] { m.Text1.Text, m.Text2.Text, m.Text3.Text, m.Check1.Checked.ToString(), m.Check2.Checked.ToString(), m.mAddLink.Text }; Fill("http://plant/valve", "Valve", "5", true, false, null)(form); });
+                Program.MainFrm.mMakeLinkAPI.PerformClick();
+                int h = FLAPI.GetLinkHandle(Program.gChannel);
+                Assert.Equal("http://plant/pump|Pump|3|1", LinkData(h));
 
-                    MakeLinkForm edit = new MakeLinkForm();
-                    edit.Tag = "EditLink";
-                    edit.ShowDialog();
-                    Assert.Equal(new[] { "http://plant/pump", "Pump", "3", "False", "True", "Save" }, shown);
-                    Assert.Equal("http://plant/valve|Valve|5|0", LinkData(h));
-                    Assert.Equal(1, FLAPI.GetLinkData(Program.gChannel, h, (int)FLAPI.FLLinkInfo.FLLinkLBboxOutLine, new StringBuilder(256)));
-                }
+                MakeLinkForm edit = new MakeLinkForm();
+                edit.Tag = "EditLink";
+                edit.ShowDialog();
+                Assert.Equal(new[] { "http://plant/pump", "Pump", "3", "False", "True", "Save" }, shown);
+                Assert.Equal("http://plant/valve|Valve|5|0", LinkData(h));
+                Assert.Equal(1, FLAPI.GetLinkData(Program.gChannel, h, (int)FLAPI.FLLinkInfo.FLLinkLBboxOutLine, new StringBuilder(256)));
             }
         }
 
@@ -327,12 +322,11 @@ namespace GalriNexCsharp.Tests
         public void ListTexts_OfDrawingWithout_SaysSoAndWritesNoFile()
         {
             using (Ground g = new Ground())
-            using (Dialogs d = new Dialogs())
             {
                 Assert.True(g.Start());
                 FLAPI.DrawDwgFile(Program.gChannel, g.Dxf("a.dxf", "0", "LINE", "10", "0", "20", "0", "11", "1", "21", "1"));
                 Program.MainFrm.btnListTextEntities.PerformClick();
-                Assert.Equal(new[] { "There are no text entities in this file" }, d.Shown);
+                Assert.Equal(new[] { "There are no text entities in this file" }, g.Dialogs.Shown);
                 Assert.False(File.Exists(Path.Combine(g.Dir, "TEXTLST.TXT")));
             }
         }

@@ -11,7 +11,7 @@ using System.Windows.Forms;
 namespace GalriNexCsharp.Tests
 {
     /// <summary>
-    /// A viewer folder the program finds as StartGalriNex looks for it (FLUSER.INI's fllaunch, as the viewer writes it, under the
+    /// A viewer folder the program finds as StartGalriNex looks for it (FLUSER.INI's fllaunch, under the
     /// tests' own HOME from test.runsettings), holding the engine stand-in and two programs that log
     /// their start into ran.log: fl15.exe (the viewer) and notepad.exe (first on PATH). It is also the
     /// program's own folder: Application.ExecutablePath under Mono is argv[0], pointed here.
@@ -20,8 +20,9 @@ namespace GalriNexCsharp.Tests
     {
         public readonly string Dir = Path.Combine(Path.GetTempPath(), "GalriNexTest" + Guid.NewGuid().ToString("N"));
         public readonly List<int> Events = new List<int>();
+        public readonly Dialogs Dialogs = new Dialogs();
         static readonly string AppData = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
-        public static readonly string FLUserIni = Path.Combine(AppData, "Dordevel Software", "GalriNex V15", "FLUser.ini");
+        public static readonly string FLUserIni = Path.Combine(AppData, "Dordevel Software", "GalriNex V15", "FLUSER.INI");
         public static readonly string SettingsIni = Path.Combine(AppData, "Dordevel Software", "GalriNexCsharp", "GalriNexCsharp.ini");
         readonly string[] OldArgs = Environment.GetCommandLineArgs();
         readonly string OldPath = Environment.GetEnvironmentVariable("PATH");
@@ -122,6 +123,7 @@ namespace GalriNexCsharp.Tests
             if (File.Exists(FLUserIni)) File.Delete(FLUserIni);
             if (File.Exists(SettingsIni)) File.Delete(SettingsIni);
             Directory.Delete(Dir, true);
+            Dialogs.Dispose();
         }
     }
 
@@ -147,11 +149,15 @@ namespace GalriNexCsharp.Tests
         readonly System.Windows.Forms.Timer Tick = new System.Windows.Forms.Timer { Interval = 50 };
         public readonly List<string> Shown = new List<string>();
 
-        public Dialogs(params Action<Form>[] answers)
+        public Dialogs()
         {
-            foreach (Action<Form> a in answers) Answers.Enqueue(a);
             Tick.Tick += OnTick;
             Tick.Start();
+        }
+
+        public void Answer(params Action<Form>[] answers)
+        {
+            foreach (Action<Form> a in answers) Answers.Enqueue(a);
         }
 
         void OnTick(object sender, EventArgs e)
