@@ -141,11 +141,14 @@ Public Class AddBackgroundExceptionForm
             If mCurColorIndex < 5 And mCurColorIndex > -1 Then
                 Me.cboBackgroundColor.SelectedIndex = mCurColorIndex
             ElseIf mCurColorIndex = 99 Then
-                ' add the new color to the list and select it.
-                cacheItem = New BG_COLOR_ITEM
-                cacheItem.ColorIndex = 99
+                ' add the new color to the list (once) and select it.
+                cacheItem = Me.cboBackgroundColor.Items.Cast(Of BG_COLOR_ITEM).FirstOrDefault(Function(i) i.ColorIndex = 99)
+                If cacheItem Is Nothing Then
+                    cacheItem = New BG_COLOR_ITEM
+                    cacheItem.ColorIndex = 99
+                    Me.cboBackgroundColor.Items.Add(cacheItem)
+                End If
                 cacheItem.Color = mCurColor
-                Me.cboBackgroundColor.Items.Add(cacheItem)
                 Me.cboBackgroundColor.SelectedItem = cacheItem
                 Me.cboBackgroundColor.Refresh()
             End If

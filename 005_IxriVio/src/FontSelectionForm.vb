@@ -176,7 +176,7 @@ Public Class FontSelectionForm
                 lstStyle.SelectedIndex = 0
             End If
         Catch ex As Exception
-            HandleError(True, ex, "lstFont_SelectedIndexChanged", "")
+            HandleError(True, ex, "", "lstFont_SelectedIndexChanged")
         End Try
     End Sub
 

@@ -90,19 +90,19 @@ Public Class MessageBoxForm
             'Top
             nHeight = 18
 
-            If (mMsgBoxStyle And MsgBoxStyle.Critical) = MsgBoxStyle.Critical Then
-                With pnlImage
-                    .Left = 20
-                    .Top = nHeight
-                    .BackgroundImage = ImageList1.Images("Critical")
-                    .Visible = True
-                End With
-                Console.Beep()
-            ElseIf (mMsgBoxStyle And MsgBoxStyle.Exclamation) = MsgBoxStyle.Exclamation Then
+            If (mMsgBoxStyle And MsgBoxStyle.Exclamation) = MsgBoxStyle.Exclamation Then
                 With pnlImage
                     .Left = 20
                     .Top = nHeight
                     .BackgroundImage = ImageList1.Images("Exclamation")
+                    .Visible = True
+                End With
+                Console.Beep()
+            ElseIf (mMsgBoxStyle And MsgBoxStyle.Critical) = MsgBoxStyle.Critical Then
+                With pnlImage
+                    .Left = 20
+                    .Top = nHeight
+                    .BackgroundImage = ImageList1.Images("Critical")
                     .Visible = True
                 End With
                 Console.Beep()
@@ -120,7 +120,6 @@ Public Class MessageBoxForm
                     .BackgroundImage = ImageList1.Images("Question")
                     .Visible = True
                 End With
-                pnlImage.Visible = False
             End If
             With lblMessage
                 If pnlImage.Visible Then

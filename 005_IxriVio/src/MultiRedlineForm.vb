@@ -114,7 +114,7 @@ Public Class MultiRedlineForm
 
             Me.ListView1.Items.Clear()
 
-            RefCount = GetFirstRedlineReference(gChannel, Nothing, sb)
+            RefCount = GetFirstRedlineReference(gChannel, "", sb)
 
             Do While RefCount > 0
                 FileName = sb.ToString

@@ -620,7 +620,7 @@ Partial Public Class OptionsForm
                 Me.btnRemoveFontPath.Enabled = False
                 Me.btnCadFontPath.Enabled = False
                 Me.txtFontLibrary.Enabled = False
-                Me.btnDGNFontLibrary.Enabled = True
+                Me.btnDGNFontLibrary.Enabled = False
             End If
 
             Me.chkUseFunctionToolBar.Checked = gVars.UseFunctionToolbar

@@ -396,12 +396,11 @@ Partial Public Class OptionsForm
             ' 1.
             SetFLConfig(gChannel, CFGTYPE.USE_DGN_FONT_LIBRARY, 1, txtFontLibrary.Text)
 
-            ' Index 0 sends no font name; any other entry sends its text. The numeric flag is 0 in
-            ' both cases.
+            ' Index 0 sends no font name (flag 0); any other entry sends its text with flag 1.
             If cboDefaultfont.SelectedIndex = 0 Then
                 SetFLConfig(gChannel, CFGTYPE.USE_DGN_DEFAULT_FONT, 0)
             Else
-                SetFLConfig(gChannel, CFGTYPE.USE_DGN_DEFAULT_FONT, 0, cboDefaultfont.Items(cboDefaultfont.SelectedIndex).ToString)
+                SetFLConfig(gChannel, CFGTYPE.USE_DGN_DEFAULT_FONT, 1, cboDefaultfont.Items(cboDefaultfont.SelectedIndex).ToString)
             End If
 
             If rdoVMModelSpace.Checked Then

@@ -132,8 +132,11 @@ Module ReportProblems
         Dim ErrorStr As String = ""
         Dim NeedToLaunchEXE As Boolean
         Dim HasSubscriptionResult As Integer
+        ' From the Help menu no dialog is open: its label and buttons are built for the answer.
+        Dim FromMenu As Boolean = thisForm Is Nothing OrElse Not thisForm.Visible
 
         Try
+            If FromMenu Then thisForm = CreateForm()
 
             HasSubscriptionResult = HasSubscription()
             DebugOutput("HasSubscription returned: " & CStr(HasSubscriptionResult))
@@ -151,11 +154,11 @@ Module ReportProblems
                     ' HasSubscription may already have replaced with the server's message.
                     ErrorStr &= vbCrLf & vbCrLf & "You may still use the 'Updates Didn't Help' button to report " & _
                         "your issue and we will address it as soon as we can."
-                    ' lblHeader and btnUpdates are used without a Nothing check, unlike thisForm.
-                    ' This branch, the missing-utility branch and the label writes in
-                    ' HasSubscription therefore need the dialog built by CreateForm.
+                    ' lblHeader and btnUpdates belong to the dialog built by CreateForm; called
+                    ' from the menu, the answer is shown in a message box as well.
                     lblHeader.Text &= ErrorStr
                     btnUpdates.Enabled = False
+                    If FromMenu Then MsgboxA(lblHeader.Text, Nothing, MsgBoxStyle.OkOnly)
 
                 Case Else
                     ' We could not connect to the server or another error occurred

@@ -430,6 +430,8 @@ Public Class SearchForFilesForm
     Private Sub MsgFilter_MessageReceived(ByVal Message As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr)
 
         Try
+            ' A message posted from the search thread is handled on the form's own thread, in order.
+            If Me.InvokeRequired Then Me.BeginInvoke(New Action(Sub() MsgFilter_MessageReceived(Message, wParam, lParam))) : Return
             Dim ThisFile As String
             Select Case Message
                 Case CInt(gVars.MessageConsts.USERABORT)

@@ -468,9 +468,8 @@ Partial Module Tools
                         gVars.UseWindowsGlassForForms = False
                     End If
 
-                    ' DirectCast throws if frmMain is not a RibbonForm. The form is repainted and
-                    ' colours recomputed after the glass change.
-                    DirectCast(frmMain, RibbonForm).EnableGlass = gVars.UseWindowsGlassForForms
+                    ' The form is repainted and colours recomputed after the glass change.
+                    frmMain.EnableGlass = gVars.UseWindowsGlassForForms
                     frmMain.Invalidate()
 
                     gVars.FormColors.ChangeGalriNexColors()
@@ -1358,7 +1357,7 @@ Partial Module Tools
             End Select
 
             Select Case e.GlobalName
-                Case "ID_R_Line", "ID_R_Leader", "ID_R_Box", "ID_R_Arc3P", "ID_R_ArcCP", "ID_R_ArcSER", _
+                Case "ID_R_Line", "ID_R_Leader", "ID_R_Box", "ID_R_Arc_3P", "ID_R_Arc_CP", "ID_R_Arc_SER", _
                        "ID_R_Arcs", "ID_R_Circle", "ID_R_Note", "ID_R_Pline", "ID_R_Cloud", "ID_R_Sketch", _
                        "ID_R_Sticky", "ID_R_InsertSymbol"
 

@@ -24,12 +24,13 @@ namespace Notepad
             if (args.Length > 0)
             {
                 string file = string.Join(" ", args);
-                f.Text = Path.GetFileName(file) + " - Notepad";
+                f.Text = Path.GetFileName(file.Replace('\\', Path.DirectorySeparatorChar)) + " - Notepad";
                 if (File.Exists(file))
                     t.Text = File.ReadAllText(file);
                 else
                     MessageBox.Show("Cannot find the " + file + " file.", "Notepad");
             }
+            f.Shown += delegate { t.Select(0, 0); };
             Application.Run(f);
         }
     }

@@ -116,7 +116,7 @@ namespace GalriNexCsharp.Tests
             using (Ground g = new Ground())
             {
                 Assert.True(g.Start());
-                FLAPI.DrawDwgFile(Program.gChannel, g.Dxf("a.dxf", Drawing));
+                g.Open(g.Dxf("a.dxf", Drawing));
                 Form1 f = Program.MainFrm;
                 double w0 = Width();
                 f.btnZoomIn.PerformClick();
@@ -134,7 +134,6 @@ namespace GalriNexCsharp.Tests
                 Assert.Equal((int)FLAPI.fl_cmd.DISP_LAYOUTS, Ground.LastCommand());
                 f.ConfigurationToolStripMenuItem.PerformClick();
                 Assert.Equal((int)FLAPI.fl_cmd.OPT_CONFIGURE, Ground.LastCommand());
-                g.Events.Clear();
                 f.btnPrint.PerformClick();
                 Assert.True(Ground.Pump(() => g.Events.Contains(20)));
                 Assert.Equal(new[] { 18, 20 }, g.Events);
@@ -155,7 +154,7 @@ namespace GalriNexCsharp.Tests
             using (Ground g = new Ground())
             {
                 Assert.True(g.Start());
-                FLAPI.DrawDwgFile(Program.gChannel, g.Dxf("a.dxf", Drawing));
+                g.Open(g.Dxf("a.dxf", Drawing));
                 Form1 f = Program.MainFrm;
                 f.btnRedOn.PerformClick();
                 Assert.Equal(1, Ground.Status(FLAPI.fl_status.REDLINE_ON));
@@ -199,8 +198,8 @@ namespace GalriNexCsharp.Tests
             {
                 Assert.True(g.Start());
                 string a = g.Dxf("a.dxf", Drawing), b = g.Dxf("b.dxf", Drawing);
-                FLAPI.DrawDwgFile(Program.gChannel, a);
-                FLAPI.DrawDwgFile(Program.gChannel, b);
+                g.Open(a);
+                g.Open(b);
                 Form1 f = Program.MainFrm;
                 f.btnLinkingOn.PerformClick();
                 Assert.Equal(1, Ground.Status(FLAPI.fl_status.LINKING_ON));
@@ -229,11 +228,11 @@ namespace GalriNexCsharp.Tests
             using (Ground g = new Ground())
             {
                 Assert.True(g.Start());
-                FLAPI.DrawDwgFile(Program.gChannel, g.Dxf("a.dxf", Drawing));
+                g.Open(g.Dxf("a.dxf", Drawing));
                 string[] shown = null;
                 g.Dialogs.Answer(
                     Fill("http://plant/pump", "Pump", "3", false, true, "Box"),
-                    form => { MakeLinkForm m = (MakeLinkForm)form; shown = new[] { m.Text1.Text, m.Text2.Text, m.Text3.Text, m.Check1.Checked.ToString(), m.Check2.Checked.ToString(), m.mAddLink.Text }; Fill("http://plant/valve", "Valve", "5", true, false, null)(form); });
+                    form => { MakeLinkForm m = (MakeLinkForm)form; Ground.Activate(m); shown = new[] { m.Text1.Text, m.Text2.Text, m.Text3.Text, m.Check1.Checked.ToString(), m.Check2.Checked.ToString(), m.mAddLink.Text }; Fill("http://plant/valve", "Valve", "5", true, false, null)(form); });
                 Program.MainFrm.mMakeLinkAPI.PerformClick();
                 int h = FLAPI.GetLinkHandle(Program.gChannel);
                 Assert.Equal("http://plant/pump|Pump|3|1", LinkData(h));
@@ -252,6 +251,7 @@ namespace GalriNexCsharp.Tests
             return form =>
             {
                 MakeLinkForm m = (MakeLinkForm)form;
+                Ground.Activate(m);
                 m.Text1.Text = url;
                 m.Text2.Text = caption;
                 m.Text3.Text = color;
@@ -296,7 +296,7 @@ namespace GalriNexCsharp.Tests
             {
                 Assert.True(g.Start());
                 string a = g.Dxf("a.dxf", Drawing);
-                FLAPI.DrawDwgFile(Program.gChannel, a);
+                g.Open(a);
                 Form1 f = Program.MainFrm;
                 string nl = Environment.NewLine;
 
@@ -324,7 +324,7 @@ namespace GalriNexCsharp.Tests
             using (Ground g = new Ground())
             {
                 Assert.True(g.Start());
-                FLAPI.DrawDwgFile(Program.gChannel, g.Dxf("a.dxf", "0", "LINE", "10", "0", "20", "0", "11", "1", "21", "1"));
+                g.Open(g.Dxf("a.dxf", "0", "LINE", "10", "0", "20", "0", "11", "1", "21", "1"));
                 Program.MainFrm.btnListTextEntities.PerformClick();
                 Assert.Equal(new[] { "There are no text entities in this file" }, g.Dialogs.Shown);
                 Assert.False(File.Exists(Path.Combine(g.Dir, "TEXTLST.TXT")));

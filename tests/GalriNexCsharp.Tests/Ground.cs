@@ -51,7 +51,7 @@ namespace GalriNexCsharp.Tests
         void AddProgram(string name)
         {
             string p = Path.Combine(Dir, name);
-            File.WriteAllText(p, "#!/bin/sh\necho \"" + name + "|$*\" >> '" + Path.Combine(Dir, "ran.log") + "'\n");
+            File.WriteAllText(p, "#!/bin/sh\nprintf '%s\\n' \"" + name + "|$*\" >> '" + Path.Combine(Dir, "ran.log") + "'\n");
             Process.Start("chmod", "+x '" + p + "'").WaitForExit();
         }
 
@@ -84,9 +84,24 @@ namespace GalriNexCsharp.Tests
             if (!Program.StartUp()) return false;
             Program.FL_Start.GalriNexEvent += (m, e) => Events.Add(e.EventNumber);
             Program.MainFrm.Show();
-            Program.MainFrm.Activate();
-            Pump(() => false, 200);
+            Activate(Program.MainFrm);
             return true;
+        }
+
+        /// <summary>
+        /// Activates a shown form as a window manager does; Xvfb has none, so Mono raises no Activated.
+        /// </summary>
+        public static void Activate(Form f)
+        {
+            typeof(Form).GetMethod("OnActivated", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, new object[] { EventArgs.Empty });
+        }
+
+        /// <summary>Draws a drawing as the open dialog's OK does, and waits for its load-complete event.</summary>
+        public void Open(string file)
+        {
+            FLAPI.DrawDwgFile(Program.gChannel, file);
+            Pump(() => Events.Contains(30));
+            Events.Clear();
         }
 
         public static int Status(FLAPI.fl_status s) { return FLAPI.GetFLStatusWithHelp(Program.gChannel, s); }

@@ -790,7 +790,7 @@ namespace GalriNexCsharp
             fsWake.Close();
 
             // Launch the text file in Notepad.
-            System.Diagnostics.Process.Start("notepad.exe", LocalFName); //start the text application
+            System.Diagnostics.Process.Start("notepad.exe", '"' + LocalFName + '"'); //start the text application (quoted: a bare path loses its backslashes and spaces to Mono's argument parsing)
         }
 
         #endregion
@@ -885,7 +885,7 @@ namespace GalriNexCsharp
                 fsWake.Close();
 
                 // Launch the text file in Notepad.
-                System.Diagnostics.Process.Start("notepad.exe", LocalFName); //start the text application
+                System.Diagnostics.Process.Start("notepad.exe", '"' + LocalFName + '"'); //start the text application (quoted: a bare path loses its backslashes and spaces to Mono's argument parsing)
 
             }
             else
