@@ -80,6 +80,7 @@ Partial Public Class OptionsForm
 
             If FL_Wind_Collection.UseMDITabs <> mUseMDITabs Then
                 FL_Wind_Collection.UseMDITabs = mUseMDITabs
+                gVars.UseMDITabs = mUseMDITabs
                 UpdateToolStatus(TOOL_GROUP.Menu)
             End If
         End Sub

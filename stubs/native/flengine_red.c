@@ -548,7 +548,9 @@ int link_add(Chan *c, const char *url, const char *caption, double th, int color
     l->handle = ++c->link_seq;
     snprintf(b, sizeof b, "%d", color); l->data[1] = xstrdup(b);
     snprintf(b, sizeof b, "%g", th); l->data[2] = xstrdup(b);
-    l->data[3] = xstrdup(hide ? "1" : "0"); l->data[4] = xstrdup(pline ? "1" : "0"); l->data[5] = xstrdup("0");
+    /* hide: 1 hides the outline, 2 the caption (added together); pline: the link's shape */
+    l->data[3] = xstrdup(hide & 2 ? "1" : "0"); l->data[4] = xstrdup(hide & 1 ? "1" : "0");
+    snprintf(b, sizeof b, "%d", pline); l->data[5] = xstrdup(b);
     l->data[6] = xstrdup(url); l->data[7] = xstrdup(caption);
     double w = c->vx2 - c->vx1, h = c->vy2 - c->vy1; int k = (c->nlinks - 1) % 8;
     l->x1 = c->vx1 + w * (0.15 + 0.1 * k); l->y1 = c->vy1 + h * (0.6 - 0.05 * k); l->x2 = l->x1 + w * 0.1; l->y2 = l->y1 + h * 0.05;
@@ -592,7 +594,7 @@ EXPORT int DeleteLinkEntity(int Channel, int Handle, int EraseFlag)
 EXPORT int DuplicateSelectedLinks(int Channel)
 {
     Chan *c = ch_get(Channel); Link *l; if (!c || !(l = link_find(c, c->cur_link))) return 0;
-    Link s = *l; int h = link_add(c, s.data[6], s.data[7], atof(S(s.data[2])), atoi(S(s.data[1])), atoi(S(s.data[3])), atoi(S(s.data[4])));
+    Link s = *l; int h = link_add(c, s.data[6], s.data[7], atof(S(s.data[2])), atoi(S(s.data[1])), atoi(S(s.data[3])) * 2 + atoi(S(s.data[4])), atoi(S(s.data[5])));
     return h ? 1 : 0;
 }
 EXPORT int MoveSelectedLinks(int Channel)
