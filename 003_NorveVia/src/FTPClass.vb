@@ -51,15 +51,17 @@ Public Class FTPClass
         Dim dwHighDateTime As Integer
     End Structure
     Private Declare Function InternetCloseHandle Lib "wininet" (ByVal hInet As Integer) As Integer
+    ' Strings that may be Nothing are passed as plain pointers: Mono cannot pass Nothing by VB's
+    ' default string copy.
     Private Declare Function InternetConnect Lib "wininet.dll" Alias _
     "InternetConnectA" (ByVal hInternetSession As Integer, _
     ByVal sServerName As String, ByVal nServerPort As Integer, _
-    ByVal sUserName As String, ByVal sPassword As String, _
+    <MarshalAs(UnmanagedType.LPStr)> ByVal sUserName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal sPassword As String, _
     ByVal lService As Integer, ByVal lFlags As Integer, _
     ByVal lContext As Integer) As Integer
     Private Declare Function InternetOpen Lib "wininet.dll" Alias _
     "InternetOpenA" (ByVal sAgent As String, ByVal lAccessType As Integer, _
-    ByVal sProxyName As String, ByVal sProxyBypass As String, _
+    <MarshalAs(UnmanagedType.LPStr)> ByVal sProxyName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal sProxyBypass As String, _
     ByVal lFlags As Integer) As Integer
     Private Declare Function FtpSetCurrentDirectory Lib "wininet.dll" Alias _
         "FtpSetCurrentDirectoryA" (ByVal hFtpSession As Integer, _

@@ -119,7 +119,6 @@ Public Class MainForm
     End Sub
 
     Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.txtExtraFormats.Text = ""
         Dim tmpstr As String = "Making a file type association in Windows will cause GalriNex to be launched "
         tmpstr = tmpstr & "when you double-click on this type of file in either Windows Explorer, "
         tmpstr = tmpstr & "or as an attachment in your mail program."

@@ -77,6 +77,7 @@ Friend Module Program
         Module1.FLReg.RegistryLocation = Module1.RegistryLocation
         Module1.FLReg.IsDemo = Module1.IsDemo
 
+        If Module1.frmMain IsNot Nothing Then Module1.frmMain.Dispose()
         Module1.frmMain = New MainForm
         GetType(Module1).GetMethod("GetSavedSettings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)
         Module1.GetGalriNexFileTypes()
@@ -124,7 +125,7 @@ Friend Module Program
         Using t As New Timer With {.Interval = 200}
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms
-                                       If f IsNot owner AndAlso f.Visible Then
+                                       If f IsNot owner AndAlso f.Modal Then
                                            caption = f.Text
                                            f.DialogResult = DialogResult.OK
                                            f.Close()

@@ -72,6 +72,10 @@ Public Class Ground
 
     ''' <summary>Starts the program with this command line; returns once its window runs.</summary>
     Public Shared Sub Start(Optional ByVal CmdLine As String = "")
+        If AppThread IsNot Nothing AndAlso AppThread.IsAlive Then       ' left running by a failed test
+            Module1.frmMain.BeginInvoke(Sub() Application.ExitThread())
+            WaitForExit(10)
+        End If
         Shown.Clear()
         Dim ready As New ManualResetEvent(False)
         AppThread = New Thread(Sub()
@@ -85,19 +89,21 @@ Public Class Ground
         AppThread.Start()
         Dim watcher As New Thread(AddressOf Watch) With {.IsBackground = True}
         watcher.Start(AppThread)
-        ' No window manager runs under Xvfb: the test activates the window, as one would.
+        ' No window manager runs under Xvfb, so no window gets activated: the test raises the
+        ' window's Activated event once it is up, as a window manager would.
         WaitFor(Function() Module1.frmMain IsNot Nothing AndAlso Module1.frmMain.IsHandleCreated, "the window")
-        Do Until ready.WaitOne(200)
-            Try
-                OnUI(Sub() Module1.frmMain.Activate())
-            Catch
-            End Try
-        Loop
+        If Not ready.WaitOne(300) Then
+            Dim onActivated = GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Module1.frmMain.BeginInvoke(Sub() onActivated.Invoke(Module1.frmMain, {EventArgs.Empty}))
+        End If
+        Assert.True(ready.WaitOne(20000), "the window did not start")
     End Sub
 
     ''' <summary>Waits for the message loop to end (the program exits or its window closes).</summary>
     Public Shared Sub WaitForExit(Optional ByVal Seconds As Integer = 30)
         Assert.True(AppThread.Join(Seconds * 1000), "NorveVia did not finish")
+        ' The process would end here, its window class with it.
+        CType(GetType(Module1).GetProperty("MsgWindow", All).GetValue(Nothing), MessageWindowClass).CloseMessageWindow()
     End Sub
 
     Public Shared Sub CloseWindow()
