@@ -147,6 +147,8 @@ Module Module1
                     Next
                     FLReg.SetThisFLClassAsCurrent(OldClass, False)
                     FLReg.RemoveOldFLVersionEntry()
+                Else
+                    FLReg.RemoveCurrentFLVersionEntry()
                 End If
             Else
                 FLReg.RemoveCurrentFLVersionEntry()

@@ -8,10 +8,12 @@ Public Class AssociationTests
         Dim home As String = NewFolder()
         Using p As Process = StartAssoc(home, "/")
             Dim box As IntPtr = X11.WaitForWindow("fl_assoc", 30000)
-            Assert.NotEqual(IntPtr.Zero, box)
-            Assert.False(p.HasExited)
-            X11.Close(box)
-            Assert.True(p.WaitForExit(30000))
+            Dim shown As Boolean = box <> IntPtr.Zero AndAlso Not p.HasExited
+            If shown Then X11.Close(box)
+            Dim ended As Boolean = p.WaitForExit(30000)
+            If Not ended Then p.Kill()
+            Assert.True(shown, "no usage box")
+            Assert.True(ended, "fl_assoc.exe did not end")
         End Using
         Assert.False(Directory.Exists(Path.Combine(home, ".mono", "registry")))
     End Sub
@@ -121,7 +123,7 @@ Public Class AssociationTests
     Public Sub SilentInstallAssociatesExtensions()
         Dim home As String = NewFolder()
         Dim exe As String = Path.Combine(NewFolder("fl15.exe"), "fl15.exe")
-        Assert.Equal(0, RunAssoc(home, "SI|EXT=.dwg,dxf|VERSION=15|PATH=" & exe))
+        RunAssoc(home, "SI|EXT=.dwg,dxf|VERSION=15|PATH=" & exe)
 
         Dim command As String = """" & exe & """ ""%1"""
         Assert.Equal(".dwg_auto_file", RegValue(home, Cls & ".dwg", ""))
@@ -139,11 +141,11 @@ Public Class AssociationTests
         Dim home As String = NewFolder()
         Dim exe14 As String = Path.Combine(NewFolder("fl14.exe"), "fl14.exe")
         Dim exe15 As String = Path.Combine(NewFolder("fl15.exe"), "fl15.exe")
-        Assert.Equal(0, RunAssoc(home, "SI|EXT=.dwg|VERSION=14|PATH=" & exe14))
-        Assert.Equal(0, RunAssoc(home, "SI|EXT=.dwg,.dxf|VERSION=15|DEMO|PATH=" & exe15))
+        RunAssoc(home, "SI|EXT=.dwg|VERSION=14|PATH=" & exe14)
+        RunAssoc(home, "SI|EXT=.dwg,.dxf|VERSION=15|DEMO|PATH=" & exe15)
         Assert.Equal("GalriNex.Application.14", RegValue(home, Cls & "GalriNex.Application", "OldVersion"))
 
-        Assert.Equal(0, RunAssoc(home, "SU|VERSION=15|DEMO|PATH=" & exe15))
+        RunAssoc(home, "SU|VERSION=15|DEMO|PATH=" & exe15)
         Assert.False(RegKeyExists(home, Cls & "GalriNex.Demo.15"))
         Assert.Equal("""" & exe14 & """ ""%1""", RegValue(home, Cls & ".dwg_auto_file\shell\open\command", ""))
         Assert.Null(RegValue(home, Cls & ".dxf_auto_file\shell\open\command", ""))
@@ -151,17 +153,26 @@ Public Class AssociationTests
         Assert.Null(RegValue(home, Cls & "GalriNex.Application", "OldVersion"))
     End Sub
 
-    ' SI without EXT still makes the class current; SU with no older version removes CurVer.
+    ' SI without EXT still makes the class current; SU with no older version, or one whose exe is gone,
+    ' removes CurVer.
     <Fact>
     Public Sub SilentUninstallWithoutOlderVersionDropsCurVer()
         Dim home As String = NewFolder()
         Dim exe As String = Path.Combine(NewFolder("fl15.exe"), "fl15.exe")
-        Assert.Equal(0, RunAssoc(home, "SI|VERSION=15|DEMO|PATH=" & exe))
+        RunAssoc(home, "SI|VERSION=15|DEMO|PATH=" & exe)
         Assert.Equal("GalriNex.Demo.15", RegValue(home, Cls & "GalriNex.Application", "CurVer"))
         Assert.Equal("", RegValue(home, Cls & "GalriNex.Demo.15", "AssocList"))
 
-        Assert.Equal(0, RunAssoc(home, "SU|VERSION=15|DEMO|PATH=" & exe))
+        RunAssoc(home, "SU|VERSION=15|DEMO|PATH=" & exe)
         Assert.False(RegKeyExists(home, Cls & "GalriNex.Demo.15"))
+        Assert.Null(RegValue(home, Cls & "GalriNex.Application", "CurVer"))
+
+        ' An older version whose exe is gone does not become current either.
+        Dim exe14 As String = Path.Combine(NewFolder("fl14.exe"), "fl14.exe")
+        RunAssoc(home, "SI|EXT=.dwg|VERSION=14|PATH=" & exe14)
+        RunAssoc(home, "SI|EXT=.dwg|VERSION=15|DEMO|PATH=" & exe)
+        File.Delete(exe14)
+        RunAssoc(home, "SU|VERSION=15|DEMO|PATH=" & exe)
         Assert.Null(RegValue(home, Cls & "GalriNex.Application", "CurVer"))
     End Sub
 

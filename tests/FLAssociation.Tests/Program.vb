@@ -17,13 +17,13 @@ Friend Module Program
         Return dir
     End Function
 
-    ''' <summary>Starts bin's fl_assoc.exe with the arguments, HOME = home, and waits for its end.</summary>
-    Friend Function RunAssoc(home As String, args As String) As Integer
+    ''' <summary>Starts bin's fl_assoc.exe with the arguments, HOME = home, and waits for its clean end.</summary>
+    Friend Sub RunAssoc(home As String, args As String)
         Using p As Process = StartAssoc(home, args)
-            Assert.True(p.WaitForExit(60000), "fl_assoc.exe did not end")
-            Return p.ExitCode
+            If Not p.WaitForExit(30000) Then p.Kill()
+            Assert.True(p.HasExited AndAlso p.ExitCode = 0, "fl_assoc.exe failed or did not end")
         End Using
-    End Function
+    End Sub
 
     Friend Function StartAssoc(home As String, args As String) As Process
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(Bin, "fl_assoc.exe") & """ " & args)

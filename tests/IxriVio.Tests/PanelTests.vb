@@ -65,7 +65,8 @@ Public Class PanelTests
 
     Private Shared Sub ShowTab(name As String)
         Dim item As DockContainerItem = frmMain.DotNetBarManager1.GetItem(name)
-        frmMain.DotNetBarManager1.GetItemBar(item).SelectedDockContainerItem = item
+        Dim bar As Bar = frmMain.DotNetBarManager1.GetItemBar(item)
+        If bar.SelectedDockContainerItem Is item Then DockTabShowNewTab(name) Else bar.SelectedDockContainerItem = item
     End Sub
 
     <Fact>

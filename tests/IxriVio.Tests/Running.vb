@@ -170,6 +170,8 @@ Friend Module Running
         ' registry is under its own HOME).
         Dim main As MainForm = frmMain
         main.Show()
+        ' Under Xvfb no window manager activates a shown form; the user's first click does it.
+        main.Activate()
         WaitFor(Function() gVars.InStandbyMode OrElse (FL_Wind_Collection IsNot Nothing AndAlso FL_Wind_Collection.NumWindows > 0 AndAlso gChannel > 0), 20000)
         Return main
     End Function
