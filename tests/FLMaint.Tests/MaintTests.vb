@@ -355,21 +355,3 @@ Public Class MaintTests
         End Try
     End Sub
 End Class
-
-''' <summary>
-''' Application.ExecutablePath under Mono is the process's argv[0] (the test host); a test points it at a
-''' program in its own folder and puts it back afterwards.
-''' </summary>
-Friend Module ExePath
-    <Runtime.InteropServices.DllImport("__Internal")>
-    Private Function mono_runtime_set_main_args(argc As Integer, argv As String()) As Integer
-    End Function
-
-    Public Sub Set_(exe As String)
-        mono_runtime_set_main_args(1, {exe})
-    End Sub
-
-    Public Sub Restore(args As String())
-        mono_runtime_set_main_args(args.Length, args)
-    End Sub
-End Module

@@ -62,20 +62,6 @@ Friend Module Engine
 End Module
 
 ''' <summary>
-''' Application.ExecutablePath under Mono is the process's argv[0] (the test host); the host points it at a
-''' program in its own folder and puts it back afterwards.
-''' </summary>
-Friend Module ExePath
-    <DllImport("__Internal")>
-    Private Function mono_runtime_set_main_args(argc As Integer, argv As String()) As Integer
-    End Function
-
-    Public Sub Set_(ParamArray argv As String())
-        mono_runtime_set_main_args(argv.Length, argv)
-    End Sub
-End Module
-
-''' <summary>
 ''' What the viewer holds when it shows the palette: a form holding the control, a channel showing a 100 x 100
 ''' DXF, the redline symbol file Symbols.dxf (Valve, Arrow, Pump) and the link symbol file Links.dxf (Globe,
 ''' Pin) set on it, and the control set up as the viewer's CreateSymbolObj does (refresh suspended while it is
@@ -203,49 +189,11 @@ Friend NotInheritable Class Host
         Dialogs.Dispose()
         CloseDwgWindow(Channel)
         Form.Dispose()
-        ExePath.Set_(OldArgs)
+        ExePath.Restore(OldArgs)
         Try
             Directory.Delete(Dir, True)
         Catch
         End Try
         Assert.Equal("", errs)
-    End Sub
-End Class
-
-''' <summary>Answers the modal dialogs the control opens, in order: a DialogResult for a message box, an
-''' Action(Of Form) for one of the control's forms; any other is cancelled. Records the message box texts.</summary>
-Friend NotInheritable Class Dialogs
-    Implements IDisposable
-
-    Private ReadOnly Answers As New Queue(Of Object)
-    Private WithEvents Tick As New Timer With {.Interval = 50}
-    Public ReadOnly Shown As New List(Of String)
-
-    Public Sub New()
-        Tick.Start()
-    End Sub
-
-    Public Sub Answer(ParamArray answers As Object())
-        For Each a In answers : Me.Answers.Enqueue(a) : Next
-    End Sub
-
-    Private Sub OnTick(sender As Object, e As EventArgs) Handles Tick.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Visible OrElse Not f.Modal Then Continue For
-            Dim answer = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
-            If f.GetType().Name = "MessageBoxForm" Then
-                Shown.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = If(TypeOf answer Is DialogResult, CType(answer, DialogResult), DialogResult.Cancel)
-            ElseIf TypeOf answer Is Action(Of Form) Then
-                CType(answer, Action(Of Form))(f)
-            Else
-                f.DialogResult = DialogResult.Cancel
-            End If
-            Return
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Tick.Dispose()
     End Sub
 End Class

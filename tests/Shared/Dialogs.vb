@@ -21,8 +21,9 @@ End Module
 
 ''' <summary>
 ''' Answers the modal dialogs as they open, in order, from a WinForms timer on the test's thread: a String
-''' answers a FolderBrowserDialog (its path chosen, OK pressed), a DialogResult a message box. Texts of the
-''' message boxes shown are kept in Shown; a dialog with no answer left is cancelled.
+''' answers a FolderBrowserDialog (its path chosen, OK pressed), a DialogResult a message box, an
+''' Action(Of Form) any other form. Texts of the message boxes shown are kept in Shown; a dialog with no
+''' answer left is cancelled.
 ''' </summary>
 Friend NotInheritable Class Dialogs
     Implements IDisposable
@@ -33,27 +34,30 @@ Friend NotInheritable Class Dialogs
     Public ReadOnly Shown As New List(Of String)
 
     Public Sub New(ParamArray answers As Object())
-        For Each a In answers : Me.Answers.Enqueue(a) : Next
+        Answer(answers)
         Tick.Start()
     End Sub
 
+    Public Sub Answer(ParamArray answers As Object())
+        For Each a In answers : Me.Answers.Enqueue(a) : Next
+    End Sub
+
     Private Sub OnTick(sender As Object, e As EventArgs) Handles Tick.Tick
-        For Each f As Form In Application.OpenForms
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Visible OrElse Not f.Modal Then Continue For
             Dim answer = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
-            Select Case f.GetType().Name
-                Case "DialogForm"
-                    Dim dlg = CType(f.GetType().GetField("owner", Any).GetValue(f), FolderBrowserDialog)
-                    If TypeOf answer Is String Then
-                        dlg.SelectedPath = CStr(answer)
-                        CType(GetType(FolderBrowserDialog).GetField("okButton", Any).GetValue(dlg), Button).PerformClick()
-                    Else
-                        f.DialogResult = DialogResult.Cancel
-                    End If
-                Case "MessageBoxForm"
-                    Shown.Add(CStr(f.GetType().GetField("msgbox_text", Any).GetValue(f)))
-                    f.DialogResult = If(TypeOf answer Is DialogResult, CType(answer, DialogResult), DialogResult.Cancel)
-            End Select
+            If TypeOf answer Is Action(Of Form) Then
+                CType(answer, Action(Of Form))(f)
+            ElseIf f.GetType().Name = "MessageBoxForm" Then
+                Shown.Add(CStr(f.GetType().GetField("msgbox_text", Any).GetValue(f)))
+                f.DialogResult = If(TypeOf answer Is DialogResult, CType(answer, DialogResult), DialogResult.Cancel)
+            ElseIf TypeOf answer Is String AndAlso f.GetType().Name = "DialogForm" Then
+                Dim dlg = CType(f.GetType().GetField("owner", Any).GetValue(f), FolderBrowserDialog)
+                dlg.SelectedPath = CStr(answer)
+                CType(GetType(FolderBrowserDialog).GetField("okButton", Any).GetValue(dlg), Button).PerformClick()
+            Else
+                f.DialogResult = DialogResult.Cancel
+            End If
             Return
         Next
     End Sub
