@@ -15,8 +15,10 @@ native:
 build: native
 	dotnet build Suite.sln -nologo -v q
 
+# Each test project in turn, on a display of its own.
+TESTS := $(sort $(wildcard tests/*/*.vbproj tests/*/*.csproj))
 test: build
-	./stubs/xvfb-run.sh dotnet test Suite.sln --no-build -nologo
+	@rc=0; for p in $(TESTS); do ./stubs/xvfb-run.sh timeout 900 dotnet test $$p --no-build -nologo || rc=1; done; exit $$rc
 
 clean:
 	rm -rf $(BIN) */src/obj tests/*/bin tests/*/obj stubs/*/obj

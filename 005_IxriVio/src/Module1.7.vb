@@ -629,8 +629,8 @@ Partial Module Module1
                 Else
                     FLUser.WriteString("RedSymbolPlaceOriginalColors", "0")
                 End If
-                FLUser.WriteString("RedSymbolPlacementMode", SymbolObj.SymbolPlacementMode.ToString)
-                FLUser.WriteString("RedSymbolPlaceRotation", SymbolObj.SymbolRotation.ToString)
+                FLUser.WriteString("RedSymbolPlacementMode", CStr(CInt(SymbolObj.SymbolPlacementMode)))
+                FLUser.WriteString("RedSymbolPlaceRotation", CStr(CInt(SymbolObj.SymbolRotation)))
                 FLUser.WriteString("RedSymbolPlaceScaleFactor", SymbolObj.SymbolScaleFactor.ToString)
                 ' ViewStyle is stored as its number. CByte needs a value from 0 to 255, or the
                 ' conversion throws and every later write is skipped.

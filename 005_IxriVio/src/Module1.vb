@@ -81,7 +81,7 @@ Partial Module Module1
     Public Declare Unicode Function GlobalAddAtom Lib "kernel32.dll" (ByVal lpString As String) As UShort
     Public Declare Function GlobalDeleteAtom Lib "kernel32.dll" (ByVal nAtom As UShort) As UShort
     Public Declare Unicode Function GlobalGetAtomName Lib "kernel32.dll" (ByVal nAtom As UShort, ByVal lpBuffer As StringBuilder, ByVal nSize As Integer) As Integer
-    Private Declare Unicode Function FindWindow Lib "user32.dll" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Private Declare Unicode Function FindWindow Lib "user32.dll" (ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPWStr)> ByVal lpWindowName As String) As IntPtr
     Private Declare Unicode Function SendMessage Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer
     Public Declare Unicode Function PostMessage Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer
     Public Declare Function SetForegroundWindow Lib "user32.dll" (ByVal hWnd As IntPtr) As Integer

@@ -319,7 +319,7 @@ static void cfg_defaults(Chan *c)
 {
     for (int i = 0; i < NCFG; i++) { c->cfgflag[i] = 0; setstr(&c->cfgstr[i], ""); }
     setstr(&c->cfgstr[64], "255,255,255"); c->bg64 = 1;
-    c->cfgflag[1] = 1; c->cfgflag[2] = 7; c->cfgflag[22] = 1; c->cfgflag[41] = 1; c->cfgflag[50] = 1; c->cfgflag[40] = 1;
+    c->cfgflag[1] = 1; c->cfgflag[2] = 7; c->cfgflag[8] = 20; c->cfgflag[22] = 1; c->cfgflag[41] = 1; c->cfgflag[50] = 1; c->cfgflag[40] = 1;
 }
 
 EXPORT intptr_t OpenDwgWindow(intptr_t hParent, int Channel, int Xpos, int Ypos, int Width, int Height)
@@ -511,7 +511,7 @@ EXPORT int GetBuildType(void) { return 1; }           /* single-user build */
 /* commands that switch a status value: command, status, value */
 static const int CMDST[][3] = {
     {203,31,1},{204,31,0},{205,33,1},{206,33,0},{207,32,1},{208,32,0},{392,41,1},{393,41,0},{138,30,1},{227,30,0},
-    {463,79,1},{464,79,0},{461,78,1},{462,78,0},{175,48,1},{176,48,2},{164,40,0},{165,40,1},{215,89,1},{216,89,0},
+    {463,79,1},{464,79,0},{461,78,1},{462,78,0},{175,48,1},{176,48,0},{164,40,0},{165,40,1},{215,89,1},{216,89,0},
     {217,89,1},{218,89,0},{719,10,1},{720,10,0},{148,-1,0},{0,0,0}};
 /* commands that switch a config value: command, config, value */
 static const int CMDCFG[][3] = {{125,37,1},{169,37,0},{200,39,1},{201,39,0},{717,53,1},{718,53,0},{721,52,1},{722,52,0},{0,0,0}};

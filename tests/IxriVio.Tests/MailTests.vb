@@ -4,6 +4,7 @@ Public Class MailTests
     Private Function Outbox() As String
         Dim dir As String = Path.Combine(Ground.Home(), "Outbox")
         Directory.CreateDirectory(dir)
+        Environment.SetEnvironmentVariable("MAPI_OUTBOX", dir)
         Return dir
     End Function
 

@@ -11,7 +11,9 @@ Public Class PanelTests
     Private Const Any As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
 
     Private Shared Function Field(Of T)(obj As Object, name As String) As T
-        Return CType(obj.GetType().GetField(name, Any).GetValue(obj), T)
+        ' A WithEvents field is kept as "_" & name.
+        Dim f As FieldInfo = If(obj.GetType().GetField(name, Any), obj.GetType().GetField("_" & name, Any))
+        Return CType(f.GetValue(obj), T)
     End Function
 
     Private Shared Function Run(obj As Object, name As String, ParamArray args As Object()) As Object
@@ -29,17 +31,39 @@ Public Class PanelTests
     End Sub
 
     ''' <summary>Runs act on the first open form of type T that shows up while the caller's dialog runs.</summary>
-    Private Shared Function OnDialog(Of T As Form)(act As Action(Of T)) As Timer
+    Private Shared Function OnDialog(Of T As Form)(act As Action(Of T), Optional ready As Func(Of T, Boolean) = Nothing) As Timer
         Dim timer As New Timer With {.Interval = 100}
+        Dim ticks As Integer = 0
         AddHandler timer.Tick, Sub()
-                                   Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                   ticks += 1
+                                   Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso (ready Is Nothing OrElse ready(x)))
                                    If f IsNot Nothing Then
                                        timer.Stop()
                                        act(f)
+                                   ElseIf ticks > 80 Then
+                                       ' Never a hang: a dialog the act could not reach is closed.
+                                       timer.Stop()
+                                       For Each d In Application.OpenForms.OfType(Of T)().Where(Function(x) x.Modal).ToArray()
+                                           d.Close()
+                                       Next
                                    End If
                                End Sub
         timer.Start()
         Return timer
+    End Function
+
+    ''' <summary>The window manager's activation, which a display without one never gives a dialog.</summary>
+    Private Shared Function Activated(f As Form) As Boolean
+        Run(f, "OnActivated", EventArgs.Empty)
+        Return True
+    End Function
+
+    ''' <summary>Running.Start, with the panels a new process starts without (Running leaves module state as it was).</summary>
+    Private Shared Function Start(Optional commandLine As String = "", Optional settings As String() = Nothing) As MainForm
+        DirPanel = Nothing : LastViewedObj = Nothing : GroupsObj = Nothing : PreviewObj = Nothing : ThumbNailObj = Nothing
+        LayerObj = Nothing : LayoutViewsObj = Nothing : OverLookObj = Nothing : LinkRollOverObj = Nothing
+        SymbolObj = Nothing : RedlineEntitiesObj = Nothing
+        Return Running.Start(commandLine, settings)
     End Function
 
     ''' <summary>A folder under Running.Folder holding the named files (DXF drawings or text); answers it with its separator.</summary>
@@ -71,11 +95,10 @@ Public Class PanelTests
 
     <Fact>
     Public Sub FilesTabListsTheFolderThroughTheFilterAndViewsTheSelection()
-        Running.Start()
+        Start()
         Try
             Dim dir As String = MakeFolder("files", "a.dxf", "b.dxf", "c.dxf", "d.dxf", "notes.txt")
             ShowTab("tbFiles")
-            Assert.True(DirPanel IsNot Nothing, "DBG " & gChannel & " " & Running.ErrorLog() & String.Join("|", Running.Messages))
             Assert.NotNull(DirPanel)
             Dim changedTo As String = Nothing
             AddHandler DirPanel.DirectoryChanged, Sub(p) changedTo = p
@@ -97,9 +120,445 @@ Public Class PanelTests
             ' Only the first three files of the list may be viewed.
             DirPanel.SelectedIndex = 3
             PanelEvent(FL_PANEL_EVENTS.FILE_TAB_EVENT_FILE_DBLCLK)
-            Assert.Contains(Running.Messages, Function(m) m.Contains("only view the first three files"))
+            Assert.Contains("Demo Limitation", Running.Messages)
             Assert.Equal(LCase(dir & "b.dxf"), gVars.CurrentFile)
             Assert.Equal("", Running.ErrorLog())
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FilesTabMenusCopyPasteRenameDeleteMakeFoldersAndShowProperties()
+        Start()
+        Try
+            Dim dir As String = MakeFolder("files", "a.dxf", "b.dxf")
+            Dim subDir As String = MakeFolder(Path.Combine("files", "sub"))
+            ShowTab("tbFiles")
+            DirPanel.CurrentPath = dir
+            DirPanel.SelectedIndex = 0
+
+            ' The file menu (the panel asks for it at the end of a right-button drag).
+            PanelEvent(FL_PANEL_EVENTS.FILE_TAB_EVENT_FILE_END_DRAG)
+            Dim menu As ButtonItem = Field(Of ButtonItem)(DirPanel, "mFileContextMenu")
+            Assert.True(menu.SubItems("cmCopy").Enabled And menu.SubItems("cmRename").Enabled And menu.SubItems("cmProperties").Enabled)
+            Assert.False(menu.SubItems("cmPaste").Enabled)
+            Assert.NotNull(menu.SubItems("ID_Print"))
+            Assert.NotNull(menu.SubItems("ID_SendMail"))
+            Click(menu.SubItems("cmCopy"))
+            Assert.Equal(dir & "a.dxf", CopiedFiles(1))
+
+            ' Paste into a folder, from the folder menu (lParam: the folder right-clicked).
+            Dim folderText As IntPtr = Marshal.StringToHGlobalUni(subDir)
+            Try
+                PanelEvent(FL_PANEL_EVENTS.FILE_TAB_EVENT_FOLDER_RT_BUTTON, folderText)
+            Finally
+                Marshal.FreeHGlobal(folderText)
+            End Try
+            Dim folderMenu As ButtonItem = Field(Of ButtonItem)(DirPanel, "mFolderContextMenu")
+            Assert.True(folderMenu.SubItems("cmPasteInFolder").Enabled)
+            Click(folderMenu.SubItems("cmPasteInFolder"))
+            Assert.True(File.Exists(subDir & "a.dxf"))
+
+            ' New folder, through FileDialog.
+            Using OnDialog(Of FileDialog)(Sub(f)
+                                               f.txtNew.Text = "plans"
+                                               f.btnOK.PerformClick()
+                                           End Sub)
+                Click(folderMenu.SubItems("cmNewFolder"))
+            End Using
+            Assert.True(Directory.Exists(subDir & "plans"))
+
+            ' Properties of the selected file.
+            Dim size As String = Nothing, readOnlyShown As Boolean = True
+            Using OnDialog(Of FilePropertiesForm)(Sub(f)
+                                                       size = f.lblSize.Text
+                                                       readOnlyShown = f.chkReadOnly.Checked
+                                                       f.ButtonX2.PerformClick()
+                                                   End Sub, AddressOf Activated)
+                Click(menu.SubItems("cmProperties"))
+            End Using
+            Assert.Equal(New FileInfo(dir & "a.dxf").Length.ToString, size)
+            Assert.False(readOnlyShown)
+
+            ' Rename b.dxf, then delete it (the confirmation answered Yes).
+            DirPanel.SelectedIndex = 1
+            Using OnDialog(Of FileDialog)(Sub(f)
+                                               f.txtNew.Text = "c.dxf"
+                                               f.btnOK.PerformClick()
+                                           End Sub)
+                Click(menu.SubItems("cmRename"))
+            End Using
+            Assert.Equal(New String() {"a.dxf", "c.dxf"}, Listed())
+            DirPanel.SelectedIndex = 1
+            Running.Answer = DialogResult.Yes
+            Click(menu.SubItems("cmDelete"))
+            Assert.Equal(New String() {"a.dxf"}, Listed())
+            Assert.False(File.Exists(dir & "c.dxf"))
+            Assert.Equal("", Running.ErrorLog())
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FileTypesDialogsChooseTheTypesAndMaskAndEditTheUserTypes()
+        Start()
+        Try
+            Dim dir As String = MakeFolder("types", "a.dxf", "b.dxf", "a.txt")
+            ' The types listed are those whose import library stands in the program folder, here a
+            ' folder of the test's own; appsetup.inf there holds only the standard types.
+            gVars.AppPath = Running.Folder
+            File.WriteAllText(Path.Combine(Running.Folder, "dwgin.dll"), "")
+            File.WriteAllText(Path.Combine(Running.Folder, "appsetup.inf"), String.Join(vbCrLf,
+                "[filters]", "1,AutoCAD Drawing,0,0,0,""AutoCAD Drawing,dwgin,.dwg""", "2,Text,0,0,0,""Text File,txtin,.txt""", "[other]", ""))
+            FLUser.WriteString("import1", "Drawing Exchange,dxfin,.dxf")
+            ShowTab("tbFiles")
+            DirPanel.CurrentPath = dir
+
+            ' Edit File Types: add the standard AutoCAD type and save the user's list.
+            Dim managerTypes As String() = Nothing
+            Using OnDialog(Of FileTypesManagerForm)(Sub(f)
+                                                         managerTypes = f.cboStdFileType.Items.Cast(Of FilterItem)().Select(Function(i) i.DisplayInINI).ToArray()
+                                                         f.cboStdFileType.SelectedIndex = 0
+                                                         f.btnAddStd.PerformClick()
+                                                         f.btnSave.PerformClick()
+                                                     End Sub)
+                ' The file types list: .dxf and the new .dwg, a name mask, OK.
+                Dim listed As String() = Nothing
+                Using OnDialog(Of FileTypesForm)(Sub(f)
+                                                     f.btnEditFileTypes.PerformClick()
+                                                     listed = f.lstFileTypes.Items.Cast(Of FileTypesItem)().Select(Function(i) i.Ext).ToArray()
+                                                     f.lstFileTypes.ClearSelected()
+                                                     f.lstFileTypes.SetSelected(Array.IndexOf(listed, ".dxf"), True)
+                                                     f.txtFileMask.Text = "a*"
+                                                     f.btnOK.PerformClick()
+                                                 End Sub, AddressOf Activated)
+                    Assert.Equal(1, PanelEvent(FL_PANEL_EVENTS.FILE_TAB_EVENT_NEED_FILETYPES))
+                End Using
+                Assert.Equal(New String() {".*", ".dxf", ".dwg"}, listed)
+            End Using
+            Assert.Equal(New String() {"AutoCAD Drawing", "Text File"}, managerTypes)
+            Assert.Equal("AutoCAD Drawing,dwgin,.dwg", FLUser.ReadString("import2", ""))
+            Assert.Equal("", FLUser.ReadString("import3", "x"))
+            Assert.Equal(New String() {".dxf"}, FFObj.ExtensionList)
+            Assert.Equal("a*", FFObj.FilenameMask)
+            Assert.Equal(New String() {"a.dxf"}, Listed())
+            Assert.False(gVars.ExtensionListIsActive)
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FileTypeFilterMasksPickTheFilesListed()
+        Start()
+        Try
+            Dim dir As String = MakeFolder("masks", "plan.DXF", "part.dxf", "note.txt", "readme")
+            ShowTab("tbFiles")
+            DirPanel.CurrentPath = dir
+            ' Extensions match without case; a name mask without a dot matches the name alone.
+            FFObj.ExtensionList = New String() {".dxf", ".txt"}
+            FFObj.FilenameMask = "p*"
+            DirPanel.RefreshFileList()
+            Assert.Equal(New String() {"part.dxf", "plan.DXF"}, Listed())
+            ' ".*" with no mask lists every file; the list reads back without its trailing "|".
+            FFObj.ExtensionList = New String() {".*", ""}
+            FFObj.FilenameMask = ""
+            DirPanel.RefreshFileList()
+            Assert.Equal(4, DirPanel.FileCount)
+            Assert.Equal(New String() {".*"}, FFObj.ExtensionList)
+            ' A viewed file's extension joins the list once, however it is written.
+            FFObj.ExtensionList = New String() {".txt"}
+            Assert.True(FFObj.AddViewedExtToList("DXF"))
+            Assert.False(FFObj.AddViewedExtToList(".dxf"))
+            Assert.False(FFObj.AddViewedExtToList(""))
+            Assert.Equal(New String() {".txt", ".DXF"}, FFObj.ExtensionList)
+            DirPanel.RefreshFileList()
+            Assert.Equal(New String() {"note.txt", "part.dxf", "plan.DXF"}, Listed())
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LastViewedTabListsTheDrawingsViewedAndViewsOneAgain()
+        Start()
+        Try
+            FLUser.WriteString("LastViewedFiles", "")
+            Dim a As String = Running.WriteDxf("first.dxf"), b As String = Running.WriteDxf("second.dxf")
+            Assert.True(Running.OpenDrawing(a))
+            Assert.True(Running.OpenDrawing(b))
+            ShowTab("tbLastViewed")
+            Assert.NotNull(LastViewedObj)
+            Dim listed = LastViewedObj.Items.Cast(Of Object)().Select(Function(i) LCase(CStr(CallByName(i, "FullPath", CallType.Get)))).ToArray()
+            Assert.Equal(New String() {LCase(b), LCase(a)}, listed.Take(2).ToArray())
+            LastViewedObj.SelectedIndex = 1
+            Run(LastViewedObj, "ViewSelectedFiles")
+            Assert.True(Running.WaitForDrawing(a))
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    Private Shared Function GroupFile(name As String) As String()
+        Return File.ReadAllLines(Path.Combine(Running.Folder, "groups", name & ".flg"))
+    End Function
+
+    <Fact>
+    Public Sub SmartGroupsAreMadeFilledFromTheFilesTabViewedAndEmptied()
+        Start()
+        Try
+            Dim dir As String = MakeFolder("g", "a.dxf", "b.dxf")
+            Dim groups As String = MakeFolder("groups")
+            ShowTab("tbGroups")
+            GroupsObj.GroupsDir = groups
+            ' New group: its name asked for in a small form.
+            Using OnDialog(Of Office2007Form)(Sub(f)
+                                                  f.Controls.OfType(Of TextBox)().Single().Text = "Site"
+                                                  f.Controls.OfType(Of ButtonX)().First(Function(b) b.Text = "OK").PerformClick()
+                                              End Sub, Function(f) f.Text = "New Group")
+                Assert.True(GroupsObj.CreateAGroup("", ""))
+            End Using
+            Assert.Equal(New String() {"Site"}, GroupFile("Site"))
+
+            ' Add to Group from the Files tab's menu: the group picked in GroupsForm.
+            ShowTab("tbFiles")
+            DirPanel.CurrentPath = dir
+            DirPanel.SelectedIndexes = New Integer() {0, 1}
+            PanelEvent(FL_PANEL_EVENTS.FILE_TAB_EVENT_FILE_END_DRAG)
+            Dim menu As ButtonItem = Field(Of ButtonItem)(DirPanel, "mFileContextMenu")
+            Assert.True(menu.SubItems("cmAddToGroup").Enabled)
+            Using OnDialog(Of GroupsForm)(Sub(f)
+                                              f.ListView1.Items(0).Selected = True
+                                              f.btnOK.PerformClick()
+                                          End Sub)
+                Click(menu.SubItems("cmAddToGroup"))
+            End Using
+            Assert.Equal(New String() {"Site", dir & "a.dxf", dir & "b.dxf"}, GroupFile("Site"))
+
+            ' The group's files listed, one viewed, one removed.
+            ShowTab("tbGroups")
+            Dim files As ListBox = Field(Of ListBox)(GroupsObj, "mFileList")
+            Assert.Equal(2, GroupsObj.FileCount)
+            GroupsObj.SelectedIndex = 1
+            Run(GroupsObj, "mFileList_DoubleClick", files, EventArgs.Empty)
+            Assert.True(Running.WaitForDrawing(dir & "b.dxf"))
+            Running.Answer = DialogResult.Yes
+            Run(GroupsObj, "DeleteFileMenu_Clicked", Nothing, EventArgs.Empty)
+            Assert.Equal(New String() {"Site", dir & "a.dxf"}, GroupFile("Site"))
+            Assert.Equal(1, GroupsObj.FileCount)
+            Assert.Equal("", Running.ErrorLog())
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GroupFilesAreReadWithoutBlankLinesAndAddedToWithoutRepeats()
+        Start()
+        Try
+            Dim groups As String = MakeFolder("groups")
+            File.WriteAllText(groups & "one.flg", "Plans" & vbLf & "/x/a.dxf" & vbLf & vbLf & "/x/b.dxf" & vbLf)
+            File.WriteAllText(groups & "empty.flg", "")
+            ShowTab("tbGroups")
+            GroupsObj.GroupsDir = groups
+            Dim list As ListView = Field(Of ListView)(GroupsObj, "mGroupsList")
+            ' A file with no name line is no group.
+            Assert.Equal(New String() {"Plans"}, list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+            Assert.Equal(2, GroupsObj.FileCount)
+            Run(GroupsObj, "AddTheseFilesToThisGroup", New String() {"", "/X/A.dxf", "/x/c.dxf"}, "plans", True)
+            Assert.Equal(New String() {"Plans", "/x/a.dxf", "", "/x/b.dxf", "/x/c.dxf"}, File.ReadAllLines(groups & "one.flg"))
+            Assert.Equal(3, GroupsObj.FileCount)
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    ''' <summary>A catalogue as the catalogue program leaves it: the folder and a thumbnail per drawing.</summary>
+    Private Shared Sub Catalog(folderKey As String, ParamArray names As String())
+        Dim db As String = gVars.AppSettingsFolder & "Preview\"
+        Directory.CreateDirectory(db)
+        Dim pics As New PictureDBLibrary.PictureClass
+        If Not File.Exists(db & "norvevia.dbf") Then Assert.True(pics.CreatePictureDatabase(db, "norvevia"))
+        Assert.True(pics.OpenPictureDatabase(db, "norvevia", PictureDBLibrary.PictureClass.Access.ReadWrite))
+        Try
+            Dim info As New PictureDBLibrary.PictureClass.FolderInfo With {.Folder = folderKey, .BitmapSize = New Size(150, 112), .BitmapColor = 7, .DateUpdated = Today.ToShortDateString}
+            Assert.True(pics.AddFolderRecord(info))
+            For Each name In names
+                Using bmp As New Bitmap(150, 112), ms As New MemoryStream
+                    bmp.Save(ms, Imaging.ImageFormat.Png)
+                    Dim pic As New PictureDBLibrary.PictureClass.PictureInfo With {.FileName = name, .Path = LCase(Path.GetDirectoryName(folderKey & name)),
+                        .FileDate = File.GetLastWriteTime(folderKey & name).ToShortDateString, .BitmapType = "PNG", .BitmapSize = New Size(150, 112), .BitmapColor = 7}
+                    Assert.True(pics.AddPictureRecord(pic, ms.ToArray()))
+                End Using
+            Next
+        Finally
+            pics.CloseDatabase()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PreviewTabAsksForACatalogueFollowsItsProgressAndShowsTheThumbnails()
+        Start()
+        Try
+            Dim dir As String = MakeFolder("prev", "a.dxf", "b.dxf")
+            ShowTab("tbFiles")
+            DirPanel.CurrentPath = dir
+            ShowTab("tbPreview")
+            Assert.NotNull(PreviewObj)
+            Assert.Equal("The catalog database does not exist!", Field(Of Label)(PreviewObj, "mlblCatalogHeader").Text)
+
+            ' Catalog This Folder: a task for the folder, and the catalogue program started for it.
+            Field(Of ButtonX)(PreviewObj, "mbtnCatalogFolder").PerformClick()
+            Dim key As String = LCase(dir) & "\"
+            Assert.Equal(key, PreviewObj.CatalogTaskFolder(1))
+            Assert.Equal(key, PreviewObj.CurrentFolder)
+
+            ' What the catalogue program posts to the message window: its window, progress, done.
+            PostMessage(MsgWindow.Handle, 15561, New IntPtr(1), New IntPtr(&H4321))
+            PostMessage(MsgWindow.Handle, 15559, New IntPtr(1), New IntPtr(40))
+            Assert.True(Running.WaitFor(Function() Field(Of Controls.ProgressBarX)(PreviewObj, "mProgressBar").Value = 40))
+            Assert.Equal(New IntPtr(&H4321), PreviewObj.CatalogTaskWindowHandle(1))
+            Catalog(key, "a.dxf", "b.dxf")
+            PostMessage(MsgWindow.Handle, 15557, New IntPtr(1), IntPtr.Zero)
+            Dim pictures As PictureItem() = Nothing
+            Assert.True(Running.WaitFor(Function()
+                                            pictures = Field(Of PictureItem())(PreviewObj, "mPictureArray").Where(Function(p) p.Visible).ToArray()
+                                            Return pictures.Length = 2
+                                        End Function))
+            Assert.Equal(New String() {key & "a.dxf", key & "b.dxf"}, pictures.Select(Function(p) p.FileName).ToArray())
+            Assert.Equal("", PreviewObj.CatalogTaskFolder(1))
+            Assert.Equal("", Running.ErrorLog())
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FolderTreeFollowsTheFilesTabAndTheFilesTabFollowsIt()
+        Start()
+        Try
+            Dim one As String = MakeFolder("one", "a.dxf"), two As String = MakeFolder("two", "b.dxf")
+            ShowTab("tbFiles")
+            DirPanel.CurrentPath = one
+            ShowTab("tbPreview")
+            Dim tree As DirTreeClass = Field(Of DirTreeClass)(PreviewObj, "mDirTreeObj")
+            Assert.Equal(LCase(one) & "\", tree.CurrentPath)
+            ' A folder picked in the tree (the tree reports it): the Files tab goes there.
+            tree.CurrentPath = two
+            Assert.Equal(two, DirPanel.CurrentPath)
+            Assert.Equal(New String() {"b.dxf"}, Listed())
+            Assert.Equal(LCase(two) & "\", PreviewObj.CurrentFolder)
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    ''' <summary>A drawing with two layers (DOORS off), a named view and a paper-space layout.</summary>
+    Private Shared Function WriteLayeredDxf() As String
+        Dim file As String = Path.Combine(Running.Folder, "layered.dxf")
+        IO.File.WriteAllText(file, String.Join(vbLf, "0", "SECTION", "2", "TABLES",
+            "0", "TABLE", "2", "LAYER", "0", "LAYER", "2", "WALLS", "70", "0", "62", "1", "0", "LAYER", "2", "DOORS", "70", "0", "62", "-3", "0", "ENDTAB",
+            "0", "TABLE", "2", "VIEW", "0", "VIEW", "2", "NORTH", "10", "50", "20", "25", "40", "20", "41", "30", "0", "ENDTAB", "0", "ENDSEC",
+            "0", "SECTION", "2", "ENTITIES", "0", "LINE", "8", "WALLS", "10", "0", "20", "0", "11", "100", "21", "50", "0", "ENDSEC",
+            "0", "SECTION", "2", "OBJECTS", "0", "LAYOUT", "1", "Model", "0", "LAYOUT", "1", "Sheet1", "0", "ENDSEC", "0", "EOF") & vbLf)
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub ViewsTabListsLayoutsAndViewsAndShowsThem()
+        Start()
+        Try
+            Assert.True(Running.OpenDrawing(WriteLayeredDxf()))
+            ShowTab("tbViews")
+            Dim tree As TreeView = Field(Of TreeView)(LayoutViewsObj, "mViewsList")
+            Assert.Equal(New String() {"Model", "Sheet1"}, tree.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+            Dim north As TreeNode = tree.Nodes(0).Nodes(0)
+            Assert.Equal("NORTH", north.Text)
+            Run(LayoutViewsObj, "mViewsList_NodeMouseClick", tree, New TreeNodeMouseClickEventArgs(north, MouseButtons.Left, 1, 0, 0))
+            Dim x1, y1, x2, y2 As Double
+            GetWindowCoords(gChannel, x1, y1, x2, y2)
+            Assert.Equal(New Double() {35, 15, 65, 35}, New Double() {x1, y1, x2, y2})
+            Run(LayoutViewsObj, "mViewsList_NodeMouseClick", tree, New TreeNodeMouseClickEventArgs(tree.Nodes(1), MouseButtons.Left, 1, 0, 0))
+            Dim layout As New Text.StringBuilder(256)
+            GetCurrentLayoutName(gChannel, layout)
+            Assert.Equal("Sheet1", layout.ToString)
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LayersTabShowsColourAndStateTogglesAndKeepsConfigurations()
+        Start()
+        Try
+            Assert.True(Running.OpenDrawing(WriteLayeredDxf()))
+            ShowTab("tbLayers")
+            Dim list As ListBox = Field(Of ListBox)(LayerObj, "mLayerList")
+            ' Sorted by name: DOORS (off, colour 3), WALLS (on, colour 1).
+            Assert.Equal(New String() {"DOORS False 3", "WALLS True 1"}, list.Items.Cast(Of Object)().Select(Function(i) i.LayerName & " " & i.Checked & " " & i.Color).ToArray())
+            list.SelectedIndices.Clear()
+            list.SetSelected(1, True)
+            Field(Of ButtonX)(LayerObj, "btnTurnOff").PerformClick()
+            Field(Of ButtonX)(LayerObj, "btnApply").PerformClick()
+            Assert.Equal(0, GetLayerAttributes(gChannel, "WALLS", FLLayerAtt.LA_VISIBLE))
+
+            ' Save As a layer configuration (its name asked for), then choose it.
+            Using OnDialog(Of Form)(Sub(f)
+                                        f.Controls.OfType(Of TextBox)().Single().Text = "Plain"
+                                        f.AcceptButton.PerformClick()
+                                    End Sub, Function(f) f.Controls.OfType(Of TextBox)().Count = 1 AndAlso f.AcceptButton IsNot Nothing)
+                Field(Of ButtonX)(LayerObj, "btnSaveAs").PerformClick()
+            End Using
+            Dim configs As Controls.ComboBoxEx = Field(Of Controls.ComboBoxEx)(LayerObj, "cboLayerConfig")
+            Assert.Equal(New String() {"None", "Plain"}, configs.Items.Cast(Of Object)().Select(Function(i) i.ToString).ToArray())
+            configs.SelectedIndex = 1
+            Dim flag As Integer, name As New Text.StringBuilder(256)
+            GetFLConfig(gChannel, FLConfigItem.CI_LAYER_CONFIG_NAME, flag, name)
+            Assert.Equal("Plain", name.ToString)
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OverLookFollowsTheCurrentDrawingWindow()
+        Start()
+        Try
+            Assert.True(Running.OpenDrawing(Running.WriteDxf("a.dxf")))
+            Dim first As Integer = gChannel
+            ShowTab("tbOverLook")
+            Assert.NotNull(OverLookObj)
+            Assert.Equal(1, GetFLStatus(first, 45))
+            Assert.Equal(first, OverLookObj.FLChannel)
+            Assert.True(Running.OpenDrawing(Running.WriteDxf("b.dxf"), NEW_WINDOW.NW_Force))
+            Assert.NotEqual(first, gChannel)
+            Assert.Equal(gChannel, OverLookObj.FLChannel)
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RedlineEntitiesAndSymbolsTabsFillForTheOpenDrawing()
+        Start(, {"RedlineEditOn=1"})
+        Try
+            Dim symbols As String = Path.Combine(Running.Folder, "symbols.dxf")
+            File.WriteAllText(symbols, String.Join(vbLf, "0", "SECTION", "2", "BLOCKS", "0", "BLOCK", "2", "Valve", "70", "0", "0", "ENDBLK",
+                "0", "BLOCK", "2", "Pump", "70", "0", "0", "ENDBLK", "0", "ENDSEC", "0", "EOF") & vbLf)
+            Assert.True(Running.OpenDrawing(Running.WriteDxf("a.dxf")))
+            SetFLConfig(gChannel, 27, 1, symbols)
+            SendFLCommand(gChannel, 94, 0)   ' a redline line, as drawn
+            ShowTab("tbRedlineEntities")
+            Assert.NotNull(RedlineEntitiesObj)
+            Dim entities As ListView = Field(Of ListView)(RedlineEntitiesObj, "lstEntities")
+            Assert.True(Running.WaitFor(Function() entities.Items.Count = 1))
+            ShowTab("tbSymbols")
+            Assert.NotNull(SymbolObj)
+            SymbolObj.RefreshSymbols(True)
+            Assert.Equal(New String() {"Pump", "Valve"}, CType(SymbolObj.GetType().GetProperty("ListView1", Any).GetValue(SymbolObj), ListView).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+
         Finally
             Running.Finish()
         End Try

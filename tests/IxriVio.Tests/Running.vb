@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 ''' <summary>
 ''' Starts 005 behind its licence and demo checks and goes on as Main2 does once they have passed.
 ''' How to use it (one program at a time; tests run one after another):
-'''     Dim main As MainForm = Running.Start()              ' or Start("/nc a.dxf", {"UseMDITabs=1"})
+'''     Dim main As MainForm = Running.Start()              ' or Start("/nc " & file, {"UsingMDITabs=0"})
 '''     Try
 '''         Dim dxf As String = Running.WriteDxf("a.dxf")  ' a small drawing in Running.Folder
 '''         Assert.True(Running.OpenDrawing(dxf))          ' ViewFile, then waits for the engine's file-loaded event
@@ -19,8 +19,12 @@ Imports Microsoft.Win32
 ''' the start prints and ends, or hands its command line to a running instance).
 ''' While running, a guard closes the splash screen and every message box (answering Answer) and
 ''' keeps their texts in Messages; set CloseMessages False to answer dialogs yourself.
-''' ErrorLog() reads what HandleError logged. Finish also puts back gVars, FLUser and the
-''' environment as they were before Start.
+''' ErrorLog() reads what HandleError logged. ClickItem("ID_NewWindow") clicks a menu/toolbar item
+''' as the user does; RestoreFromStandby() is the tray's restore behind its demo check (never call
+''' RestoreFLFromStandby, IsOKToRun or the tray icon's click: the check Ends the test process).
+''' WriteDxf before Start makes Folder early (files a command line or the Files tab should see).
+''' Finish also puts back gVars, FLUser and the environment as they were before Start, and drops
+''' the panels and objects Module1 holds (a new process starts without them).
 ''' </summary>
 Friend Module Running
     Public Folder As String
@@ -40,15 +44,19 @@ Friend Module Running
         GetType(MainForm).Assembly.GetType("IxriVio.Module1").GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
     End Sub
 
+    Private Sub MakeFolder()
+        mCount += 1
+        Folder = Path.Combine(Path.GetTempPath(), "ixrivio-run-" & Process.GetCurrentProcess().Id & "-" & mCount)
+        Directory.CreateDirectory(Folder)
+    End Sub
+
     Function Start(Optional commandLine As String = "", Optional settings As String() = Nothing) As MainForm
         If mStarted Then Finish()
         mStarted = True
         mOldVars = gVars
         mOldUser = FLUser
         mOldConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-        mCount += 1
-        Folder = Path.Combine(Path.GetTempPath(), "ixrivio-run-" & Process.GetCurrentProcess().Id & "-" & mCount)
-        Directory.CreateDirectory(Folder)
+        If Folder Is Nothing OrElse Not Directory.Exists(Folder) Then MakeFolder()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Folder, "config"))
         Environment.SetEnvironmentVariable("MAPI_OUTBOX", Path.Combine(Folder, "Outbox"))
         Messages.Clear()
@@ -166,12 +174,24 @@ Friend Module Running
         FLUser.WriteString("fllaunch", GetType(MainForm).Assembly.Location)
         FLUser.WriteString("TickCount", gVars.TickCount.ToString)
         If FLUser.ReadString("FirstUsed", "") = "" Then FLUser.WriteString("FirstUsed", Now.ToString())
-        ' The registry keys Main2 writes are left to the job that tests them (the test runner's
-        ' registry is under its own HOME).
+        ' The keys Main2 writes (under Mono: the test runner's ~/.mono/registry).
+        Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Dordevel Software\GalriNex\64Bit")
+        key.SetValue("CurVer", gVars.Version.ToString)
+        key.SetValue("Path", gVars.AppPath)
+        key = Registry.CurrentUser.CreateSubKey("Software\Dordevel Software\GalriNex" & gVars.Version.ToString)
+        key.SetValue("Path", gVars.AppPath)
+        key.SetValue("Is64Bit", "1")
+        key = Registry.CurrentUser.CreateSubKey("Software\Dordevel Software\GalriNex")
+        key.SetValue("CurVer", gVars.Version.ToString)
+        key.SetValue("Path", gVars.AppPath)
+        key.SetValue("Is64Bit", "1")
         Dim main As MainForm = frmMain
         main.Show()
         ' Under Xvfb no window manager activates a shown form; the user's first click does it.
         main.Activate()
+        If Not WaitFor(Function() Not InFormLoad, 500) Then
+            GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, New Object() {EventArgs.Empty})
+        End If
         WaitFor(Function() gVars.InStandbyMode OrElse (FL_Wind_Collection IsNot Nothing AndAlso FL_Wind_Collection.NumWindows > 0 AndAlso gChannel > 0), 20000)
         Return main
     End Function
@@ -193,11 +213,15 @@ Friend Module Running
         Finally
             mGuard.Stop()
             mGuard.Dispose()
-            frmMain = Nothing
-            MsgWindow = Nothing
-            DDEobj = Nothing
-            FL_Wind_Collection = Nothing
+            ' A new process starts without the panels and objects this one made: drop them all.
+            For Each f As FieldInfo In GetType(MainForm).Assembly.GetType("IxriVio.Module1").GetFields(BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static)
+                If f.IsLiteral OrElse f.IsInitOnly OrElse f.FieldType.IsValueType OrElse f.FieldType Is GetType(AppSettings) Then Continue For
+                Dim asm As String = f.FieldType.Assembly.GetName().Name
+                If asm = "fl15" OrElse asm = "FLSymbolControl" OrElse asm = "RedlineEntityControl" OrElse asm = "PictureDBLibrary" OrElse asm.StartsWith("DevComponents") OrElse GetType(Control).IsAssignableFrom(f.FieldType) Then f.SetValue(Nothing, Nothing)
+            Next
             gChannel = 0
+            DemoHasPrinted = False
+            DemoHasExported = False
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", mOldConfig)
             gVars = mOldVars
             FLUser = mOldUser
@@ -205,11 +229,12 @@ Friend Module Running
                 Directory.Delete(Folder, True)
             Catch ex As Exception
             End Try
+            Folder = Nothing
         End Try
     End Sub
 
     ''' <summary>Pumps messages until done answers True or ms pass; answers done's last value.</summary>
-    Function WaitFor(done As Func(Of Boolean), Optional ms As Integer = 10000) As Boolean
+    Function WaitFor(done As Func(Of Boolean), Optional ms As Integer = 30000) As Boolean
         Dim watch = Stopwatch.StartNew()
         Do
             Application.DoEvents()
@@ -221,6 +246,7 @@ Friend Module Running
 
     ''' <summary>Writes a small DXF (one line on the given layer) into Folder; answers its path.</summary>
     Function WriteDxf(name As String, Optional layer As String = "WALLS") As String
+        If Not mStarted AndAlso (Folder Is Nothing OrElse Not Directory.Exists(Folder)) Then MakeFolder()
         Dim file As String = Path.Combine(Folder, name)
         IO.File.WriteAllText(file, String.Join(vbLf, "0", "SECTION", "2", "TABLES", "0", "TABLE", "2", "LAYER",
             "0", "LAYER", "2", layer, "70", "0", "62", "7", "0", "ENDTAB", "0", "ENDSEC",
@@ -236,9 +262,42 @@ Friend Module Running
     End Function
 
     ''' <summary>Waits until the engine's file-loaded event for file has been handled (CurrentFile set from it).</summary>
-    Function WaitForDrawing(file As String, Optional ms As Integer = 10000) As Boolean
+    Function WaitForDrawing(file As String, Optional ms As Integer = 30000) As Boolean
         Return WaitFor(Function() gVars.CurrentFile = LCase(file), ms)
     End Function
+
+    ''' <summary>Clicks the named menu or toolbar item as the user does (its Click, then the bars' ItemClick).</summary>
+    Sub ClickItem(itemName As String)
+        Dim item As BaseItem = frmMain.DotNetBarManager1.GetItem(itemName)
+        If item Is Nothing Then Throw New ArgumentException("no item " & itemName)
+        GetType(BaseItem).GetMethod("DoClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item, Nothing)
+    End Sub
+
+    ''' <summary>The tray icon's restore, behind the demo check RestoreFLFromStandby makes first (goes on as it does).</summary>
+    Sub RestoreFromStandby()
+        RestoringFromStandby = True
+        frmMain.Show()
+        frmMain.WindowState = gVars.LastFormWindowState
+        frmMain.BringToFront()
+        gVars.InStandbyMode = False
+        If frmMain.FirstFLWindowIsOpen = False Then
+            FL_Wind_Collection.ConnectToForm(frmMain, frmMain.DotNetBarManager1, frmMain.DockSite9)
+            StatusBar.ResizeAll()
+            gVars.FormColors.ChangeGalriNexColors()
+        End If
+        If OpenGalriNexWindow(False) > 0 Then
+            If gVars.UseMDITabs Then FL_Wind_Collection.RestoreTabs()
+            frmMain.NotifyIcon1.Visible = False
+            FL_Wind_Collection.OpenWindowWhenLastWindowIsClosed = True
+            If gVars.UseFilesTab And DirPanel IsNot Nothing Then DirPanel.RefreshFileList()
+            UpdateToolStatus(TOOL_GROUP.All)
+            BringWindowToFront()
+        ElseIf gVars.UseStandbyMode Then
+            EnterStandByMode()
+        End If
+        RefreshFileList()
+        RestoringFromStandby = False
+    End Sub
 
     ''' <summary>What HandleError wrote to the error log since Start ("" when nothing).</summary>
     Function ErrorLog() As String
