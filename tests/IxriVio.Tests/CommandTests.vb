@@ -467,6 +467,35 @@ Public Class CommandTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SearchForFilesListsWhatTheSearchThreadFinds()
+        Program()
+        Dim dir As String = SubFolder("find")
+        Directory.CreateDirectory(Path.Combine(dir, "sub"))
+        File.WriteAllText(Path.Combine(dir, "a.dxf"), "")
+        File.WriteAllText(Path.Combine(dir, "sub", "b.dxf"), "")
+        File.WriteAllText(Path.Combine(dir, "c.txt"), "")
+        DirPanel.CurrentPath = dir
+        Dim status As String = Nothing, names As String() = Nothing
+        Dim form = Function() Shown(Of SearchForFilesForm)()
+        Answering(Sub() Click("ID_SearchForFile"),
+            Modal(Of SearchForFilesForm)(
+                Sub(f)
+                    ' The window manager's activation, which a display without one never gives.
+                    GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {EventArgs.Empty})
+                    f.txtFilePattern.Text = "*.dxf"
+                    f.btnSearch.PerformClick()
+                End Sub),
+            Upon(Function() form().LabelItem1.Text.StartsWith("Found"),
+                Sub()
+                    status = form().LabelItem1.Text
+                    names = form().ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).OrderBy(Function(n) n).ToArray()
+                    form().DialogResult = DialogResult.Cancel
+                End Sub))
+        Assert.Equal("Found 2 files.", status)
+        Assert.Equal(New String() {"a.dxf", "b.dxf"}, names)
+    End Sub
+
 End Class
 
 ''' <summary>Rules the dialogs apply, met on the commands' paths.</summary>

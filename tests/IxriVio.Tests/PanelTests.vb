@@ -608,4 +608,33 @@ Public Class PanelTests
         Assert.Equal("Zoom Out", items.First(Function(i) i.Command = back.SingleCommand).DisplayStr)
     End Sub
 
+    Private Declare Function SetLinkData Lib "flengine.dll" (ByVal Channel As Integer, ByVal LinkHandle As Integer, ByVal DataType As Integer, ByVal DataString As String) As Integer
+
+    <Fact>
+    Public Sub LinkRollOverShowsTheLinkedDrawingsThumbnailAndHidesItOnRollOff()
+        Start(, {"Link_DisplayOnRollover=1"})
+        Try
+            Dim dir As String = MakeFolder("roll", "b.dxf")
+            Dim key As String = LCase(dir) & "\"
+            Catalog(key, "b.dxf")
+            Assert.True(Running.OpenDrawing(Running.WriteDxf("a.dxf")))
+            ' A link drawn on the drawing, pointing at the catalogued one.
+            Assert.Equal(1, SendFLCommand(gChannel, 105))
+            Assert.Equal(1, SetLinkData(gChannel, GetLinkHandle(gChannel), 6, key & "b.dxf"))
+
+            ' What the engine reports when the cursor rolls over the link, then off it.
+            FL_Event_Handler(gChannel, 33, IntPtr.Zero)
+            Assert.NotNull(LinkRollOverObj)
+            Dim box As PictureBox = Field(Of PictureBox)(LinkRollOverObj, "mPreviewPanel")
+            Assert.True(box.Visible)
+            Assert.Equal(New Size(150, 112), box.Image.Size)
+            Assert.Same(FL_Wind_Collection.GetParentPanelForThisWindow(gChannel), box.Parent)
+            FL_Event_Handler(gChannel, 34, IntPtr.Zero)
+            Assert.False(box.Visible)
+            Assert.Equal("", Running.ErrorLog())
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
 End Class
