@@ -72,6 +72,39 @@ void to_unix(char *dst, const char *src, size_t n)
 int file_exists(const char *p) { char u[1024]; struct stat sb; to_unix(u, p, sizeof u); return u[0] && stat(u, &sb) == 0 && S_ISREG(sb.st_mode); }
 static long file_size(const char *p) { char u[1024]; struct stat sb; to_unix(u, p, sizeof u); return stat(u, &sb) == 0 ? (long)sb.st_size : -1; }
 
+/* A drawing named by an ftp://[user[:password]@]host[:port]/path address is fetched, through the wininet
+   stand-in beside this library, into a local copy under $TMPDIR that the calls then read. */
+static void unescape(char *s) { char *o = s; for (; *s; s++) { unsigned v; if (*s == '%' && sscanf(s + 1, "%2x", &v) == 1) { *o++ = (char)v; s += 2; } else *o++ = *s; } *o = 0; }
+static const char *local_of(const char *name, char *out, size_t n)
+{
+    if (strncasecmp(S(name), "ftp://", 6)) return name;
+    char auth[512] = "", host[256] = "", path[1024] = "/", user[256] = "", pass[256] = "";
+    const char *a = name + 6, *sl = strchr(a, '/'), *at;
+    if (sl) snprintf(path, sizeof path, "%s", sl); else sl = a + strlen(a);
+    snprintf(auth, sizeof auth, "%.*s", (int)(sl - a), a);
+    at = strrchr(auth, '@');
+    if (at) { sscanf(auth, "%255[^:@]:%255[^@]", user, pass); snprintf(host, sizeof host, "%s", at + 1); } else snprintf(host, sizeof host, "%s", auth);
+    int port = 0; char *colon = strchr(host, ':'); if (colon) { *colon = 0; port = atoi(colon + 1); }
+    unescape(user); unescape(pass); unescape(path);
+    const char *tmp = getenv("TMPDIR"); char dir[1024];
+    snprintf(dir, sizeof dir, "%s/flengine-ftp-%d", tmp && *tmp ? tmp : "/tmp", (int)getpid()); mkdir(dir, 0700);
+    snprintf(out, n, "%s/%s", dir, strrchr(path, '/') + 1); unlink(out);
+    Dl_info di; void *w = NULL;
+    if (dladdr((void *)local_of, &di) && di.dli_fname) {
+        char lib[1024]; snprintf(lib, sizeof lib, "%s", di.dli_fname); char *e = strrchr(lib, '/');
+        snprintf(e ? e + 1 : lib, sizeof lib - (e ? (size_t)(e + 1 - lib) : 0), "libwininet.so"); w = dlopen(lib, RTLD_NOW);
+    }
+    if (!w) return out;
+    intptr_t (*iopen)(const char *, int, const char *, const char *, int) = dlsym(w, "InternetOpenA");
+    intptr_t (*iconn)(intptr_t, const char *, int, const char *, const char *, int, int, intptr_t) = dlsym(w, "InternetConnectA");
+    int (*iget)(intptr_t, const char *, const char *, int, int, int, intptr_t) = dlsym(w, "FtpGetFileA");
+    int (*iclose)(intptr_t) = dlsym(w, "InternetCloseHandle");
+    intptr_t hs = iopen("flengine", 0, NULL, NULL, 0), hc = hs ? iconn(hs, host, port, user, pass, 1, 0, 0) : 0;
+    if (hc) { iget(hc, path, out, 0, 0, 0, 0); iclose(hc); }
+    if (hs) iclose(hs);
+    return out;
+}
+
 void now_str(char *buf, size_t n) { time_t t = time(NULL); strftime(buf, n, "%Y-%m-%d %H:%M:%S", localtime(&t)); }
 
 void raise_ev(int ch, int ev, intptr_t data)
@@ -290,6 +323,7 @@ static int is_raster(int t) { return t >= 11 && t != 19 && t != 20 && t != 26 &&
 
 EXPORT int IdentifyFileType(const char *FileName)
 {
+    char lb[1024]; FileName = local_of(FileName, lb, sizeof lb);
     long sz = file_size(FileName);
     if (sz < 0) return 0;
     if (sz == 0) return -1;
@@ -377,11 +411,12 @@ static int draw_file(int Channel, const char *FileName, int temp)
         dwg_free(&c->d); red_reset(c); c->file[0] = 0; c->ftype = 0; view_set(c, 0, 0, 100, 100, 0); c->nzs = 0;
         return 0;
     }
-    if (!file_exists(FileName)) return -2;
+    char lb[1024]; const char *local = local_of(FileName, lb, sizeof lb);
+    if (!file_exists(local)) return -2;
     dwg_free(&c->d); red_reset(c);
     snprintf(c->file, sizeof c->file, "%s", FileName);
-    c->ftype = IdentifyFileType(FileName); c->temp = temp; c->page = 1; strcpy(c->layout, "Model");
-    if (c->ftype == 5 && dwg_parse(FileName, &c->d)) { }
+    c->ftype = IdentifyFileType(local); c->temp = temp; c->page = 1; strcpy(c->layout, "Model");
+    if (c->ftype == 5 && dwg_parse(local, &c->d)) { }
     else { c->d.layouts = calloc(1, 128); strcpy(c->d.layouts[0], "Model"); c->d.nlayouts = 1; c->d.ex1 = 0; c->d.ey1 = 0; c->d.ex2 = 100; c->d.ey2 = 100; }
     c->nzs = 0; view_set(c, c->d.ex1, c->d.ey1, c->d.ex2, c->d.ey2, 0);
     c->ent_cur = c->txt_cur = c->ins_cur = -1; c->attr_cur = -1;

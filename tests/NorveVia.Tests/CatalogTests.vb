@@ -241,7 +241,7 @@ Public Class CatalogTests
 
     ' Job 6
     <Fact>
-    Public Sub AnFtpFolderIsListedOverFtpWithTheLoginItCarries()
+    Public Sub AnFtpFolderIsListedAndCataloguedOverFtpWithTheLoginItCarries()
         NoCatalog()
         Dim root = NewFolder("ftproot")
         WriteDxf(root & "/drawings/a.dxf", {"A"})
@@ -260,6 +260,9 @@ Public Class CatalogTests
         Dim records = FolderRecords()
         Assert.Equal(7, records(folder).Settings)
         Assert.Equal(1, records(folder & "/sub").Settings)
+        Dim text As String = Nothing
+        Assert.NotNull(Thumbnail(folder & "/sub/b.dxf", text))
+        Assert.Equal(" B ", text)
     End Sub
 
     <Fact>
