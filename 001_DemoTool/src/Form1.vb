@@ -76,7 +76,7 @@ Public Class Form1
 
     Private Sub lblReviewSlideShow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblReviewSlideShow.Click
         If File.Exists(AppPath & "\galrinex.exe") Then
-            Process.Start(AppPath & "\galrinex.exe")
+            Process.Start(Path.Combine(AppPath, "galrinex.exe"))
         Else
             MsgBox("Could not find GalriNex.exe!")
         End If
@@ -84,7 +84,7 @@ Public Class Form1
 
     Private Sub lblActiveX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblActiveX.Click
         If File.Exists(AppPath & "\ActiveX32.exe") Then
-            Process.Start(AppPath & "\ActiveX32.exe")
+            Process.Start(Path.Combine(AppPath, "ActiveX32.exe"))
         Else
             MsgBox("Could not find ActiveX32.exe!")
         End If
@@ -92,7 +92,7 @@ Public Class Form1
     Private Sub lblGalriNexAssociationTool_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblGalriNexAssociationTool.Click
         ' FLAssocTool is chosen in Form1_Load according to the detected install.
         If File.Exists(AppPath & "\" & FLAssocTool) Then
-            Process.Start(AppPath & "\" & FLAssocTool)
+            Process.Start(Path.Combine(AppPath, FLAssocTool))
         Else
             MsgBox("Could not find " & FLAssocTool & "!")
         End If

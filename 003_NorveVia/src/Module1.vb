@@ -500,8 +500,10 @@ Module Module1
             Dim ExecutingAssemblyFile As String = System.Reflection.Assembly.GetExecutingAssembly().Location
             Dim index As Integer = InStr(CommandLineStr, ExecutingAssemblyFile)
             If index > 0 Then
+                ' InStr counts from 1 and IndexOf from 0: the first character after the path is at
+                ' index - 1 (the closing quote where the path is quoted, else the space).
                 index += ExecutingAssemblyFile.Length
-                index = CommandLineStr.IndexOf(" ", index)
+                index = CommandLineStr.IndexOf(" ", index - 1)
                 If index > 0 Then
                     retstr = CommandLineStr.Substring(index + 1)
                 End If

@@ -1429,7 +1429,7 @@ Public Class FLBitmapClass
                 CmdLineParams = CmdLineParams & "|/debug"
             End If
 
-            Dim AppPath As String = IO.Path.GetDirectoryName(Application.ExecutablePath) & "\" & m.CreateBitmapEXE
+            Dim AppPath As String = IO.Path.Combine(IO.Path.GetDirectoryName(Application.ExecutablePath), m.CreateBitmapEXE)
 
             If IO.File.Exists(AppPath) Then
                 System.Diagnostics.Process.Start(AppPath, CmdLineParams)
@@ -1479,7 +1479,7 @@ Public Class FLBitmapClass
             If IsDebug Then
                 CmdLineParams = CmdLineParams & "|/debug"
             End If
-            Dim AppPath As String = IO.Path.GetDirectoryName(Application.ExecutablePath) & "\" & m.CreateBitmapEXE
+            Dim AppPath As String = IO.Path.Combine(IO.Path.GetDirectoryName(Application.ExecutablePath), m.CreateBitmapEXE)
 
 
             If IO.File.Exists(AppPath) Then

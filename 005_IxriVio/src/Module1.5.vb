@@ -388,7 +388,7 @@ Partial Module Module1
                     ' An empty entity string is skipped, but the loop still advances to the next
                     ' entity.
                     If EntStr.ToString <> "" Then
-                        SetRedEntityProperties(gChannel, EntStr.ToString, 15, SymbolName, 0)
+                        SetRedEntityProperties(gChannel, EntStr.ToString, 22, SymbolName, 0)
                     End If
 
                     GetNextSelEntity(gChannel, EntStr, 0)

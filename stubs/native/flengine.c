@@ -12,6 +12,8 @@
 #include <dlfcn.h>
 #include <unistd.h>
 #include <sys/stat.h>
+#include <sys/mman.h>
+#include <malloc.h>
 
 Shared *G;
 Chan *C;
@@ -839,12 +841,24 @@ EXPORT int GetDwgBitMap(int Channel, intptr_t *hBitmap)
     intptr_t b = blank_bitmap(c->w > 0 ? c->w : 640, c->h > 0 ? c->h : 480, bg_argb(c));
     if (hBitmap) *hBitmap = b; return b ? 1 : 0;
 }
+/* GetDwgThumbNail's callers take its bitmap as a 32-bit handle, as Windows' GDI handles are. The libgdiplus
+   object is handed out as a copy placed below 2 GB behind a header (mark, the object, the copy's size), which
+   gdi32's DeleteObject stand-in recognises and frees with the object. */
+static intptr_t low_handle(intptr_t b)
+{
+    if (!b) return 0;
+    size_t n = malloc_usable_size((void *)b);
+    char *m = mmap(NULL, n + 32, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
+    if (m == MAP_FAILED) return 0;
+    memcpy(m, "FLLOWBMP", 8); memcpy(m + 8, &b, sizeof b); memcpy(m + 16, &n, sizeof n); memcpy(m + 32, (void *)b, n);
+    return (intptr_t)(m + 32);
+}
 EXPORT intptr_t GetDwgThumbNail(const char *DrawingFileName, const char *BitmapFileName)
 {
     if (!file_exists(DrawingFileName)) return 0;
     intptr_t b = blank_bitmap(160, 120, 0xFFFFFFFF);
     if (b && BitmapFileName && *BitmapFileName) save_bitmap(b, BitmapFileName);
-    return b;
+    return low_handle(b);
 }
 
 /* ---------- print and export ---------- */

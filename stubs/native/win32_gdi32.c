@@ -1,8 +1,10 @@
-/* Stand-in for gdi32.dll (Windows): DeleteObject frees the bitmaps that the engine stand-in hands out (libgdiplus GpBitmap handles); GetStockObject. */
+/* Stand-in for gdi32.dll (Windows): DeleteObject frees the bitmaps that the engine stand-in hands out (libgdiplus GpBitmap handles, or their copies below 2 GB); GetStockObject. */
 #include <stdint.h>
 #include <dlfcn.h>
 #include <errno.h>
 #include <stddef.h>
+#include <string.h>
+#include <sys/mman.h>
 
 #define EXPORT __attribute__((visibility("default")))
 
@@ -17,6 +19,12 @@ EXPORT int DeleteObject(void *obj)
     if (!dispose) {
         void *g = dlopen("libgdiplus.so.0", RTLD_LAZY);
         if (g) dispose = (int (*)(void *))dlsym(g, "GdipDisposeImage");
+    }
+    /* a bitmap the engine handed out below 2 GB (see low_handle in flengine.c): its object, then the copy */
+    char *m = (char *)obj - 32;
+    if ((uintptr_t)obj < 0x80000000u && (uintptr_t)obj > 4096 + 32 && !memcmp(m, "FLLOWBMP", 8)) {
+        void *b; size_t n; memcpy(&b, m + 8, sizeof b); memcpy(&n, m + 16, sizeof n);
+        int ok = dispose && dispose(b) == 0; munmap(m, n + 32); return ok;
     }
     return dispose && dispose(obj) == 0;
 }

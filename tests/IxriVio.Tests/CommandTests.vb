@@ -43,6 +43,7 @@ Friend Module CommandHelp
     End Sub
 
     Private Declare Unicode Function FindFirstTagTypeAndName Lib "flengine.dll" Alias "FindFirstTagTypeAndNameW" (ByVal Channel As Integer, ByVal Tag As StringBuilder, ByVal EntityType As StringBuilder, ByVal EntityName As StringBuilder) As Integer
+    Declare Unicode Function SelectRedlineEntitiesByTag Lib "flengine.dll" Alias "SelectRedlineEntitiesByTagW" (ByVal Channel As Integer, ByVal Tags As String, ByVal SelectFlag As Integer) As Integer
 
     ''' <summary>How many redline entities the engine holds for the window.</summary>
     Function RedlineCount() As Integer

@@ -409,8 +409,16 @@ Public Class PanelTests
             Assert.NotNull(PreviewObj)
             Assert.Equal("The catalog database does not exist!", Field(Of Label)(PreviewObj, "mlblCatalogHeader").Text)
 
-            ' Catalog This Folder: a task for the folder, and the catalogue program started for it.
-            Field(Of ButtonX)(PreviewObj, "mbtnCatalogFolder").PerformClick()
+            ' Catalog This Folder: a task for the folder, and the catalogue program started for it from
+            ' beside the viewer; with no licence record here it stops at its check.
+            ExePath.Set_(Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "bin", "fl15.exe")))
+            Try
+                Field(Of ButtonX)(PreviewObj, "mbtnCatalogFolder").PerformClick()
+            Finally
+                ExePath.Restore(Environment.GetCommandLineArgs())
+            End Try
+            Assert.Empty(Running.Messages)
+            Assert.True(Running.WaitFor(Function() Directory.GetFiles(Running.Folder, "NorveVia_Error.log", SearchOption.AllDirectories).Any(Function(f) File.ReadAllText(f).Contains("not a proper installation"))))
             Dim key As String = LCase(dir) & "\"
             Assert.Equal(key, PreviewObj.CatalogTaskFolder(1))
             Assert.Equal(key, PreviewObj.CurrentFolder)
@@ -430,6 +438,31 @@ Public Class PanelTests
             Assert.Equal(New String() {key & "a.dxf", key & "b.dxf"}, pictures.Select(Function(p) p.FileName).ToArray())
             Assert.Equal("", PreviewObj.CatalogTaskFolder(1))
             Assert.Equal("", Running.ErrorLog())
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PreviewWindowStepsThroughTheFilesTabWithF11AndF12()
+        Start()
+        Try
+            Dim dir As String = MakeFolder("step", "a.dxf", "b.dxf", "c.dxf")
+            ShowTab("tbFiles")
+            DirPanel.CurrentPath = dir
+            DirPanel.SelectedIndex = 0
+            Run(DirPanel, "PreviewMenu_Clicked", Nothing, EventArgs.Empty)
+            Assert.True(ThumbNailObj.IsVisible)
+            Assert.True(Field(Of Boolean)(ThumbNailObj, "mIsRealBitmap"))
+            Dim window As DummyForm = Field(Of DummyForm)(ThumbNailObj, "mPrevForm")
+            Dim steps As New List(Of String)
+            For Each key In {Keys.F12, Keys.F12, Keys.F12, Keys.F11}
+                Run(window, "OnKeyDown", New KeyEventArgs(key))
+                steps.Add(Path.GetFileName(ThumbNailObj.CurrentFile))
+            Next
+            ' F12 stops on the last file.
+            Assert.Equal(New String() {"b.dxf", "c.dxf", "c.dxf", "b.dxf"}, steps.ToArray())
+            Assert.Equal(dir & "b.dxf", DirPanel.FullPath)
         Finally
             Running.Finish()
         End Try
@@ -552,12 +585,31 @@ Public Class PanelTests
             SendFLCommand(gChannel, 94, 0)   ' a redline line, as drawn
             ShowTab("tbRedlineEntities")
             Assert.NotNull(RedlineEntitiesObj)
-            Dim entities As ListView = Field(Of ListView)(RedlineEntitiesObj, "lstEntities")
-            Assert.True(Running.WaitFor(Function() entities.Items.Count = 1))
+            ' The list shows the entities under their layer's row; the control's table holds one row an entity.
+            Dim entities As DataTable = Field(Of DataTable)(RedlineEntitiesObj, "EntDT")
+            Assert.True(Running.WaitFor(Function() entities.Rows.Count = 1))
             ShowTab("tbSymbols")
             Assert.NotNull(SymbolObj)
             SymbolObj.RefreshSymbols(True)
-            Assert.Equal(New String() {"Pump", "Valve"}, CType(SymbolObj.GetType().GetProperty("ListView1", Any).GetValue(SymbolObj), ListView).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+            Dim symbolList = CType(SymbolObj.GetType().GetProperty("ListView1", Any).GetValue(SymbolObj), ListView)
+            Assert.Equal(New String() {"Pump", "Valve"}, symbolList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+
+            ' A double click with nothing selected inserts the symbol; a click in redline selection
+            ' mode writes it into the selected entities and leaves that mode.
+            Dim mouse = Sub(method As String, name As String)
+                            Dim r As Rectangle = symbolList.Items(name).Bounds
+                            symbolList.GetType().GetMethod(method, Any).Invoke(symbolList, {New MouseEventArgs(MouseButtons.Left, 1, r.Left + r.Width \ 2, r.Top + r.Height \ 2, 0)})
+                        End Sub
+            mouse("OnMouseDoubleClick", "Valve")
+            Assert.True(Running.WaitFor(Function() entities.Rows.Count = 2))
+            Assert.Equal("Valve", entities.Rows(1)("SymbolName"))
+            Dim tag As String = CStr(entities.Rows(1)("Handle")), symbol As New System.Text.StringBuilder(256)
+            SelectRedlineEntitiesByTag(gChannel, tag, 1)
+            SendFLCommand(gChannel, 215, 0)
+            mouse("OnMouseClick", "Pump")
+            GetRedEntityProperties(gChannel, tag, 22, symbol)
+            Assert.Equal("Pump", symbol.ToString)
+            Assert.Equal(0, GetFLStatus(gChannel, 89))
 
         Finally
             Running.Finish()
