@@ -25,8 +25,12 @@ Namespace DevComponents.DotNetBar
 
         Private Sub Init()
             mCombo = New Controls.ComboBoxEx With {.Width = 100, .DropDownStyle = ComboBoxStyle.DropDownList}
-            AddHandler mCombo.SelectedIndexChanged, Sub(s, e) RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
-            AddHandler mCombo.SelectionChangeCommitted, Sub(s, e) DoClick()
+            ' A new selection, the user's or the code's, is also a click on the item (the host's
+            ' ItemClick handler applies it; the host guards its own programmatic selections).
+            AddHandler mCombo.SelectedIndexChanged, Sub(s, e)
+                                                        RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
+                                                        DoClick()
+                                                    End Sub
             AddHandler mCombo.TextChanged, Sub(s, e)
                                                Dim mgr = GetOwner()
                                                If mgr IsNot Nothing Then mgr.RaiseItemTextChanged(Me)

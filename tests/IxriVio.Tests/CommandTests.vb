@@ -44,6 +44,19 @@ Friend Module CommandHelp
 
     Private Declare Unicode Function FindFirstTagTypeAndName Lib "flengine.dll" Alias "FindFirstTagTypeAndNameW" (ByVal Channel As Integer, ByVal Tag As StringBuilder, ByVal EntityType As StringBuilder, ByVal EntityName As StringBuilder) As Integer
     Declare Unicode Function SelectRedlineEntitiesByTag Lib "flengine.dll" Alias "SelectRedlineEntitiesByTagW" (ByVal Channel As Integer, ByVal Tags As String, ByVal SelectFlag As Integer) As Integer
+    Private Declare Unicode Function CreateRedLayer Lib "flengine.dll" Alias "CreateRedLayerW" (ByVal Channel As Integer, ByVal LayerName As String, ByVal VisibleFlag As Integer, ByVal Color As Integer) As Integer
+
+    ''' <summary>A redline layer added to the open drawing, as the layer tools add one.</summary>
+    Sub AddRedLayer(name As String)
+        CreateRedLayer(gChannel, name, 1, 3)
+    End Sub
+
+    ''' <summary>A property of the next entity drawn ("") or of the selected ones ("-1").</summary>
+    Function RedProperty(handle As String, index As Integer) As String
+        Dim sb As New StringBuilder(256)
+        GetRedEntityProperties(gChannel, handle, index, sb)
+        Return sb.ToString
+    End Function
 
     ''' <summary>How many redline entities the engine holds for the window.</summary>
     Function RedlineCount() As Integer
@@ -251,6 +264,77 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub RedlineEntityToolbarSetsLayerAndColourOfTheNextEntityThenOfTheSelectedOnes()
+        Program("bar.dxf", {"RedlineEditOn=1"})
+        AddRedLayer("Review")
+        FillEntityToobarInfo()
+        RefreshRedlineEntityToolBar()
+        Dim layer As ComboBoxItem = CType(frmMain.DotNetBarManager1.GetItem("ID_RE_Layer"), ComboBoxItem)
+        Dim colour As ComboBoxItem = CType(frmMain.DotNetBarManager1.GetItem("ID_RE_Color"), ComboBoxItem)
+        Dim pick = Sub(combo As ComboBoxItem, found As Func(Of DevComponents.Editors.ComboItem, Boolean))
+                       combo.SelectedIndex = combo.Items.Cast(Of DevComponents.Editors.ComboItem)().ToList().FindIndex(Function(i) found(i))
+                   End Sub
+        pick(layer, Function(i) i.Text = "Review")
+        pick(colour, Function(i) CInt(i.Tag) = 1)
+        Assert.Equal("Review", RedProperty("", 9))
+        Assert.Equal("1", RedProperty("", 2).Trim())
+
+        ' In selection mode with an entity selected, the choice goes to that entity.
+        Click("ID_R_Box")
+        SelectRedlineEntitiesByTag(gChannel, "", 1)
+        SendFLCommand(gChannel, 215, 0)
+        Assert.Equal("Review", RedProperty("-1", 9))
+        pick(layer, Function(i) i.Text = "Default")
+        Assert.Equal("Default", RedProperty("-1", 9))
+        Assert.Equal("Review", RedProperty("", 9))
+    End Sub
+
+    <Fact>
+    Public Sub AdditionalRedlineFilesAreCreatedShownMadeCurrentRemovedAndSaved()
+        Dim dwg As String = Program("multi.dxf")
+        Dim master As String = Path.ChangeExtension(dwg, ".red"), notes As String = Nothing
+        Dim pick = Sub(f As MultiRedlineForm, index As Integer, button As ButtonX)
+                       f.ListView1.SelectedItems.Clear()
+                       f.ListView1.Items(index).Selected = True
+                       button.PerformClick()
+                   End Sub
+        Dim visible, current As New List(Of Integer)
+        Answering(Sub() Click("ID_AdditionalRedlineFiles"),
+            Modal(Of MultiRedlineForm)(
+                Sub(f)
+                    Assert.Equal(1, f.ListView1.Items.Count)
+                    ' New opens its own dialog: clicked once this step has returned.
+                    f.BeginInvoke(New Action(Sub() f.btnNew.PerformClick()))
+                End Sub),
+            Modal(Of MultiRedAddForm)(
+                Sub(a)
+                    Assert.Equal(Path.GetDirectoryName(dwg), a.txtPath.Text)
+                    a.txtFileName.Text = "notes"
+                    a.btnOK.PerformClick()
+                End Sub),
+            Upon(Function() Shown(Of MultiRedlineForm)().ListView1.Items.Count = 2,
+                Sub()
+                    Dim f = Shown(Of MultiRedlineForm)()
+                    notes = f.txtCurrentFile.Text
+                    pick(f, 1, f.btnInvisible)
+                    visible.Add(GetRedlineFileStatus(gChannel, notes, 1, ""))
+                    pick(f, 1, f.btnVisible)
+                    visible.Add(GetRedlineFileStatus(gChannel, notes, 1, ""))
+                    pick(f, 0, f.btnMakeCurrent)
+                    current.Add(GetRedlineFileStatus(gChannel, master, 2, ""))
+                    current.Add(GetRedlineFileStatus(gChannel, notes, 2, ""))
+                    pick(f, 1, f.btnRemove)
+                    Assert.Equal(1, f.ListView1.Items.Count)
+                    f.btnSave.PerformClick()
+                End Sub))
+        Assert.Equal(Path.Combine(Path.GetDirectoryName(dwg), "notes.red"), notes.Replace("\", "/"))
+        Assert.True(File.Exists(notes.Replace("\", "/")), "the new redline file is created")
+        Assert.Equal({0, 1}, visible.ToArray())
+        Assert.Equal({1, 0}, current.ToArray())
+        Assert.Equal({master & "|1|1"}, File.ReadAllLines(Path.ChangeExtension(dwg, ".rrf")))
+    End Sub
+
+    <Fact>
     Public Sub LinkCommandsTurnLinkingOnDrawALinkAndDeleteTheLinkFile()
         Program("link.dxf")
         ' Links are shown from the start: the command turns them off, then on.
@@ -394,6 +478,102 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub OptionsSubDialogsSetABackgroundExceptionStampFontRightClickMenuAndWriteATemplate()
+        Program("sub.dxf")
+        Dim template As String = SubFolder("template")
+        Dim options = Function() Shown(Of OptionsForm)()
+        ' The buttons sit on tabs not shown: their clicks are raised, after this step has returned.
+        Dim later = Sub(button As String)
+                        Dim b As Button = Ctl(Of Button)(options(), button)
+                        options().BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(b, {EventArgs.Empty})))
+                    End Sub
+        Dim activate = Sub(f As Form) GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {EventArgs.Empty})
+        Dim picked As BG_COLOR_ITEM = Nothing, background As String = Nothing, stampFont As String = Nothing, menu As Integer() = Nothing
+        Assert.True(Answering(Sub() Click("mOptionsDlg"),
+            Modal(Of OptionsForm)(Sub(o) later("btnBGExeptions")),
+            Modal(Of BackgroundColorForm)(Sub(b) b.BeginInvoke(New Action(AddressOf b.btnAdd.PerformClick))),
+            Modal(Of AddBackgroundExceptionForm)(
+                Sub(x)
+                    activate(x)
+                    x.txtExtension.Text = "dxf"
+                    x.cboBackgroundColor.SelectedIndex = 2
+                    picked = CType(x.cboBackgroundColor.SelectedItem, BG_COLOR_ITEM)
+                    x.btnOK.PerformClick()
+                End Sub),
+            Upon(Function() Shown(Of BackgroundColorForm)().ListBox1.Items.Count = 1, Sub() Shown(Of BackgroundColorForm)().btnOK.PerformClick()),
+            Upon(Function() Shown(Of BackgroundColorForm)() Is Nothing,
+                Sub()
+                    background = Config(64)
+                    Ctl(Of ComboBox)(options(), "cboStampPosition").SelectedIndex = 0
+                    later("btnStampFont")
+                End Sub),
+            Modal(Of FontSelectionForm)(
+                Sub(f)
+                    f.lstFont.SelectedIndex = 0
+                    f.btnOK.PerformClick()
+                End Sub),
+            Upon(Function() Shown(Of FontSelectionForm)() Is Nothing,
+                Sub()
+                    stampFont = Ctl(Of TextBox)(options(), "txtStampFont").Text
+                    Ctl(Of CheckBox)(options(), "chkRightClickMenu").Checked = True
+                    later("btnConfigureRightClick")
+                End Sub),
+            Modal(Of RightClickForm)(
+                Sub(r)
+                    activate(r)
+                    r.btnResoreDefaults.PerformClick()
+                    r.lstSelected.SelectedIndex = 0
+                    r.btnRemove.PerformClick()
+                    menu = r.lstSelected.Items.Cast(Of FLContextMenuItem)().Select(Function(i) i.CommandIndex).ToArray()
+                    r.btnOK.PerformClick()
+                End Sub),
+            Upon(Function() Shown(Of RightClickForm)() Is Nothing, Sub() later("btnCreateUserSettingsTemplate")),
+            Modal(Of CreateUserSettingsTemplateForm)(
+                Sub(t)
+                    t.txtPath.Text = template
+                    t.btnCreateFile.PerformClick()
+                End Sub),
+            Upon(Function() Shown(Of CreateUserSettingsTemplateForm)() Is Nothing, Sub() Ctl(Of Button)(options(), "btnSave").PerformClick())))
+
+        ' The drawing's type had its own background at once, and the exception is kept.
+        Dim rgb As String = picked.Color.R & "," & picked.Color.G & "," & picked.Color.B
+        Assert.Equal(rgb, background)
+        Assert.Equal(".DXF=" & rgb, FLUser.ReadString("BG_EXT1", ""))
+        Assert.Equal(FontFamily.Families.Select(Function(f) f.Name).OrderBy(Function(n) n, StringComparer.CurrentCulture).First(), stampFont)
+        Assert.Equal(RightClickContextObj.DefaultToolsCollection.Where(Function(i) i > 0).Skip(1).ToArray(), menu)
+        Assert.Equal(String.Join(",", menu), FLUser.ReadString("RightClickMenu", ""))
+        Assert.Contains("Template was created.", Running.Messages)
+        Assert.True(File.Exists(Path.Combine(template, "fluser.ini")))
+    End Sub
+
+    <Fact>
+    Public Sub ThemeTintAndGlassFollowTheirCommands()
+        Program("theme.dxf")
+        Dim themes As ComboBoxItem = CType(frmMain.DotNetBarManager1.GetItem("cboThemes"), ComboBoxItem)
+        themes.SelectedIndex = 0
+        Assert.Equal(eStyle.Office2007VistaGlass, gVars.Theme)
+        Click("ID_Theme")
+        Assert.Equal(themes.Items(1).ToString, gVars.Theme.ToString)
+        Assert.Equal(gVars.Theme, frmMain.StyleManager1.ManagerStyle)
+
+        CType(frmMain.DotNetBarManager1.GetItem("SetThemeTint"), ColorPickerDropDown).SelectedColor = Color.Teal
+        Assert.Equal(Color.Teal, gVars.ThemeTint)
+        Assert.Equal(Color.Teal, frmMain.StyleManager1.ManagerColorTint)
+        Click("NoThemeTint")
+        Assert.True(gVars.ThemeTint.IsEmpty And frmMain.StyleManager1.ManagerColorTint.IsEmpty)
+
+        Dim glass As Boolean = gVars.UseWindowsGlassForForms
+        Click("mUseWin7Glass")
+        Assert.Equal(Not glass, gVars.UseWindowsGlassForForms)
+        Assert.Equal(Not glass, frmMain.EnableGlass)
+        ' A dialog opened now takes it.
+        Using g As New GoToForm
+            g.Show()
+            Assert.Equal(Not glass, g.EnableGlass)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MailSendsTheDrawingWithItsRedlineFileToTheSetRecipients()
         Dim dwg As String = Program("mail.dxf")
         Dim red As String = Path.ChangeExtension(dwg, ".red")
@@ -414,6 +594,45 @@ Public Class CommandTests
         Assert.Contains("See attached", text)
         Assert.Contains("filename=""mail.dxf""", text)
         Assert.Contains("filename=""mail.red""", text)
+    End Sub
+
+    <Fact>
+    Public Sub HelpMailsAProblemReportAndUpdatesSayThisCopyIsNoMember()
+        Site.Reset()
+        Program("help.dxf")
+        ' Report a Problem: its first dialog, then the report mailed with the drawing zipped and the logs.
+        Directory.CreateDirectory(gVars.LogFolder)
+        File.WriteAllText(Path.Combine(gVars.LogFolder, "viewer.log"), "started")
+        Dim before = Outbox()
+        Dim first = Function() Application.OpenForms.OfType(Of Office2007Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Text = "Check for Updates")
+        Assert.True(Answering(Sub() Click("mReportProblem"),
+            Upon(Function() first() IsNot Nothing,
+                Sub()
+                    Dim report = first().Controls(0).Controls.OfType(Of ButtonX)().First(Function(b) b.Text = "Updates Didn't Help...")
+                    first().BeginInvoke(New Action(AddressOf report.PerformClick))
+                End Sub),
+            Modal(Of ReportProblemForm)(
+                Sub(r)
+                    r.txtSubject.Text = "It stops"
+                    r.txtDesc.Text = "Opening the plan stops the viewer."
+                    r.chkIncludeDWG.Checked = True
+                    r.btnEmail.PerformClick()
+                End Sub)))
+        Dim sent = Outbox().Except(before).ToArray()
+        Assert.Single(sent)
+        Dim text As String = File.ReadAllText(sent(0))
+        Assert.Contains("To: <support@software-vendor.example>", text)
+        Assert.Contains("Subject: It stops", text)
+        Assert.Contains("filename=""flprob.txt""", text)
+        Assert.Matches("filename=""[^""]+\.zip""", text)
+        Assert.Contains("filename=""viewer.log""", text)
+
+        ' Updates: the site answers that this copy is no member, and the program says so.
+        Click("mUpdates")
+        Assert.Contains("not currently a member of Priority Support", String.Join("|", Running.Messages))
+        Running.Messages.Clear()
+        Click("mHelpDlg")
+        Assert.Equal({"The Help file does not exist!"}, Running.Messages.ToArray())
     End Sub
 
     <Fact>
