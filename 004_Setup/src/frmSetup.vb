@@ -566,8 +566,7 @@ Public Class frmSetup
                 Case "pnlFinish"
                     Dim strAutoRunEXE As String
 
-                    ' A non-empty AutoRunEXE is started whatever chkRunNow says. Paths are joined
-                    ' directly, so InstallToPath must end in a backslash.
+                    ' A non-empty AutoRunEXE is started whatever chkRunNow says.
                     strAutoRunEXE = INF.AutoRunEXE
 
                     lblNextButton.Enabled = False
@@ -579,7 +578,7 @@ Public Class frmSetup
                     If strAutoRunEXE <> "" Then
                         DebugOutput("Running: " & strAutoRunEXE)
                         p = New ProcessStartInfo
-                        Process.Start(InstallToPath & strAutoRunEXE)
+                        Process.Start(IO.Path.Combine(InstallToPath.TrimEnd("\"c), strAutoRunEXE))
 
                     ElseIf INF.ProductType = "flnetwork" And IsDistributedNetwork Then
                         ExeToRun = "flmon.exe"
@@ -587,12 +586,12 @@ Public Class frmSetup
                             DebugOutput("Running: " & InstallToPath & ExeToRun)
                             ' A distributed flnetwork install opens flmon.exe in its configuration
                             ' mode instead of the product.
-                            Process.Start(InstallToPath & ExeToRun, "showconfig")
+                            Process.Start(IO.Path.Combine(InstallToPath.TrimEnd("\"c), ExeToRun), "showconfig")
                         End If
                     Else
                         If chkRunNow.Checked = True Then
                             DebugOutput("Running: " & InstallToPath & ExeToRun)
-                            Process.Start(InstallToPath & ExeToRun)
+                            Process.Start(IO.Path.Combine(InstallToPath.TrimEnd("\"c), ExeToRun))
                         End If
                     End If
 

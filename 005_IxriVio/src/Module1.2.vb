@@ -286,7 +286,7 @@ Partial Module Module1
             End If
             If IsDebug Then args &= "|" & "/debug"
             ' NorveVia.exe must sit in the same folder as this executable.
-            Dim CommandString As String = Path.GetDirectoryName(Application.ExecutablePath) & "\NorveVia.exe"
+            Dim CommandString As String = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "NorveVia.exe")
             If File.Exists(CommandString) Then
                 Process.Start(CommandString, args)
             Else
@@ -339,7 +339,7 @@ Partial Module Module1
                         End Try
                     ElseIf File.Exists(gVars.AppPath & "\" & InstallProgramFile) Then
                         Try
-                            Dim p As Process = Process.Start(gVars.AppPath & "\" & InstallProgramFile)
+                            Dim p As Process = Process.Start(Path.Combine(gVars.AppPath, InstallProgramFile))
                             ' Startup blocks here until the installer exits.
                             p.WaitForExit()
                         Catch ex As Exception

@@ -172,7 +172,7 @@ Module ReportProblems
 
                 DebugOutput("NeedToLaunchEXE = true")
 
-                Dim exeToStart As String = gVars.AppPath & "\fl_maint.exe"
+                Dim exeToStart As String = System.IO.Path.Combine(gVars.AppPath, "fl_maint.exe")
                 If System.IO.File.Exists(exeToStart) Then
                     ' We found the maintenance exe and will proceed to launch it
                     DebugOutput("btnUpdates_Click: Found maint exe and launching now")

@@ -157,10 +157,10 @@ Public Class SlideForm
     Private Sub btnRunGalriNex_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRunGalriNex.Click
         ' The fl1532.exe build is tried before fl15.exe.
         If IO.File.Exists(AppPath & "\fl1532.exe") Then
-            System.Diagnostics.Process.Start(AppPath & "\fl1532.exe")
+            System.Diagnostics.Process.Start(IO.Path.Combine(AppPath, "fl1532.exe"))
         Else
             If IO.File.Exists(AppPath & "\fl15.exe") Then
-                System.Diagnostics.Process.Start(AppPath & "\fl15.exe")
+                System.Diagnostics.Process.Start(IO.Path.Combine(AppPath, "fl15.exe"))
             Else
                 MsgBox("GalriNex cannot be found!")
             End If

@@ -261,6 +261,10 @@ Public Class CommandTests
         Dim before As Integer = RedlineCount()
         Click("ID_R_Box")
         Assert.Equal(before + 1, RedlineCount())
+        Click("ID_R_Ortho")
+        Assert.Equal(1, GetFLStatus(gChannel, 79))
+        Click("ID_R_DeleteFile")
+        Assert.Equal(0, RedlineCount())
     End Sub
 
     <Fact>
