@@ -561,47 +561,17 @@ Namespace DevComponents.DotNetBar
 
     ''' <summary>Items the manager holds, by name.</summary>
     Public Class Items
-        Implements IEnumerable
-        Private ReadOnly mList As New List(Of BaseItem)
+        Inherits ItemList
         Private ReadOnly mOwner As DotNetBarManager
 
         Friend Sub New(owner As DotNetBarManager)
             mOwner = owner
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mList.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As BaseItem
-            Get
-                Return mList(index)
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(name As String) As BaseItem
-            Get
-                For Each it In mList
-                    If String.Equals(it.Name, name, StringComparison.OrdinalIgnoreCase) Then Return it
-                Next
-                Return Nothing
-            End Get
-        End Property
-
         Public Function Add(item As BaseItem) As Integer
             mList.Add(item)
             item.mManager = mOwner
             Return mList.Count - 1
-        End Function
-
-        Public Function Contains(name As String) As Boolean
-            Return Item(name) IsNot Nothing
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return mList.ToArray().GetEnumerator()
         End Function
     End Class
 

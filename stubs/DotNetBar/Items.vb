@@ -2,15 +2,10 @@
 ' and their collections. Items are shown through WinForms ToolStrip items ("views") that Bars and popup
 ' menus build from them; property changes reach every view at once.
 Namespace DevComponents.DotNetBar
-    ''' <summary>Items of a Bar, of an item's popup, or of a ButtonX; found by index or by name.</summary>
-    Public Class SubItemsCollection
+    ''' <summary>Items found by index or by name: what the manager's collection and a bar's or item's share.</summary>
+    Public MustInherit Class ItemList
         Implements IEnumerable
-        Private ReadOnly mList As New List(Of BaseItem)
-        Friend ReadOnly Owner As Object
-
-        Friend Sub New(owner As Object)
-            Me.Owner = owner
-        End Sub
+        Friend ReadOnly mList As New List(Of BaseItem)
 
         Public ReadOnly Property Count As Integer
             Get
@@ -32,6 +27,24 @@ Namespace DevComponents.DotNetBar
                 Return Nothing
             End Get
         End Property
+
+        Public Function Contains(name As String) As Boolean
+            Return Item(name) IsNot Nothing
+        End Function
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return mList.ToArray().GetEnumerator()
+        End Function
+    End Class
+
+    ''' <summary>Items of a Bar, of an item's popup, or of a ButtonX; found by index or by name.</summary>
+    Public Class SubItemsCollection
+        Inherits ItemList
+        Friend ReadOnly Owner As Object
+
+        Friend Sub New(owner As Object)
+            Me.Owner = owner
+        End Sub
 
         Public Function Add(item As BaseItem) As Integer
             Insert(mList.Count, item)
@@ -78,20 +91,12 @@ Namespace DevComponents.DotNetBar
             Changed()
         End Sub
 
-        Public Function Contains(item As BaseItem) As Boolean
+        Public Overloads Function Contains(item As BaseItem) As Boolean
             Return mList.Contains(item)
-        End Function
-
-        Public Function Contains(name As String) As Boolean
-            Return Item(name) IsNot Nothing
         End Function
 
         Public Function IndexOf(item As BaseItem) As Integer
             Return mList.IndexOf(item)
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return mList.ToArray().GetEnumerator()
         End Function
 
         Friend Function ToList() As List(Of BaseItem)
