@@ -51,7 +51,8 @@ Friend NotInheritable Class X11
     Public Function Find(title As String, ms As Integer) As IntPtr
         Dim watch = Stopwatch.StartNew()
         Do
-            For Each w In Children(XDefaultRootWindow(D))
+            ' A window manager puts each top-level window in a frame of its own: look one level down too.
+            For Each w In Children(XDefaultRootWindow(D)).SelectMany(Function(t) Children(t).Prepend(t))
                 If Not Before.Contains(w) AndAlso Name(w) = title AndAlso Names(w).Count > 0 Then Return w
             Next
             Threading.Thread.Sleep(50)

@@ -662,11 +662,12 @@ Public Class CommandTests
         gVars.LogFolder = logs
         gVars.DebugLogFile = Path.Combine(logs, "debug.log")
         Dim filter As New MessageFilterClass
+        ' Ctrl and Alt held for each chord: the window manager's focus changes between boxes reset the keyboard state.
         Dim keyUp = Function(k As Keys) As Message
+                        HoldCtrlAlt(True)
                         Return Message.Create(frmMain.Handle, &H101, New IntPtr(k), IntPtr.Zero)
                     End Function
         Dim seen As New List(Of String)
-        HoldCtrlAlt(True)
         Try
             ' Ctrl+Alt+D: debug logging on in the program and the engine, then off again.
             Assert.True(Answering(Sub() filter.PreFilterMessage(keyUp(Keys.D)), Box(seen)))
