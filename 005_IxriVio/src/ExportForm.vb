@@ -86,7 +86,7 @@ Public Class ExportForm
             If lstFormat.Items.Count = 0 Then
                 MsgboxA("There were no Export entries in your user settings!", Nothing, MsgBoxStyle.OkOnly)
                 Me.btnOK.Enabled = False
-                Me.Hide()
+                Me.DialogResult = Windows.Forms.DialogResult.Cancel
                 Exit Sub
             End If
 

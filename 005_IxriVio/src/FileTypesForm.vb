@@ -63,16 +63,16 @@ Public Class FileTypesForm
     End Sub
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
-        ' The form is hidden, not closed, so it is not disposed and its controls stay readable.
-        ' Tag records which button ended the dialog.
+        ' The dialog ends with its DialogResult, not closed, so it is not disposed and its controls
+        ' stay readable. Tag records which button ended the dialog.
         Me.Tag = "OK"
-        Me.Hide()
+        Me.DialogResult = Windows.Forms.DialogResult.OK
 
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
 
         Me.Tag = "Cancel"
-        Me.Hide()
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
 
     End Sub
     Private Sub chkSort_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSort.CheckedChanged
@@ -159,7 +159,7 @@ Public Class FileTypesForm
     Private Sub lstFileTypes_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstFileTypes.DoubleClick
 
         Me.Tag = "OK"
-        Me.Hide()
+        Me.DialogResult = Windows.Forms.DialogResult.OK
 
     End Sub
     Private Sub FileTypesForm_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp

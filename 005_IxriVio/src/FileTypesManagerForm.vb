@@ -685,8 +685,8 @@ Public Class FileTypesManagerForm
         Catch ex As Exception
             HandleError(True, ex, "", "FileTypesManagerForm.btnSave_Click")
         Finally
-            ' The dialog is hidden even when saving fails; DialogResult is then left unset.
-            Me.Hide()
+            ' The dialog ends even when saving fails, then as cancelled.
+            If Me.DialogResult <> Windows.Forms.DialogResult.OK Then Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End Try
     End Sub
 

@@ -1657,14 +1657,14 @@ Public Class GroupsClass
 
     Private Sub bOK_Click(ByVal sender As Object, ByVal e As EventArgs)
         mfrmNewGrp.Tag = "OK"
-        ' Hiding a form shown with ShowDialog ends the modal loop, and the form stays alive.
+        ' Setting DialogResult ends the modal loop, and the form stays alive.
         ' AskForGroupName can then still read the Tag and the text box before closing it.
-        mfrmNewGrp.Hide()
+        mfrmNewGrp.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub bCancel_Click(ByVal sender As Object, ByVal e As EventArgs)
         mfrmNewGrp.Tag = "Canceled"
-        mfrmNewGrp.Hide()
+        mfrmNewGrp.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
 #End Region

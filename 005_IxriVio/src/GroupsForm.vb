@@ -9,15 +9,15 @@ Public Class GroupsForm
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' Tag now holds the result instead of the mode; Hide keeps the form alive for the caller
-        ' to read it.
+        ' Tag now holds the result instead of the mode; ending with DialogResult keeps the form
+        ' alive for the caller to read it.
         Me.Tag = "OK"
-        Me.Hide()
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Tag = "Cancel"
-        Me.Hide()
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
     Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
@@ -44,6 +44,6 @@ Public Class GroupsForm
 
     Private Sub ListView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.DoubleClick
         Me.Tag = "OK"
-        Me.Hide()
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 End Class

@@ -204,10 +204,11 @@ Public Class MailDialog
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.Hide()
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Hide()
 
         Try

@@ -51,15 +51,15 @@ Public Class ReportProblemForm
                     MsgboxA("The Report has been saved.", Nothing, MsgBoxStyle.OkOnly)
                 End If
             End If
-            ' The dialog is hidden whether the user saved, cancelled the file dialog or the write
+            ' The dialog ends whether the user saved, cancelled the file dialog or the write
             ' failed.
-            Me.Hide()
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             HandleError(True, ex, "", "ReportProblemForm.btnSave_Click")
         End Try
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.Hide()
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
     Private Sub btnEmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEmail.Click
@@ -72,6 +72,7 @@ Public Class ReportProblemForm
         End If
         ' The dialog is hidden before the mail session starts, so it does not stay on top of the
         ' mail client.
+        Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Hide()
         Dim ts As String = ""
         Try

@@ -302,7 +302,7 @@ Public Class RightClickForm
             Me.Hide()
         Catch ex As Exception
             HandleError(True, ex, "", "RightClickForm.btnOK_Click")
-            Me.Hide()
+            DialogResult = Windows.Forms.DialogResult.Cancel
         End Try
     End Sub
 

@@ -85,8 +85,8 @@ Public Class flyout
         Else
             mParentControl.SymbolScaleFactor = CSng(Me.txtScaleFactor.Text)
         End If
-        ' Hide keeps the form and its entered values for the next showing.
-        Me.Hide()
+        ' Ending with DialogResult keeps the form and its entered values for the next showing.
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
 
@@ -117,6 +117,7 @@ Public Class flyout
     End Sub
 
     Private Sub Label3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblConfiguration.Click
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Hide()
         mParentControl.NotifyOfConfig()
     End Sub

@@ -154,6 +154,7 @@ Public Class SymbolPaletteTests
             Assert.Equal(PlacementMode.FixedSize, h.Ctl.SymbolPlacementMode)
             Assert.True(h.Ctl.SymbolOriginalColors)
             Assert.Equal(2.5, h.Ctl.SymbolScaleFactor)
+            Assert.True(h.Form.Enabled)          ' the palette takes input again
 
             ' A blank factor is 1; a click on the bar beyond the arrow opens nothing.
             h.Dialogs.Answer(New Action(Of Form)(

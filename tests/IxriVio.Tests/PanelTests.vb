@@ -336,6 +336,7 @@ Public Class PanelTests
                 Click(menu.SubItems("cmAddToGroup"))
             End Using
             Assert.Equal(New String() {"Site", dir & "a.dxf", dir & "b.dxf"}, GroupFile("Site"))
+            Assert.True(frmMain.Enabled)     ' both dialogs gave the main window back
 
             ' The group's files listed, one viewed, one removed.
             ShowTab("tbGroups")
