@@ -12,6 +12,7 @@
 #include <dlfcn.h>
 #include <unistd.h>
 #include <sys/stat.h>
+#include <dirent.h>
 #include <sys/mman.h>
 #include <malloc.h>
 
@@ -26,7 +27,7 @@ __attribute__((constructor)) static void shared_init(void)
     const char *e = getenv("FLENGINE_STATE"); unsigned long pid = 0; unsigned long long p = 0;
     if (e && sscanf(e, "%lu:%llx", &pid, &p) == 2 && pid == (unsigned long)getpid() && p) G = (Shared *)(uintptr_t)p;
     else {
-        char b[64]; G = calloc(1, sizeof *G);
+        char b[64]; G = calloc(1, sizeof *G); pthread_mutex_init(&G->lock, NULL);
         snprintf(b, sizeof b, "%lu:%llx", (unsigned long)getpid(), (unsigned long long)(uintptr_t)G); setenv("FLENGINE_STATE", b, 1);
     }
     C = G->ch;
@@ -62,6 +63,28 @@ int put(void *buf, const char *s)
     o[n] = 0; return n;
 }
 
+/* Names are resolved without regard to case, as on Windows: each part of the path that does not exist as written
+   takes the name of the entry of its folder that differs from it only in case. */
+static void nocase(char *p)
+{
+    struct stat sb; char *q = p;
+    if (!*p || stat(p, &sb) == 0) return;
+    while (*q) {
+        while (*q == '/') q++;
+        if (!*q) return;
+        char *e = strchr(q, '/'); if (e) *e = 0;
+        int found = stat(p, &sb) == 0;
+        if (!found) {
+            char c0 = *q; *q = 0; DIR *d = opendir(q == p ? "." : p); *q = c0; struct dirent *de;
+            while (d && !found && (de = readdir(d))) if (!strcasecmp(de->d_name, q)) { memcpy(q, de->d_name, strlen(q)); found = 1; }
+            if (d) closedir(d);
+        }
+        if (e) *e = '/';
+        if (!found || !e) return;
+        q = e;
+    }
+}
+
 void to_unix(char *dst, const char *src, size_t n)
 {
     src = S(src);
@@ -69,6 +92,7 @@ void to_unix(char *dst, const char *src, size_t n)
     size_t i = 0;
     for (; src[i] && i < n - 1; i++) dst[i] = src[i] == '\\' ? '/' : src[i];
     dst[i] = 0;
+    nocase(dst);
 }
 
 int file_exists(const char *p) { char u[1024]; struct stat sb; to_unix(u, p, sizeof u); return u[0] && stat(u, &sb) == 0 && S_ISREG(sb.st_mode); }
@@ -216,6 +240,13 @@ static void ext_add(Dwg *d, double x, double y)
     if (y < d->ey1) d->ey1 = y; if (y > d->ey2) d->ey2 = y;
 }
 
+static void blk_ext(DBlock *b, double x, double y)
+{
+    if (!b->hasext) { b->x1 = b->x2 = x; b->y1 = b->y2 = y; b->hasext = 1; return; }
+    if (x < b->x1) b->x1 = x; if (x > b->x2) b->x2 = x;
+    if (y < b->y1) b->y1 = y; if (y > b->y2) b->y2 = y;
+}
+
 int dwg_parse(const char *path, Dwg *d)
 {
     char u[1024], a[4096], b[4096]; to_unix(u, path, sizeof u);
@@ -224,7 +255,7 @@ int dwg_parse(const char *path, Dwg *d)
     char sect[32] = "", hvar[64] = "";
     int in_block = 0; DEnt *ent = NULL; Attr *attr = NULL; DLayer *lay = NULL; DView *vw = NULL; DBlock *blk = NULL;
     char obj[32] = ""; int layout_obj = 0, imagedef = 0;
-    double hx = 0; int hx_set = 0;
+    double hx = 0, bx = 0; int hx_set = 0;
     while (fgets(a, sizeof a, f) && fgets(b, sizeof b, f)) {
         int code = atoi(trim(a)); char *v = trim(b);
         if (code == 0) {
@@ -276,6 +307,8 @@ int dwg_parse(const char *path, Dwg *d)
             if (code == 2 && !blk->name[0]) snprintf(blk->name, sizeof blk->name, "%s", v);
             else if (code == 1) snprintf(blk->path, sizeof blk->path, "%s", v);
             else if (code == 70) blk->flags = atoi(v);
+        } else if (blk && in_block) {                 /* the block's entities: its extents */
+            if (code == 10 || code == 11) bx = atof(v); else if (code == 20 || code == 21) blk_ext(blk, bx, atof(v));
         } else if (attr) {
             if (code == 2) setstr(&attr->tag, v); else if (code == 1) setstr(&attr->val, v);
         } else if (ent) {
@@ -344,6 +377,7 @@ static void view_set(Chan *c, double x1, double y1, double x2, double y2, int pu
 {
     if (push && c->nzs < 32) { c->zs[c->nzs][0] = c->vx1; c->zs[c->nzs][1] = c->vy1; c->zs[c->nzs][2] = c->vx2; c->zs[c->nzs][3] = c->vy2; c->nzs++; }
     c->vx1 = x1 < x2 ? x1 : x2; c->vx2 = x1 < x2 ? x2 : x1; c->vy1 = y1 < y2 ? y1 : y2; c->vy2 = y1 < y2 ? y2 : y1;
+    if (push) raise_ev((int)(c - C), 5, 0);            /* a change of view is drawn: its event as after a draw */
 }
 static void zoom(Chan *c, double f)
 {
@@ -379,8 +413,11 @@ EXPORT intptr_t OpenDwgWindow(intptr_t hParent, int Channel, int Xpos, int Ypos,
 EXPORT int CloseDwgWindow(int Channel)
 {
     Chan *c = ch_get(Channel); if (!c || !c->open) return 0;
+    pthread_mutex_lock(&G->lock);
+    if (c->busy) { c->closing = 1; pthread_mutex_unlock(&G->lock); return 1; }   /* closed when its draw ends */
     dwg_free(&c->d); red_reset(c);
-    c->open = 0; c->file[0] = 0; c->evcb = NULL; c->coordcb = NULL;
+    c->open = 0; c->closing = 0; c->file[0] = 0; c->evcb = NULL; c->coordcb = NULL;
+    pthread_mutex_unlock(&G->lock);
     return 1;
 }
 
@@ -406,9 +443,21 @@ EXPORT int ZoomToRect(int Channel, double X1, double Y1, double X2, double Y2)
 EXPORT int StopDrawing(int Channel) { Chan *c = ch_get(Channel); if (!c || !c->open) return 0; c->st[42] = 0; return 1; }
 
 /* ---------- files ---------- */
+static int draw_now(int Channel, const char *FileName, int temp);
+/* a draw keeps its channel busy (status 100 answers 0); a close asked meanwhile is done when the draw ends */
 static int draw_file(int Channel, const char *FileName, int temp)
 {
-    Chan *c = ch_get(Channel); if (!c || !c->open) return -1;
+    Chan *c = ch_get(Channel); if (!c) return -1;
+    pthread_mutex_lock(&G->lock); int open = c->open && !c->closing; if (open) c->busy++; pthread_mutex_unlock(&G->lock);
+    if (!open) return -1;
+    int r = draw_now(Channel, FileName, temp);
+    pthread_mutex_lock(&G->lock); int close = !--c->busy && c->closing; pthread_mutex_unlock(&G->lock);
+    if (close) CloseDwgWindow(Channel);
+    return r;
+}
+static int draw_now(int Channel, const char *FileName, int temp)
+{
+    Chan *c = ch_get(Channel);
     if (!FileName || !*FileName) {            /* draws the window with no file */
         dwg_free(&c->d); red_reset(c); c->file[0] = 0; c->ftype = 0; view_set(c, 0, 0, 100, 100, 0); c->nzs = 0;
         return 0;
@@ -533,7 +582,7 @@ EXPORT int GetFLStatus(int Channel, int Tag)
     case 97: return loaded && c->d.nlayouts > 1;
     case 98: if (!loaded) return 0; if (c->ftype == 1 || c->ftype == 5 || c->ftype == 21) return 1;
              if (c->ftype == 7) return 7; if (c->ftype == 19) return 6; return c->ftype;
-    case 100: return 1;                                /* channel in use (open) */
+    case 100: return !c->busy;                         /* channel ok: open and not drawing */
     case 101: return c->cfgflag[53];
     case 102: return loaded;                           /* a file is loaded */
     case 105: return c->cfgflag[21];
@@ -586,7 +635,7 @@ EXPORT int SendFLCommand(int Channel, int Param1, int Param2)
     case 12: case 497: zoom(c, 0.5); return 1;
     case 13: zoom(c, 2.0); return 1;
     case 65:
-        if (c->nzs > 0) { c->nzs--; view_set(c, c->zs[c->nzs][0], c->zs[c->nzs][1], c->zs[c->nzs][2], c->zs[c->nzs][3], 0); return 1; }
+        if (c->nzs > 0) { c->nzs--; view_set(c, c->zs[c->nzs][0], c->zs[c->nzs][1], c->zs[c->nzs][2], c->zs[c->nzs][3], 0); raise_ev(Channel, 5, 0); return 1; }
         return 0;
     case 103: raise_ev(Channel, 56, 0); return 1;                          /* redraw now */
     case 493: case 494: case 495: case 496:                                 /* pages: one page per file */

@@ -3,6 +3,7 @@
 #define FLENGINE_H
 #include <stdint.h>
 #include <stddef.h>
+#include <pthread.h>
 
 #define EXPORT __attribute__((visibility("default")))
 #define MAXCH 102          /* channels 1 to 101 */
@@ -18,7 +19,7 @@ typedef struct { char type[24]; char layer[128]; char *text; char block[128]; ch
                  double x, y; int nattr; Attr *attrs; } DEnt;          /* an entity of the drawing */
 typedef struct { char name[128]; int color, on, frozen; } DLayer;
 typedef struct { char name[128]; double cx, cy, w, h; } DView;
-typedef struct { char name[128]; char path[512]; int flags; } DBlock;
+typedef struct { char name[128]; char path[512]; int flags; double x1, y1, x2, y2; int hasext; } DBlock;   /* extents of its entities */
 typedef struct {
     DLayer *layers; int nlayers;
     char (*layouts)[128]; int nlayouts;
@@ -63,10 +64,11 @@ typedef struct {
     char ent_types[512];
     Dwg xr_tmp; int xr_tmp_ok; Dwg *xr_d, *ras_d;
     evcb_t evcb; coordcb_t coordcb;
+    int busy, closing;                     /* draws running on the channel; a close waiting for their end */
 } Chan;
 
 /* one state per process, whichever file name (flengine.dll, fleng32.dll, lib*.so ...) loaded this copy */
-typedef struct { Chan ch[MAXCH]; int debug_mode, ov_open, ov_channel, ov_style; int dlg_colors[64][5]; } Shared;
+typedef struct { Chan ch[MAXCH]; int debug_mode, ov_open, ov_channel, ov_style; int dlg_colors[64][5]; pthread_mutex_t lock; } Shared;
 extern Shared *G;
 extern Chan *C;
 extern __thread int g_w;

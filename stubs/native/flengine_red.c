@@ -507,13 +507,22 @@ int red_create_symbol(int Channel)
     int ok = sym_rewrite(c, 0, NULL, n); if (ok) raise_ev(Channel, 52, 0); return ok;
 }
 
+/* the extents of the symbol's block in the redline symbol file (File, or config 27's when none is given) */
+static int sym_size(Chan *c, const char *File, const char *Name, double *w, double *h)
+{
+    char p[1024], *o = c->cfgstr[27]; Dwg d; int ok = 0;
+    if (File && *File) c->cfgstr[27] = (char *)File;
+    if (sym_path(c, 0, p, sizeof p) && dwg_parse(p, &d)) {
+        for (int i = 0; i < d.nblocks && !ok; i++)
+            if (!strcasecmp(d.blocks[i].name, S(Name))) { ok = 1; *w = d.blocks[i].x2 - d.blocks[i].x1; *h = d.blocks[i].y2 - d.blocks[i].y1; }
+        dwg_free(&d);
+    }
+    c->cfgstr[27] = o; return ok;
+}
 EXPORT int GetRedSymbolSize(int Channel, const char *SymbolName, const char *SymbolFile, double *Width, double *Height)
 {
-    Chan *c = ch_get(Channel); if (Width) *Width = 0; if (Height) *Height = 0;
-    if (!c) return 0;
-    if (SymbolFile && *SymbolFile) { char *o = c->cfgstr[27]; c->cfgstr[27] = (char *)SymbolFile; int h = sym_has(c, 0, SymbolName); c->cfgstr[27] = o; if (!h) return 0; }
-    else if (!sym_has(c, 0, SymbolName)) return 0;
-    if (Width) *Width = 1.0; if (Height) *Height = 1.0; return 1;
+    Chan *c = ch_get(Channel); double w = 0, h = 0; int ok = c && sym_size(c, SymbolFile, SymbolName, &w, &h);
+    if (Width) *Width = w; if (Height) *Height = h; return ok;
 }
 static int sym_bitmap(int Channel, int link, const char *Name, int Width, int Height, const char *Back, intptr_t *hBitmap)
 {
@@ -533,7 +542,12 @@ EXPORT int InsertRedSymbol(int Channel, const char *Tag, const char *SymbolName,
     Chan *c = ch_get(Channel); if (!c || !c->open || !c->file[0] || !SymbolName || !*SymbolName) return 0;
     if (Tag && *Tag && re_find(c, Tag) && !OverwritePriority) return 0;
     red_add_entity(c, "SYMBOL", Tag, SymbolName);
-    if (ColorIndexOrRGB && *ColorIndexOrRGB) setstr(&c->re[c->nre - 1].prop[2], ColorIndexOrRGB);
+    REnt *e = &c->re[c->nre - 1]; double w, h, t;
+    if (sym_size(c, NULL, SymbolName, &w, &h) && SymbolScale > 0) {     /* the block's size times the scale, turned */
+        if ((int)(Rotation / 90) % 2) { t = w; w = h; h = t; }
+        e->x2 = e->x1 + w * SymbolScale; e->y2 = e->y1 + h * SymbolScale;
+    }
+    if (ColorIndexOrRGB && *ColorIndexOrRGB) setstr(&e->prop[2], ColorIndexOrRGB);
     c->st[1] = 1; raise_ev(Channel, 38, 0); raise_ev(Channel, 27, 0); return 1;
 }
 EXPORT int DoDragDropRedSymbol(int Channel, const char *Tag, const char *SymbolName, double SymbolScale, const char *ColorIndexOrRGB, double Rotation, int OverwritePriority)
@@ -564,7 +578,14 @@ EXPORT int MakeLink(int Channel, const char *StoreString, const char *Caption, d
     c->st[2] = 1; raise_ev(Channel, 35, 0); return h;
 }
 EXPORT int GetLinkHandle(int Channel) { Chan *c = ch_get(Channel); return c && c->open && link_find(c, c->cur_link) ? c->cur_link : 0; }
-EXPORT int SetFindLinkHandleMode(int Channel) { Chan *c = ch_get(Channel); if (!c || !c->open) return 0; c->find_link_mode = 1; return 1; }
+/* find-link mode: the channel's current link is picked, as if clicked, and reported by event 57 with its handle */
+EXPORT int SetFindLinkHandleMode(int Channel)
+{
+    Chan *c = ch_get(Channel); if (!c || !c->open) return 0;
+    c->find_link_mode = 1;
+    if (link_find(c, c->cur_link)) { c->find_link_mode = 0; raise_ev(Channel, 57, c->cur_link); }
+    return 1;
+}
 EXPORT int GetLinkData(int Channel, int LinkHandle, int DataType, void *DataString)
 {
     Chan *c = ch_get(Channel); Link *l; put(DataString, "");

@@ -60,6 +60,28 @@ Public Class SymbolPaletteTests
     End Sub
 
     <Fact>
+    Public Sub DragScalesTheSymbolFromItsBlocksExtents()
+        Using h As New Host()
+            ' Tank's block spans 20 x 40 (from 5,5), Dot's 0.5 x 0.5; the window shows 100 x 100.
+            File.WriteAllText(h.Library, String.Join(vbLf, {"0", "SECTION", "2", "BLOCKS",
+                "0", "BLOCK", "2", "Tank", "10", "0", "20", "0", "0", "LINE", "10", "5", "20", "5", "11", "25", "21", "45", "0", "ENDBLK",
+                "0", "BLOCK", "2", "Dot", "10", "0", "20", "0", "0", "LINE", "10", "1", "20", "1", "11", "1.5", "21", "1.5", "0", "ENDBLK",
+                "0", "ENDSEC", "0", "EOF", ""}))
+            h.Ctl.RefreshSymbols(True)
+            h.Ctl.SymbolScaleFactor = 1
+            For Each symbol In {"Tank", "Dot"}
+                Host.Raise(h.List, "OnItemDrag", New ItemDragEventArgs(Windows.Forms.MouseButtons.Left, h.Row(symbol)))
+            Next
+            ' Between 3% and 80% of the window a symbol keeps its size; a smaller one is scaled up to 3%.
+            Dim sizes = Entities(h.Channel, 15).Select(Function(b)
+                                                          Dim v = b.Split(","c).Select(Function(x) Val(x)).ToArray()
+                                                          Return Math.Round(v(2) - v(0), 3) & " x " & Math.Round(v(3) - v(1), 3)
+                                                      End Function)
+            Assert.Equal({"20 x 40", "3 x 3"}, sizes)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RenameDeleteAndCreateChangeTheSymbolFile()
         Using h As New Host()
             h.RightClick("Valve")

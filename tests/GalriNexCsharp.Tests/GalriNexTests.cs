@@ -136,7 +136,7 @@ namespace GalriNexCsharp.Tests
                 Assert.Equal((int)FLAPI.fl_cmd.OPT_CONFIGURE, Ground.LastCommand());
                 f.btnPrint.PerformClick();
                 Assert.True(Ground.Pump(() => g.Events.Contains(20)));
-                Assert.Equal(new[] { 18, 20 }, g.Events);
+                Assert.Equal(new[] { 5, 18, 20 }, g.Events);       // the changes of view drawn (5, once queued), then the print
             }
         }
 
@@ -237,11 +237,10 @@ namespace GalriNexCsharp.Tests
                 int h = FLAPI.GetLinkHandle(Program.gChannel);
                 Assert.Equal("http://plant/pump|Pump|3|1", LinkData(h));
 
-                MakeLinkForm edit = new MakeLinkForm();
-                edit.Tag = "EditLink";
-                edit.ShowDialog();
+                // Edit User Defined Link: the engine reports the link picked, the program opens it in the form
+                Program.MainFrm.mEditUserDefinedLink.PerformClick();
+                Assert.True(Ground.Pump(() => LinkData(h) == "http://plant/valve|Valve|5|0"));
                 Assert.Equal(new[] { "http://plant/pump", "Pump", "3", "False", "True", "Save" }, shown);
-                Assert.Equal("http://plant/valve|Valve|5|0", LinkData(h));
                 Assert.Equal(1, FLAPI.GetLinkData(Program.gChannel, h, (int)FLAPI.FLLinkInfo.FLLinkLBboxOutLine, new StringBuilder(256)));
             }
         }

@@ -205,6 +205,16 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub ZoomPreviousFollowsTheChangesOfView()
+        Program()
+        Assert.False(Item("ID_ZoomPrevious").Enabled)
+        Click("ID_ZoomIn")
+        Assert.True(Running.WaitFor(Function() Item("ID_ZoomPrevious").Enabled, 5000))
+        Click("ID_ZoomPrevious")
+        Assert.True(Running.WaitFor(Function() Not Item("ID_ZoomPrevious").Enabled, 5000))
+    End Sub
+
+    <Fact>
     Public Sub ViewCommandsReachTheEngineAndTheirCheckedStatesFollowIt()
         Program()
         Dim x1, y1, x2, y2 As Double
@@ -369,6 +379,21 @@ Public Class CommandTests
             Click(c.Item1)
             Assert.Equal(CInt(c.Item2), LastCommand)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub ADrawingInAFolderWithCapitalsReloads()
+        Running.Start()
+        SubFolder("Site Plans")
+        Dim dwg As String = Running.WriteDxf("Site Plans/Plan.dxf")
+        Assert.True(Running.OpenDrawing(dwg))
+        ' A 3D view mode reloads the current file, which the viewer keeps lower-cased.
+        Item("ID_3D_Hide").Checked = True
+        Click("ID_3D_Hide")
+        Dim name As New StringBuilder(1024)
+        GetDwgName(gChannel, name)
+        Assert.Equal(LCase(dwg), name.ToString)
+        Assert.Empty(Running.Messages)
     End Sub
 
     <Fact>

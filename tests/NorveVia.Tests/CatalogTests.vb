@@ -166,36 +166,36 @@ Public Class CatalogTests
 
     ' Job 4
     <Fact>
-    Public Sub ADrawingNotDoneInTimeIsMarkedBadAndANewChannelOpened()
+    Public Sub ADrawingNotDoneInTimeIsMarkedBadAndTheNextFolderCatalogued()
         NoCatalog()
-        Dim dir = NewFolder("timeout")
-        WriteDxf(dir & "/a.dxf", {"A"})
-        WriteDxf(dir & "/b.dxf", {"B"})
+        Dim slow = NewFolder("timeout"), other = NewFolder("timeout-next")
+        ' A drawing the engine takes longer to read than a "minute" of the timeout (100 ms here).
+        Dim big As New System.Text.StringBuilder("0" & vbLf & "SECTION" & vbLf & "2" & vbLf & "ENTITIES" & vbLf)
+        For i = 1 To 400000
+            big.Append("0" & vbLf & "LINE" & vbLf & "10" & vbLf & "0" & vbLf & "20" & vbLf & "0" & vbLf & "11" & vbLf & "1" & vbLf & "21" & vbLf & "1" & vbLf)
+        Next
+        File.WriteAllText(slow & "/big.dxf", big.Append("0" & vbLf & "ENDSEC" & vbLf & "0" & vbLf & "EOF" & vbLf).ToString)
+        WriteDxf(other & "/b.dxf", {"B"})
         Start()
-        AddFolder(dir)
-        Monitor.Enter(RenderLog)
-        Try
-            OnUI(Sub()
-                     Module1.frmMain.txtTimeOut.Text = "1"
-                     Module1.frmMain.optRebuildAll.Checked = True
-                     Module1.frmMain.btnCatalogNow.PerformClick()
-                     Module1.frmMain.Timer1.Interval = 200           ' a "minute" of the timeout
-                 End Sub)
-            WaitFor(Function() CType(GetF("BadFilesList"), Array).Length > 1, "the timeout")
-        Finally
-            Monitor.Exit(RenderLog)
-        End Try
+        Dim first = StartGalriNex.Channel
+        AddFolder(slow)
+        AddFolder(other)
+        OnUI(Sub()
+                 Module1.frmMain.txtTimeOut.Text = "1"
+                 Module1.frmMain.optRebuildAll.Checked = True
+                 Module1.frmMain.btnCatalogNow.PerformClick()
+                 Module1.frmMain.Timer1.Interval = 100
+             End Sub)
         WaitFor(Function() Completed() = 1 AndAlso Module1.frmMain.btnCatalogNow.Enabled, "Catalog Completed")
+        Module1.bThread(1).Join()               ' the slow drawing's render ends; closing the window closes its channel
         CloseWindow()
 
-        Dim bad = System.Text.RegularExpressions.Regex.Match(ErrorLog(), "(\S+\.dxf), Failure: Timed Out").Groups(1).Value
-        Dim good = If(bad.EndsWith("a.dxf"), dir & "/b.dxf", dir & "/a.dxf")
+        Assert.Contains(slow & "\big.dxf, Failure: Timed Out", ErrorLog())
         Dim text As String = Nothing
-        Assert.Null(Thumbnail(bad.Replace("\", "/"), text))
-        Assert.NotNull(Thumbnail(good, text))
-        Assert.Contains("New Channel = 2", Log())
-        Assert.Contains("Closing Channel: 1", Log())
-        Assert.Equal(0, Declare_APIs.GetFLStatus(1, Declare_APIs.FL_CMD_CODE.channelok))
+        Assert.Null(Thumbnail(slow & "/big.dxf", text))
+        Assert.NotNull(Thumbnail(other & "/b.dxf", text))
+        Assert.Contains("Closing Channel: " & first, Log())
+        Assert.Equal(0, Declare_APIs.GetFLStatus(first, Declare_APIs.FL_CMD_CODE.channelok))
     End Sub
 
     ' Job 5

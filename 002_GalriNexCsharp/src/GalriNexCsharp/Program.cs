@@ -110,7 +110,8 @@ namespace GalriNexCsharp
 
         /// <summary>
         /// Engine events, one at a time from StartGalriNex's queue: a change of the linking (21) or
-        /// redline (22) state, or a newly loaded file (30), resyncs the menus and buttons.
+        /// redline (22) state, or a newly loaded file (30), resyncs the menus and buttons; the link
+        /// picked in find-link mode (57, Edit User Defined Link) is edited in MakeLinkForm.
         /// </summary>
         static void FL_Start_GalriNexEvent(StartGalriNex m, StartGalriNex.GalriNexEventArgs e)
         {
@@ -120,6 +121,9 @@ namespace GalriNexCsharp
                 case 22:
                 case 30:
                     CheckMenusAndButtons();
+                    break;
+                case 57:
+                    new MakeLinkForm { Tag = "EditLink" }.ShowDialog();
                     break;
             }
         }
