@@ -196,6 +196,7 @@ Public Class CatalogTests
         Assert.NotNull(Thumbnail(other & "/b.dxf", text))
         Assert.Contains("Closing Channel: " & first, Log())
         Assert.Equal(0, Declare_APIs.GetFLStatus(first, Declare_APIs.FL_CMD_CODE.channelok))
+        File.Delete(slow & "/big.dxf")
     End Sub
 
     ' Job 5
