@@ -404,7 +404,7 @@ Partial Module Tools
 
         Dim bmp As System.Drawing.Bitmap
 
-        bmp = New System.Drawing.Bitmap(16, 12, System.Drawing.Imaging.PixelFormat.Format16bppRgb565)
+        bmp = New System.Drawing.Bitmap(16, 12, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
         Try
             Dim g As System.Drawing.Graphics
             g = System.Drawing.Graphics.FromImage(bmp)

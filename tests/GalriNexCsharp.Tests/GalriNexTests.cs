@@ -32,6 +32,10 @@ namespace GalriNexCsharp.Tests
                 Assert.Equal(g.Dir + "\\", Program.FL_Start.GalriNexDir);
                 Assert.Equal(1, FLAPI.GetFLStatus(Program.gChannel, 100));
                 Assert.Equal(new Rectangle(120, 80, 700, 500), Program.MainFrm.Bounds);
+                // At that width the menus stay in view, above the toolbar.
+                ToolStrip menu = Program.MainFrm.MainMenuStrip, tools = Program.MainFrm.btnOpen.Owner;
+                Assert.Equal(new[] { 0, menu.Height }, new[] { menu.Top, tools.Top });
+                Assert.Equal(tools.Bottom, menu.Parent.Height);
             }
         }
 
@@ -105,7 +109,7 @@ namespace GalriNexCsharp.Tests
                 Program.MainFrm.OpenToolStripMenuItem.PerformClick();
                 Assert.Equal(b, Ground.DwgName());
                 Program.MainFrm.LaunchGalriNexToolStripMenuItem.PerformClick();
-                Assert.Equal("fl15.exe|" + b, g.Ran());
+                Assert.Equal(Path.Combine(g.Dir, "fl15.exe") + "|" + b, g.Ran());
             }
         }
 
@@ -309,7 +313,8 @@ namespace GalriNexCsharp.Tests
                     "The total number of Text entities is:  2",
                     File.ReadAllText(Path.Combine(g.Dir, "TEXTLST.TXT")));
                 Assert.True(Ground.Pump(() => g.Ran().Contains("TEXTLST")));
-                Assert.Equal("notepad.exe|" + g.Dir + "\\BLOCKLST.TXT\nnotepad.exe|" + g.Dir + "\\TEXTLST.TXT", g.Ran());
+                string notepad = Path.Combine(g.Dir, "notepad.exe|");
+                Assert.Equal(notepad + g.Dir + "\\BLOCKLST.TXT\n" + notepad + g.Dir + "\\TEXTLST.TXT", g.Ran());
 
                 f.btnBlockAttribute.PerformClick();
                 Assert.Equal(2, Program.ExtractMode);

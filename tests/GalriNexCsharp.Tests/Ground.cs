@@ -47,11 +47,11 @@ namespace GalriNexCsharp.Tests
             AddProgram("fl15.exe");
         }
 
-        /// <summary>Places a program that logs "name|arguments" into ran.log.</summary>
+        /// <summary>Places a program that logs "path it was started by|arguments" into ran.log.</summary>
         void AddProgram(string name)
         {
             string p = Path.Combine(Dir, name);
-            File.WriteAllText(p, "#!/bin/sh\nprintf '%s\\n' \"" + name + "|$*\" >> '" + Path.Combine(Dir, "ran.log") + "'\n");
+            File.WriteAllText(p, "#!/bin/sh\nprintf '%s\\n' \"$0|$*\" >> '" + Path.Combine(Dir, "ran.log") + "'\n");
             Process.Start("chmod", "+x '" + p + "'").WaitForExit();
         }
 

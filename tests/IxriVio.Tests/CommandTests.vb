@@ -292,6 +292,11 @@ Public Class CommandTests
         pick(colour, Function(i) CInt(i.Tag) = 1)
         Assert.Equal("Review", RedProperty("", 9))
         Assert.Equal("1", RedProperty("", 2).Trim())
+        ' The line widths' swatches are drawn: the second, 2 pixels thick, fills rows 5 and 6.
+        Dim widths As ComboBoxItem = CType(frmMain.DotNetBarManager1.GetItem("ID_RE_LineWidth"), ComboBoxItem)
+        Dim swatch = CType(CType(widths.Items(1), DevComponents.Editors.ComboItem).Image, Bitmap)
+        Assert.Equal({Color.White.ToArgb(), Color.Black.ToArgb()}, {swatch.GetPixel(8, 1).ToArgb(), swatch.GetPixel(8, 5).ToArgb()})
+        Assert.DoesNotContain("GetLineThicknessBitmap", Running.ErrorLog())
 
         ' In selection mode with an entity selected, the choice goes to that entity.
         Click("ID_R_Box")

@@ -97,6 +97,8 @@ namespace GalriNexCsharp
             this.toolStripContainer1.Size = new System.Drawing.Size(443, 407);
             this.toolStripContainer1.TabIndex = 1;
             this.toolStripContainer1.Text = "toolStripContainer1";
+            // Mono stacks the strips in TabIndex order and, auto-sized, shrinks the panel to one row once both fit side by side.
+            this.toolStripContainer1.TopToolStripPanel.AutoSize = false;
             this.toolStripContainer1.TopToolStripPanel.Controls.Add(this.menuStrip1);
             this.toolStripContainer1.TopToolStripPanel.Controls.Add(this.toolStrip1);
             //
@@ -162,7 +164,7 @@ namespace GalriNexCsharp
             this.menuStrip1.Location = new System.Drawing.Point(0, 0);
             this.menuStrip1.Name = "menuStrip1";
             this.menuStrip1.Size = new System.Drawing.Size(443, 24);
-            this.menuStrip1.TabIndex = 2;
+            this.menuStrip1.TabIndex = 0;
             this.menuStrip1.Text = "menuStrip1";
             //
             // FileToolStripMenuItem

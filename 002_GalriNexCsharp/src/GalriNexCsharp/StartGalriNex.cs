@@ -55,11 +55,11 @@ namespace GalriNexCsharp
             {
                 if (mGalriNexVersion == 13)
                 {
-                    return mGalriNexDir + "\\" + "fl2009.exe";
+                    return Path.Combine(mGalriNexDir.TrimEnd('\\'), "fl2009.exe");
                 }
                 else
                 {
-                    return mGalriNexDir + "\\" + "fl" + mGalriNexVersion + ".exe";
+                    return Path.Combine(mGalriNexDir.TrimEnd('\\'), "fl" + mGalriNexVersion + ".exe");
                 }
             }
         }
