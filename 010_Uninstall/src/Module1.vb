@@ -21,6 +21,7 @@ Public Module Module1
     Public UninstallInfo As UNINSTALL_INFO
     Public InstallLog As InstallLogClass
     Private AlreadyClosed As Boolean
+    Private Uninstalled As Boolean
 
     <DllImport("kernel32.dll", EntryPoint:="WritePrivateProfileString", CharSet:=CharSet.Ansi)>
     Private Function WritePrivateProfileString(ByVal Section As String, ByVal Key As String, ByVal Value As String, ByVal IniFile As String) As Integer
@@ -74,6 +75,7 @@ Public Module Module1
                 Done += 1 : Progress("Removing folders", Done, Total)
             Next
             InstallLog.RemoveLogInfo()
+            Uninstalled = True
         Catch ex As Exception
             HandleError(True, ex, "", "FinishUnInstall")
         End Try
@@ -86,8 +88,8 @@ Public Module Module1
     End Sub
 
     ''' <summary>
-    ''' Closes the program; a shell left behind removes this exe, and its folder when that is then empty,
-    ''' once the process has ended.
+    ''' Closes the program; once FinishUnInstall has removed the install, a shell left behind removes this
+    ''' exe, and its folder when that is then empty, once the process has ended.
     ''' </summary>
     Public Sub CloseAndRemoveMe()
         Try
@@ -96,7 +98,7 @@ Public Module Module1
             Dim Exe As String = Application.ExecutablePath
             Dim Folder As String = Path.GetDirectoryName(Exe)
             DebugOutput("CloseAndRemoveMe: " & Exe)
-            If File.Exists(Exe) Then
+            If Uninstalled AndAlso File.Exists(Exe) Then
                 If Path.DirectorySeparatorChar = "\"c Then
                     Shell("cmd /c ping -n 3 127.0.0.1 >nul & del """ & Exe & """ & rd """ & Folder & """", AppWinStyle.Hide, False)
                 Else

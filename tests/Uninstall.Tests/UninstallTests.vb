@@ -53,6 +53,7 @@ Public Class UninstallTests
     Public Sub CancelOnWelcomeEndsAndRemovesNothing()
         Using i As New Inst()
             Assert.Equal(0, RunChild("cancel", i))
+            Threading.Thread.Sleep(1500) ' past the removal shell's 0.2 s polls
             Assert.True(File.Exists(Path.Combine(i.Dir, "viewer.exe")))
             Assert.True(File.Exists(Path.Combine(i.Dir, "uninstall.ini")))
             Assert.True(File.Exists(Path.Combine(i.Group, "Test Viewer.lnk")))
