@@ -66,6 +66,18 @@ Public Class Form1Tests
             Ground.Raise(f, "lblGalriNexAssociationTool_Click")
             Assert.Equal({"Could not find fl_assoc32.exe!"}, d.Shown)
         End Using
+        ' The suite's bin/ holds fleng32.dll, so DemoTool there starts the tool under its 32-bit name.
+        Dim args = Environment.GetCommandLineArgs()
+        ExePath.Set_(Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "bin", "DemoTool.exe")))
+        Try
+            Using f As New DemoTool.Form1(), d As New Dialogs(DialogResult.OK)
+                f.Show()
+                Ground.Raise(f, "lblGalriNexAssociationTool_Click")
+                Assert.Empty(d.Shown)
+            End Using
+        Finally
+            ExePath.Restore(args)
+        End Try
     End Sub
 
     <Fact>
