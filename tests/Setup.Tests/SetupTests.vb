@@ -152,6 +152,31 @@ Public Class SetupTests
         End Using
     End Sub
 
+    ' The example package (bin/ and 004_Setup/example with its appsetup.inf, as run-example.sh assembles it): the viewer it
+    ' installs and runs starts and stops at its licence check with a message box of its own.
+    <Fact>
+    Public Sub ExamplePackagesViewerRunsUpToItsLicenceCheck()
+        Dim root = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+        Dim example = Path.Combine(root, "004_Setup", "example")
+        Using p As New Pkg()
+            For Each src In Directory.GetFiles(Path.Combine(root, "bin")).Concat(Directory.GetFiles(example))
+                File.Copy(src, Path.Combine(p.Src, Path.GetFileName(src)), True)
+            Next
+            Dim f = p.Start()
+            f.rdoAccept.Checked = True
+            For i = 1 To 4 : Pkg.Click(f, f.lblNextButton) : Next
+            Pkg.Pump(Function() Pkg.Shown(f) = "pnlFinish")
+            f.chkRunNow.Checked = True
+            Pkg.Click(f, f.lblCancelButton)
+            Dim box = X11.WaitForWindow("fl15", 30000)
+            Assert.NotEqual(IntPtr.Zero, box)
+            While box <> IntPtr.Zero
+                X11.Close(box)
+                box = X11.WaitForWindow("fl15", 3000)
+            End While
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CancelEndsSetupInstallingNothing()
         Using p As New Pkg()
