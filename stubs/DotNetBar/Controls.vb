@@ -172,6 +172,16 @@ Namespace DevComponents.DotNetBar.Controls
         Inherits ComboBox
         Public Property Style As eDotNetBarStyle = eDotNetBarStyle.Office2007
         Public Property DisableInternalDrawing As Boolean
+
+        ''' <summary>Owner-drawn items get their text drawn here, unless DisableInternalDrawing leaves them to the code's DrawItem handler.</summary>
+        Protected Overrides Sub OnDrawItem(e As DrawItemEventArgs)
+            If Not DisableInternalDrawing AndAlso e.Index >= 0 Then
+                e.DrawBackground()
+                TextRenderer.DrawText(e.Graphics, GetItemText(Items(e.Index)), e.Font, e.Bounds, e.ForeColor, TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter)
+                e.DrawFocusRectangle()
+            End If
+            MyBase.OnDrawItem(e)
+        End Sub
     End Class
 
     ''' <summary>Panel with a caption (Text) in a title strip above its client area, and a thin frame.</summary>

@@ -543,8 +543,10 @@ Namespace DevComponents.DotNetBar
 
         Friend Overrides Sub DoClick()
             If Not Enabled Then Return
-            If AutoCheckOnClick Then
-                If OptionGroup <> "" Then Checked = True Else Checked = Not Checked
+            If OptionGroup <> "" Then
+                Checked = True
+            ElseIf AutoCheckOnClick Then
+                Checked = Not Checked
             End If
             MyBase.DoClick()
         End Sub
@@ -674,6 +676,8 @@ Namespace DevComponents.DotNetBar
 
         Friend Overrides Function CreateView(inMenu As Boolean) As ToolStripItem
             If Control Is Nothing Then Return Nothing
+            ' The control keeps its own font, not the menu's (11 pt under Mono, too high for its low check boxes).
+            Control.Font = Control.Font
             Dim h As New ToolStripControlHost(Control)
             h.AutoSize = False
             h.Size = Control.Size

@@ -228,6 +228,15 @@ Public Class CommandTests
         UpdateToolStatus()
         Assert.False(Item("ID_GrayScale").Checked)
 
+        ' The 3D display modes are one option group: the mode clicked is checked, the others cleared, the engine told.
+        Dim mode As Integer
+        Running.ClickItem("ID_3D_Shade")
+        Running.ClickItem("ID_3D_Hide")
+        Config(eFL_Config.ID_FL_3D_PROJECTION, mode)
+        Assert.Equal(2, mode)
+        Assert.True(Item("ID_3D_Hide").Checked)
+        Assert.False(Item("ID_3D_Shade").Checked)
+
         ' Go To Page: the page typed in GoToForm goes to the engine.
         Assert.True(Answering(Sub() Click("ID_GoToPage"),
             Modal(Of GoToForm)(Sub(g)

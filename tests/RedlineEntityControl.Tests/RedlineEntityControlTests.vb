@@ -11,6 +11,19 @@ Public Class RedlineEntityControlTests
         Return CType(settings.SubItems(0), ControlContainerItem).Control
     End Function
 
+    ''' <summary>Whether a control, drawn as on screen, shows dark (text) pixels between x0 and its width less cut.</summary>
+    Private Shared Function Inked(c As Control, x0 As Integer, cut As Integer) As Boolean
+        Using b As New Bitmap(c.Width, c.Height)
+            c.DrawToBitmap(b, New Rectangle(0, 0, c.Width, c.Height))
+            For x = x0 To c.Width - cut
+                For y = 3 To c.Height - 4
+                    If b.GetPixel(x, y).GetBrightness() < 0.3 Then Return True
+                Next
+            Next
+        End Using
+        Return False
+    End Function
+
     <Fact>
     Public Sub ListsEntitiesByLayerOrGroupAndEmptiesWithNoFile()
         Using h As New Host()
@@ -25,10 +38,12 @@ Public Class RedlineEntityControlTests
             Assert.Equal(RedlineEntityControl.Sort_Type.ByCommentGroup, h.Ctl.SortType)
             Assert.Equal("+Site Notes -Circle -Note +None -Line -Box", h.Outline())
             Assert.Equal("ann", h.Rows()(0).UserName)
+            Assert.True(Inked(h.Ctl.cboGroupBy, 3, 20), "Group By shows no text")
 
             ' The display check-boxes choose what each row shows.
             h.RightClickEmptyArea()
             Dim options = DisplayOptions(h, "cmAddComment2")
+            Assert.True(options.Controls.Cast(Of Control).All(Function(c) Inked(c, 20, 1)), "a display check box shows no label")
             CType(options.Controls("chkDisplayUser"), CheckBox).Checked = False
             CType(options.Controls("chkDisplayTime"), CheckBox).Checked = False
             Assert.False(h.Ctl.DisplayUser)
