@@ -3491,8 +3491,8 @@ Public Class RedlineEntityControl
                 Exit Sub
             Else
                 ' A drag starts only when the first selected row is an entity and the mouse
-                ' has moved more than 3 px from where the left button went down.
-                If LeftMouseDown.MouseIsDown AndAlso lstEntities.SelectedItems.Count > 0 Then
+                ' has moved, with the left button still down, more than 3 px from where it went down.
+                If LeftMouseDown.MouseIsDown AndAlso e.Button = MouseButtons.Left AndAlso lstEntities.SelectedItems.Count > 0 Then
                     Dim Node As ListTreeItem
                     Node = CType(lstEntities.SelectedItems(0).Tag, ListTreeItem)
                     If Node.ItemType = ListTreeItem.Item_Type.Entity Then

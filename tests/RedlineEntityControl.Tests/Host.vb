@@ -162,12 +162,14 @@ Friend NotInheritable Class Host
     ''' the row becoming the selection first as the list does on mouse down; extra rows stay selected with it.</summary>
     Public Sub Click(key As String, Optional x As Integer = 80, Optional button As MouseButtons = MouseButtons.Left, Optional alsoSelected As String() = Nothing)
         Dim item = Row(key)
+        Dim y = item.Bounds.Top + item.Bounds.Height \ 2
+        Raise(List, "OnMouseDown", New MouseEventArgs(button, 1, x, y, 0))
         List.SelectedItems.Clear()
         For Each k In If(alsoSelected, {})
             Row(k).Selected = True
         Next
         item.Selected = True
-        Raise(List, "OnMouseUp", New MouseEventArgs(button, 1, x, item.Bounds.Top + item.Bounds.Height \ 2, 0))
+        Raise(List, "OnMouseUp", New MouseEventArgs(button, 1, x, y, 0))
     End Sub
 
     ''' <summary>A right click below the last row.</summary>

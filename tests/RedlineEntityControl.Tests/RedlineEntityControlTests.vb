@@ -104,6 +104,21 @@ Public Class RedlineEntityControlTests
             Assert.Equal(1, GetFLStatus(h.Channel, 89))
             Assert.Equal({True}, modeChanges)
 
+            ' The pointer goes on to another row with no button down: no drag starts (one would hold the next
+            ' click; a watchdog ends it), so the ctrl- or shift-click is the list's.
+            Dim moved As New Threading.ManualResetEvent(False), dragged As Boolean
+            Threading.ThreadPool.QueueUserWorkItem(
+                Sub(o)
+                    If Not moved.WaitOne(10000) Then h.List.BeginInvoke(New MethodInvoker(Sub()
+                                                                                              dragged = True
+                                                                                              Application.ExitThread()
+                                                                                          End Sub))
+                End Sub)
+            Dim r = h.Row(h.Box).Bounds
+            Host.Raise(h.List, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 80, r.Top + r.Height \ 2, 0))
+            moved.Set()
+            Assert.False(dragged, "a drag started with no button down")
+
             ' A layer row selected with entity rows drops out; only the entities are selected.
             h.Click(h.Box, alsoSelected:={"Markup", h.Line})
             Assert.Equal({h.Line, h.Box}, h.SelectedKeys())
