@@ -493,7 +493,14 @@ EXPORT int GetDwgName(int Channel, void *FileName)
 EXPORT int CompareFiles(int CompareChannel, int Channel1, int Channel2, int Color1, int Color2, int UseDialog)
 {
     Chan *a = ch_get(Channel1), *b = ch_get(Channel2), *c = ch_get(CompareChannel);
-    if (UseDialog || !a || !b || !c || !a->file[0] || !b->file[0]) return 0;   /* the dialog is plain: nothing chosen */
+    if (UseDialog) {      /* the dialog is plain: it takes the first two open channels, other than the compare one, with a drawing */
+        a = b = NULL;
+        for (int i = 0; i < MAXCH && !b; i++)
+            if (i != CompareChannel && C[i].open && C[i].file[0]) { if (a) b = &C[i]; else a = &C[i]; }
+        if (!b) return 3;
+        if (a->d.ex1 != b->d.ex1 || a->d.ey1 != b->d.ey1 || a->d.ex2 != b->d.ex2 || a->d.ey2 != b->d.ey2) return 5;
+    }
+    if (!a || !b || !c || !a->file[0] || !b->file[0]) return 0;
     if (draw_file(CompareChannel, a->file, 1) != 0) return 0;
     c->st[46] = 1; return 1;
 }

@@ -96,17 +96,36 @@ Public Class StartTests
             Running.ClickItem("ID_NewWindow")
             Assert.Equal(2, FL_Wind_Collection.NumWindows)
             Assert.True(Running.OpenDrawing(Running.WriteDxf("b.dxf")))
-            ' The engine's own compare dialog chooses the two files; its stand-in chooses none, so
-            ' the compare window opens and closes again with the program's message.
+            ' The engine's compare dialog takes the two drawings, whose extents match: the compare
+            ' window stays as the current channel.
             Running.ClickItem("ID_Compare")
-            Assert.Equal("Could not perform Compare Function, error 0!", Running.Messages.Single())
-            Assert.Equal(2, FL_Wind_Collection.NumWindows)
+            Assert.Empty(Running.Messages)
+            Assert.Equal(3, FL_Wind_Collection.NumWindows)
+            Assert.True(FL_Wind_Collection.WindowIsCompare(gChannel))
             Running.ClickItem("ID_Cascade")
             Running.ClickItem("ID_Tile")
             Assert.Equal(MdiLayout.TileHorizontal, gVars.TilePreference)
             Running.ClickItem("ID_CloseAllWindows")
             Assert.True(Running.WaitFor(Function() FL_Wind_Collection.NumWindows = 1))
             Assert.Equal("", Running.ErrorLog())
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CompareOfDrawingsWhoseExtentsDifferSaysSoAndClosesTheCompareWindow()
+        Running.Start()
+        Try
+            Assert.True(Running.OpenDrawing(Running.WriteDxf("a.dxf")))
+            Running.ClickItem("ID_NewWindow")
+            Dim wide As String = Running.WriteDxf("wide.dxf")
+            IO.File.WriteAllText(wide, IO.File.ReadAllText(wide).Replace("11" & vbLf & "100", "11" & vbLf & "300"))
+            Assert.True(Running.OpenDrawing(wide))
+            Running.ClickItem("ID_Compare")
+            Assert.Equal("The extents of the files selected for comparison do not match!" & vbCrLf & "Comparison canceled.", Running.Messages.Single())
+            Assert.Equal(2, FL_Wind_Collection.NumWindows)
+            Assert.False(FL_Wind_Collection.WindowIsCompare(gChannel))
         Finally
             Running.Finish()
         End Try
