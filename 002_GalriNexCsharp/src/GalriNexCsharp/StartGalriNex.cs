@@ -178,7 +178,7 @@ namespace GalriNexCsharp
                     f.ChannelNo = Ev.Channel;
                     f.EventNumber = Ev.EventNo;
                     f.EventData = Ev.DataPtr;
-                    GalriNexEvent(this,f);
+                    if (GalriNexEvent != null) GalriNexEvent(this,f);
                     mEventTimer.Enabled = true;
                 }
 
@@ -206,7 +206,7 @@ namespace GalriNexCsharp
             }
             catch (Exception e) // handle it if it doesn't actually have a window handle. (if we can't trust the hndl then we should tell the user)
             {
-                SendError(this,new GalriNexErrorArgs("The object you are trying to attach GalriNex to does not have a window handle property ('hWind')!"));
+                if (SendError != null) SendError(this,new GalriNexErrorArgs("The object you are trying to attach GalriNex to does not have a window handle property ('hWind')!"));
                 return 0;
             }
             
@@ -243,10 +243,10 @@ namespace GalriNexCsharp
                         switch (Ret)
                         {
                             case 10 /* -- TOO MANY USERS */:
-                                SendError(this, new GalriNexErrorArgs("The GalriNex user count has been exceeded!"));
+                                if (SendError != null) SendError(this, new GalriNexErrorArgs("The GalriNex user count has been exceeded!"));
                                 break;
                             default:
-                                SendError(this, new GalriNexErrorArgs("Could not open a GalriNex window, error code: " + Ret)); 
+                                if (SendError != null) SendError(this, new GalriNexErrorArgs("Could not open a GalriNex window, error code: " + Ret)); 
                                 break;
                         
                         }
@@ -305,7 +305,7 @@ namespace GalriNexCsharp
 
             if (mGalriNexDir == "")
             {
-                SendError(this, new GalriNexErrorArgs("Could not find GalriNex!"));
+                if (SendError != null) SendError(this, new GalriNexErrorArgs("Could not find GalriNex!"));
                     Application.Exit();
                     return false;
             }
@@ -318,7 +318,7 @@ namespace GalriNexCsharp
 
             if (FLEngineHndl.ToInt64() < 32)
             {
-                SendError(this, new GalriNexErrorArgs("Failed to load the GalriNex Engine!"));
+                if (SendError != null) SendError(this, new GalriNexErrorArgs("Failed to load the GalriNex Engine!"));
                 return false;
             }
             
@@ -545,7 +545,7 @@ namespace GalriNexCsharp
             }
             catch (Exception e)
             {
-                SendError(this, new GalriNexErrorArgs(e.ToString()));
+                if (SendError != null) SendError(this, new GalriNexErrorArgs(e.ToString()));
             }
         }
         #endregion      // Private Functions
