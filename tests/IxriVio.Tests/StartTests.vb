@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-''' <summary>Issue 19's jobs, each started behind the licence and demo checks (Running).</summary>
+''' <summary>The program's start jobs, each run behind the licence and demo checks (Running).</summary>
 Public Class StartTests
 
     <Fact>
