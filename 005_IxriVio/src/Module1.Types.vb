@@ -64,7 +64,7 @@ Partial Module Module1
         Dim RGB As String
     End Structure
 
-#If False Then ' also declared in Module1.10.vb, whose copy is built
+#If False Then ' also declared in Module1.TabsAndContextMenus.vb, whose copy is built
     Public Structure File_Type_Info
         Dim DisplayString As String
         Dim FileTypeIndex As Integer
