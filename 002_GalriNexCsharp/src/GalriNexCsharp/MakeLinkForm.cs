@@ -314,17 +314,17 @@ namespace GalriNexCsharp {
         private void mAddLink_Click(object sender, EventArgs e) {
             string url;
             string caption;
-            double rotation;
-            int fontSize;
+            double textHeight;
+            int captionColor;
             int LinkType;
-            int outline = 0;
+            int hideFlags = 0;
             int rcode;
 
             url = Text1.Text;
             caption = Text2.Text;
-            rotation = 0.0;
+            textHeight = 0.0;
 
-            fontSize = Convert.ToInt32(Text3.Text);
+            captionColor = Convert.ToInt32(Text3.Text);
 
             LinkType = 0;
             switch (Combo1.Text) {
@@ -352,20 +352,20 @@ namespace GalriNexCsharp {
 
 
             if (Check1.CheckState == CheckState.Checked)
-                outline = (int)FLAPI.FLLinkOptions.FLLinkLBboxOutline; // Line on / off
+                hideFlags = (int)FLAPI.FLLinkOptions.FLLinkLBboxOutline; // Line on / off
 
             if (Check2.CheckState == CheckState.Checked)
-                outline = outline + (int)FLAPI.FLLinkOptions.FLLinkLHidecaption;  // Caption on / off
+                hideFlags = hideFlags + (int)FLAPI.FLLinkOptions.FLLinkLHidecaption;  // Caption on / off
 
 
             switch (this.Tag.ToString()) {
                 case "MakeLink":
-                    rcode = FLAPI.MakeLink(Program.gChannel, url, caption, rotation, fontSize, outline, LinkType);
+                    rcode = FLAPI.MakeLink(Program.gChannel, url, caption, textHeight, captionColor, hideFlags, LinkType);
                     break;
 
                 case "EditLink":
 
-                    rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkICC, fontSize.ToString());
+                    rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkICC, captionColor.ToString());
                     rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkStrCaption, caption);
                     rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkStrURL, url);
                     rcode = FLAPI.SetLinkData(Program.gChannel, LinkHandle, (int)FLAPI.FLLinkInfo.FLLinkLBboxOutLine, (Check1.CheckState == CheckState.Checked) ? "1" : "0");
