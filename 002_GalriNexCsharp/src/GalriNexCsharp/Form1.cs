@@ -222,8 +222,8 @@ namespace GalriNexCsharp
         private void SaveUserSettings()
         {
 
-            FileStream fsWake = null;
-            StreamWriter swWake = null;
+            FileStream fs = null;
+            StreamWriter sw = null;
             try
             {
 
@@ -238,25 +238,25 @@ namespace GalriNexCsharp
                 // The path is plain concatenation, so UserSettingsFolder must end with a
                 // separator. OpenOrCreate followed by SetLength(0) truncates an existing file, so
                 // a shorter write leaves no old bytes behind.
-                fsWake = new FileStream(Program.gVars.UserSettingsFolder + Program.gVars.UserINI, System.IO.FileMode.OpenOrCreate);
-                fsWake.SetLength(0);
-                swWake = new StreamWriter(fsWake);
+                fs = new FileStream(Program.gVars.UserSettingsFolder + Program.gVars.UserINI, System.IO.FileMode.OpenOrCreate);
+                fs.SetLength(0);
+                sw = new StreamWriter(fs);
 
-                swWake.WriteLine("[Settings]");
+                sw.WriteLine("[Settings]");
                 // The keys FormX, FormY, FormW, FormH and FormMax mirror the uVars fields read in
                 // Form1_Activated. When the form is maximized, these properties hold the maximized
                 // bounds, and FormMax=1 makes the restore skip them.
-                swWake.WriteLine("FormX=" + Program.MainFrm.Left.ToString());
-                swWake.WriteLine("FormY=" + Program.MainFrm.Top.ToString());
-                swWake.WriteLine("FormW=" + Program.MainFrm.Width.ToString());
-                swWake.WriteLine("FormH=" + Program.MainFrm.Height.ToString());
+                sw.WriteLine("FormX=" + Program.MainFrm.Left.ToString());
+                sw.WriteLine("FormY=" + Program.MainFrm.Top.ToString());
+                sw.WriteLine("FormW=" + Program.MainFrm.Width.ToString());
+                sw.WriteLine("FormH=" + Program.MainFrm.Height.ToString());
                 if (Program.MainFrm.WindowState == FormWindowState.Maximized)
                 {
-                    swWake.WriteLine("FormMax=1");
+                    sw.WriteLine("FormMax=1");
                 }
                 else
                 {
-                    swWake.WriteLine("FormMax=0");
+                    sw.WriteLine("FormMax=0");
                 }
 
             }
@@ -270,14 +270,14 @@ namespace GalriNexCsharp
             {
                 // Closing the writer flushes its buffered text and also closes the stream beneath
                 // it, so the second Close only repeats that.
-                if ((swWake!= null))
+                if ((sw!= null))
                 {
-                    swWake.Close();
+                    sw.Close();
                 }
 
-                if ((fsWake!= null))
+                if ((fs!= null))
                 {
-                    fsWake.Close();
+                    fs.Close();
                 }
             }
         }
@@ -781,13 +781,13 @@ namespace GalriNexCsharp
                 File.Delete(LocalFName);
             }
 
-            FileStream fsWake = new FileStream(LocalFName, FileMode.Create);
-            StreamWriter sw = new StreamWriter(fsWake);
+            FileStream fs = new FileStream(LocalFName, FileMode.Create);
+            StreamWriter sw = new StreamWriter(fs);
             sw.Write(sAllData);
             // The writer is closed before Notepad starts, so the text is flushed to disk by the
             // time Notepad opens the file.
             sw.Close();
-            fsWake.Close();
+            fs.Close();
 
             // Launch the text file in Notepad.
             System.Diagnostics.Process.Start("notepad.exe", '"' + LocalFName + '"'); //start the text application (quoted: a bare path loses its backslashes and spaces to Mono's argument parsing)
@@ -800,8 +800,7 @@ namespace GalriNexCsharp
         /// <summary>
         /// LoadTextEntities returns the entity count. The first entity is read through
         /// GetFirstTextEntity and the rest through Result-1 calls to GetNextTextEntity. Example: a
-        /// count of 3 gives one first call and two next calls. Although named Layer, the string
-        /// holds the whole report.
+        /// count of 3 gives one first call and two next calls.
         /// </summary>
         private void btnListTextEntities_Click(System.Object sender, System.EventArgs e)
         {
@@ -810,7 +809,7 @@ namespace GalriNexCsharp
             int Result = FLAPI.LoadTextEntities(Program.gChannel);
             StringBuilder buf;
 
-            string Layer = "";
+            string sAllData = "";
             buf = new StringBuilder(256);
             int i, ir;
             if (Result > 0)
@@ -826,14 +825,14 @@ namespace GalriNexCsharp
 
                     if (ir > 0)
                     {
-                        Layer = "Layer Name: " + buf.ToString() + Program.nl;
+                        sAllData = "Layer Name: " + buf.ToString() + Program.nl;
                         buf.Length = 0;
                         ir = FLAPI.GetEntityInfoByTag(Program.gChannel, "1", buf);
 
                         if (ir > 0)
                         {
                             string sText = buf.ToString();
-                            Layer = Layer + "Text: " + sText + Program.nl + Program.nl;
+                            sAllData = sAllData + "Text: " + sText + Program.nl + Program.nl;
                         }
 
                     }
@@ -853,14 +852,14 @@ namespace GalriNexCsharp
 
                         if (ir > 0)
                         {
-                            Layer = Layer + "Layer Name: " + buf.ToString() + Program.nl;
+                            sAllData = sAllData + "Layer Name: " + buf.ToString() + Program.nl;
                             buf.Length = 0;
                             ir = FLAPI.GetEntityInfoByTag(Program.gChannel, "1", buf);
 
                             if (ir > 0)
                             {
                                 string sText = buf.ToString();
-                                Layer = Layer + "Text: " + sText + Program.nl + Program.nl;
+                                sAllData = sAllData + "Text: " + sText + Program.nl + Program.nl;
                             }
                         }
                     }
@@ -868,7 +867,7 @@ namespace GalriNexCsharp
 
 
                 //Show all data 
-                Layer = Layer + "The total number of Text entities is:  " + Result.ToString();
+                sAllData = sAllData + "The total number of Text entities is:  " + Result.ToString();
                 // Written to TEXTLST.TXT beside the executable, with the same delete, write,
                 // close, then open-in-Notepad sequence as the block listing.
                 string LocalFName = Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) + "\\TEXTLST.TXT";
@@ -878,11 +877,11 @@ namespace GalriNexCsharp
                     File.Delete(LocalFName);
                 }
 
-                FileStream fsWake = new FileStream(LocalFName, FileMode.Create);
-                StreamWriter sw = new StreamWriter(fsWake);
-                sw.Write(Layer);
+                FileStream fs = new FileStream(LocalFName, FileMode.Create);
+                StreamWriter sw = new StreamWriter(fs);
+                sw.Write(sAllData);
                 sw.Close();
-                fsWake.Close();
+                fs.Close();
 
                 // Launch the text file in Notepad.
                 System.Diagnostics.Process.Start("notepad.exe", '"' + LocalFName + '"'); //start the text application (quoted: a bare path loses its backslashes and spaces to Mono's argument parsing)
