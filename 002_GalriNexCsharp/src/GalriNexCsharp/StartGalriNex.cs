@@ -213,8 +213,7 @@ namespace GalriNexCsharp
             // now we will have to find and load the GalriNex Engine
             try
             {               
-                bool tmpHndl = FindAndLoadGalriNexEngine();
-                if (tmpHndl == false)
+                if (!FindAndLoadGalriNexEngine())
                 {
                     return 0;
                 }
@@ -312,9 +311,7 @@ namespace GalriNexCsharp
 
 
             // load the DLL engine from where we expect it.
-            string EngFilename;
-            EngFilename = mGalriNexDir + "fleng32.dll";
-            FLEngineHndl = W32.LoadLibrary(EngFilename);
+            FLEngineHndl = W32.LoadLibrary(mGalriNexDir + "fleng32.dll");
 
             if (FLEngineHndl.ToInt64() < 32)
             {
@@ -339,22 +336,22 @@ namespace GalriNexCsharp
         {
 
             string NewStr;
-            string TmpPath = "";
+            string CurVer = "";
             NewStr = "";
 
             switch (WhichVersion)
             {
                 case 15:        // Use the .NET framework ways to find the file first.
-                    RegistryKey lm = Registry.CurrentUser;
+                    RegistryKey hkcu15 = Registry.CurrentUser;
 
 
                     //check to see if FL15 is already installed.
-                    RegistryKey FL32 = lm.OpenSubKey("SOFTWARE\\Dordevel Software\\GalriNex\\32bit");
+                    RegistryKey FL32 = hkcu15.OpenSubKey("SOFTWARE\\Dordevel Software\\GalriNex\\32bit");
                     // make sure we can open that registry file,
                     if (FL32 != null)
                     {
-                        TmpPath = (string)(FL32.GetValue("CurVer"));
-                        if (TmpPath == "15")
+                        CurVer = (string)(FL32.GetValue("CurVer"));
+                        if (CurVer == "15")
                         {
                             NewStr = (string)FL32.GetValue("Path");
                             if ((NewStr != "") && (!NewStr.EndsWith("\\")))
@@ -394,11 +391,11 @@ namespace GalriNexCsharp
 
                     break;
                 case 14:        // Use the .NET framework ways to find the file first.
-                    RegistryKey lmm = Registry.CurrentUser;
+                    RegistryKey hkcu14 = Registry.CurrentUser;
                     //check to see if FL14 is already installed.
 
                     // the registry key is always the same.
-                        RegistryKey FL14 = lmm.OpenSubKey("SOFTWARE\\Dordevel Software\\GalriNex14");
+                        RegistryKey FL14 = hkcu14.OpenSubKey("SOFTWARE\\Dordevel Software\\GalriNex14");
                         // make sure we can open that registry file,
                         if (FL14 != null)
                         {
@@ -489,15 +486,15 @@ namespace GalriNexCsharp
 
 
                     RegistryKey LM = Registry.LocalMachine;
-                    RegistryKey FLName = LM.OpenSubKey("SOFTWARE\\Dordevel Software\\GalriNex");
-                    if (FLName != null)
+                    RegistryKey FLKey = LM.OpenSubKey("SOFTWARE\\Dordevel Software\\GalriNex");
+                    if (FLKey != null)
                     {
-                        TmpPath = (string)FLName.GetValue("CurVer");
+                        CurVer = (string)FLKey.GetValue("CurVer");
 
-                        if (int.Parse(TmpPath) == WhichVersion)
+                        if (int.Parse(CurVer) == WhichVersion)
                         {
 
-                            NewStr = (string)FLName.GetValue("Path");
+                            NewStr = (string)FLKey.GetValue("Path");
                             if ((NewStr != "") && (!NewStr.EndsWith("\\")))
                             {
                                 NewStr += "\\";
