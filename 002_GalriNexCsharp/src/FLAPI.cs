@@ -1052,24 +1052,18 @@ public enum FLLinkOptions   // Flags added into MakeLink's HideFlag
     public static int GetFLStatusWithHelp(Int32 ThisChannel, fl_status Index)
     {
 
-        int RetVal;
-       RetVal = GetFLStatus(ThisChannel, (int)Index);
-	   return RetVal;
+       return GetFLStatus(ThisChannel, (int)Index);
 	}
 
     public static int SendFLCommandWithHelp(int ThisChannel, fl_cmd Index)
     {
-        int RetVal;
-        RetVal = SendFLCommand(ThisChannel, (int)Index, 0);
-        return RetVal;
+        return SendFLCommand(ThisChannel, (int)Index, 0);
     }
 
     public static int SendFLCommandWithHelp(int ThisChannel, fl_cmd Index, int ThirdParam)
     {
 
-        int RetVal;
-         RetVal = SendFLCommand(ThisChannel, (int)Index, ThirdParam);
-	   return RetVal;
+         return SendFLCommand(ThisChannel, (int)Index, ThirdParam);
 	}
 
     public static int GetFLConfigWithHelp(int ThisChannel, fl_cfg Index, ref int FlagNo, ref string StrVal)
@@ -1087,9 +1081,7 @@ public enum FLLinkOptions   // Flags added into MakeLink's HideFlag
 
     public static int SetFLConfigWithHelp(int ThisChannel, fl_cfg Index, int FlagNo, string StrVal)
     {
-		int RetVal;
-      RetVal = SetFLConfig(ThisChannel, (int)Index, FlagNo, StrVal);
-	  return RetVal;
+      return SetFLConfig(ThisChannel, (int)Index, FlagNo, StrVal);
 	}
     #endregion
 }
