@@ -1632,11 +1632,11 @@ Module Module1
         Dim i As Integer
 
         Try
-            Dim LCExt As String
-            LCExt = UCase(System.IO.Path.GetExtension(FileName))
+            Dim UCExt As String
+            UCExt = UCase(System.IO.Path.GetExtension(FileName))
             For i = 1 To UBound(ExcludedExtensions)
-                If LCExt = ExcludedExtensions(i) Then
-                    LogObj.LogProgress("*** Excluded Extension: " + LCExt + ", " + FileName)
+                If UCExt = ExcludedExtensions(i) Then
+                    LogObj.LogProgress("*** Excluded Extension: " + UCExt + ", " + FileName)
                     Return False
                 End If
             Next
