@@ -586,13 +586,13 @@ Module Module1
     End Sub
 
     Public Sub FillListWithPrevFolders()
-        Dim [Continue] As Boolean = False
+        Dim DBOpened As Boolean = False
         Try
             LogObj.LogProgress("FillListWithPrevFolders")
 
             If IO.File.Exists(gCurDBFolder + gCurDBName + ".dbf") Then
                 If CBObj.OpenPictureDatabase(gCurDBFolder, gCurDBName, PictureClass.Access.None) Then
-                    [Continue] = True
+                    DBOpened = True
 
                     Dim folder As PictureClass.FolderInfo = CBObj.GetFirstFolderRecord()
                     ' The first folder record's size and color preselect the combos, so the
@@ -632,13 +632,13 @@ Module Module1
                             ' Bit 0 - Include sub folders
                             ' Bit 1 - Listed
                             ' Bit 2 - Selected
-                            If (folder.Settings And 2) = 2 Then
-                                If (folder.Settings And 1) = 1 Then
+                            If (folder.Settings And FOLDER_SETTINGS.IsListed) = FOLDER_SETTINGS.IsListed Then
+                                If (folder.Settings And FOLDER_SETTINGS.IncludeSubFolders) = FOLDER_SETTINGS.IncludeSubFolders Then
                                     IncludeSubFolders = True
                                 Else
                                     IncludeSubFolders = False
                                 End If
-                                If (folder.Settings And 4) = 4 Then
+                                If (folder.Settings And FOLDER_SETTINGS.IsSelected) = FOLDER_SETTINGS.IsSelected Then
                                     IsSelected = True
                                 Else
                                     IsSelected = False
@@ -655,7 +655,7 @@ Module Module1
             LogObj.HandleError(True, ex, "FillListWithPrevFolders")
         Finally
             ' The database is closed only when it was opened here.
-            If [Continue] Then CBObj.CloseDatabase()
+            If DBOpened Then CBObj.CloseDatabase()
         End Try
     End Sub
 
@@ -694,7 +694,7 @@ Module Module1
             If Not bmp Is Nothing Then
                 ByteArray = BitmapToByteArray(bmp)
                 LogObj.LogProgress("    Size:  " + ByteArray.Length.ToString)
-                If CInt(ByteArray.Length) > LargestBitmap Then
+                If ByteArray.Length > LargestBitmap Then
                     LargestBitmap = ByteArray.Length
                 End If
 
@@ -1373,15 +1373,15 @@ Module Module1
                 LogObj.LogProgress("gFolderList: " + gFolderList(i).Folder)
                 If gFolderList(i).IncludeSubFolders Then
                     LogObj.LogProgress("IncludeSubFolders: " + gFolderList(i).IncludeSubFolders.ToString)
-                    cSettings = 1
+                    cSettings = FOLDER_SETTINGS.IncludeSubFolders
                 End If
                 If gFolderList(i).Listed Then
                     LogObj.LogProgress("Listed: " + gFolderList(i).Listed.ToString)
-                    cSettings += 2
+                    cSettings += FOLDER_SETTINGS.IsListed
                 End If
                 If gFolderList(i).Selected Then
                     LogObj.LogProgress("Selected: " + gFolderList(i).Selected.ToString)
-                    cSettings += 4
+                    cSettings += FOLDER_SETTINGS.IsSelected
                 End If
                 LogObj.LogProgress("gFolderList settings: " + cSettings.ToString)
                 FolderInfo.Folder = gFolderList(i).Folder
@@ -1404,12 +1404,12 @@ Module Module1
                     LogObj.LogProgress("FolderItems: " + FolderItems(i).Folder)
                     If FolderItems(i).IncludeSubFolders Then
                         LogObj.LogProgress("IncludeSubFolders: " + FolderItems(i).IncludeSubFolders.ToString)
-                        cSettings = 1
+                        cSettings = FOLDER_SETTINGS.IncludeSubFolders
                     End If
-                    cSettings += 2
+                    cSettings += FOLDER_SETTINGS.IsListed
                     If FolderItems(i).Selected Then
                         LogObj.LogProgress("Selected: " + FolderItems(i).Selected.ToString)
-                        cSettings += 4
+                        cSettings += FOLDER_SETTINGS.IsSelected
                     End If
                     LogObj.LogProgress("FolderItems settings: " + cSettings.ToString)
                     FolderInfo.Folder = FolderItems(i).Folder
