@@ -82,14 +82,14 @@ Public Class FLBitmapThreadClass
             End If
             LogMyProgress("Posting Complete message - mMainHwnd: " & mMainHwnd.ToString)
             'Post a message, indicating completion.
-            PostMessage(mMainHwnd, 15555, New IntPtr(mIndex), IntPtr.Zero)
+            PostMessage(mMainHwnd, Module1.MSG_TYPE.Task_IN_Completed, New IntPtr(mIndex), IntPtr.Zero)
             LogMyProgress("GetBitmap: posted OK")
         Catch ex As Exception
             LogMyProgress("GetBitmap error: " & ex.Message)
             ' Set before posting so the receiver sees the flag when it handles the failure
             ' message.
             mGalriNexMayHaveCrashed = True
-            PostMessage(mMainHwnd, 15556, New IntPtr(mIndex), IntPtr.Zero)
+            PostMessage(mMainHwnd, Module1.MSG_TYPE.Task_IN_Failed, New IntPtr(mIndex), IntPtr.Zero)
         End Try
     End Sub
 
@@ -102,7 +102,7 @@ Public Class FLBitmapThreadClass
         End If
 
         Dim retVal As Integer, BlkVal As Integer, retAttr As Integer
-        Dim Layer As New StringBuilder(0)
+        Dim EntText As New StringBuilder(0)
         Dim sCurrentEntInfo As String
         sCurrentEntInfo = ""
 
@@ -121,8 +121,8 @@ Public Class FLBitmapThreadClass
                     Select Case EntType.ToString
                         Case "TEXT", "MTEXT", "INSERT"
                             If EntType.ToString <> "INSERT" Then
-                                Layer = New StringBuilder(256)
-                                GetEntityInfoByTag(mFLChannel, "1", Layer)
+                                EntText = New StringBuilder(256)
+                                GetEntityInfoByTag(mFLChannel, "1", EntText)
                             Else
                                 Dim EName As New StringBuilder(256)
                                 GetEntityInfoByTag(mFLChannel, "2", EName)
@@ -140,7 +140,7 @@ Public Class FLBitmapThreadClass
                                         'prepare the next string.
                                         If AttrVal.ToString <> "" Then
                                             ' A copy: AttrVal is cleared for the next attribute below.
-                                            Layer = New StringBuilder(AttrVal.ToString)
+                                            EntText = New StringBuilder(AttrVal.ToString)
                                         End If
                                         Attrib.Length = 0
                                         AttrVal.Length = 0
@@ -156,12 +156,12 @@ Public Class FLBitmapThreadClass
                 End If
                 ' Text is kept space-delimited and the search includes the surrounding spaces, so
                 ' only whole repeated strings are skipped: "A", "B", "A" gives " A B ".
-                If Layer.ToString <> "" Then
+                If EntText.ToString <> "" Then
                     If sCurrentEntInfo = "" Then
-                        sCurrentEntInfo = " " & Layer.ToString & " "
-                    ElseIf InStr(sCurrentEntInfo, " " & Layer.ToString & " ") = 0 Then
+                        sCurrentEntInfo = " " & EntText.ToString & " "
+                    ElseIf InStr(sCurrentEntInfo, " " & EntText.ToString & " ") = 0 Then
                         'Add this text to the total.
-                        sCurrentEntInfo = sCurrentEntInfo & Layer.ToString & " "
+                        sCurrentEntInfo = sCurrentEntInfo & EntText.ToString & " "
                     End If
                 End If
 
