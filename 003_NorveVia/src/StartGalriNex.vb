@@ -29,15 +29,15 @@ Module StartGalriNex
             Return 0
         End If
 
-        Dim Inc As Int32 = 1
-        ReturnCode = OpenDwgWindow(hWind, Inc, X, Y, W, H)
+        Dim ChannelNo As Int32 = 1
+        ReturnCode = OpenDwgWindow(hWind, ChannelNo, X, Y, W, H)
         ' A result of 2 means the channel is taken, so up to 500 further channel numbers are tried
         ' in turn.
         If ReturnCode.ToInt64 = 2 Then
             Dim Count As Integer = 1
             Do
-                Inc += 1
-                ReturnCode = OpenDwgWindow(hWind, Inc, X, Y, W, H)
+                ChannelNo += 1
+                ReturnCode = OpenDwgWindow(hWind, ChannelNo, X, Y, W, H)
                 If ReturnCode.ToInt64 > 32 Then Exit Do
                 Count += 1
                 If Count > 500 Then Exit Do
@@ -49,7 +49,7 @@ Module StartGalriNex
             Return 0
         End If
 
-        Return Inc
+        Return ChannelNo
     End Function
 
     Public Function FindAndLoadGalriNexEngine() As Boolean
