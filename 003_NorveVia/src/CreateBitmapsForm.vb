@@ -95,19 +95,19 @@ Public Class CreateBitmapsForm
         'Sub-routine to create context menu with GalriNex commands
         Dim cm As ContextMenu
         Dim ms As MenuItem
-        Dim iChecked As Integer
+        Dim SelCount As Integer
 
         Try
             'Create new menu
             cm = New ContextMenu()
 
-            iChecked = listView1.SelectedItems.Count
+            SelCount = listView1.SelectedItems.Count
 
             cm.MenuItems.Clear()
             ms = cm.MenuItems.Add("Add Folder", New EventHandler(AddressOf AddFolderMenu_Clicked))
 
             ms = cm.MenuItems.Add("Include Sub-Folders", New EventHandler(AddressOf SubFoldersMenu_Clicked))
-            If iChecked = 0 Then
+            If SelCount = 0 Then
                 ms.Enabled = False
             Else
                 ' FolderItems is indexed by the item's Tag, not its list position. The list sorts
@@ -116,12 +116,12 @@ Public Class CreateBitmapsForm
             End If
 
             ms = cm.MenuItems.Add("Edit Folder", New EventHandler(AddressOf EditFolderMenu_Clicked))
-            If iChecked = 0 Then
+            If SelCount = 0 Then
                 ms.Enabled = False
             End If
 
             ms = cm.MenuItems.Add("Remove Folder", New EventHandler(AddressOf RemoveFolderMenu_Clicked))
-            If iChecked = 0 Then
+            If SelCount = 0 Then
                 ms.Enabled = False
             End If
 
@@ -226,7 +226,7 @@ Public Class CreateBitmapsForm
 
         Try
             Select Case Message
-                Case 15555
+                Case MSG_TYPE.Task_IN_Completed
                     LogObj.LogProgress("    Finish Message Recieved for Index: " & wParam.ToString & _
                                        ", BMPHandle = " & bObj.BitmapHandle.ToString, False)
                     If gFileIndex <> wParam Then
@@ -235,7 +235,7 @@ Public Class CreateBitmapsForm
                     Else
                         BitmapCreated_CallBack()
                     End If
-                Case 15556
+                Case MSG_TYPE.Task_IN_Failed
                     LogObj.LogProgress("***** Failed Message Recieved for Index: " & wParam.ToString & _
                                        ", BMPHandle = " & bObj.BitmapHandle.ToString, False)
                     If gFileIndex <> wParam Then
@@ -244,7 +244,7 @@ Public Class CreateBitmapsForm
                     Else
                         BitmapCreated_CallBack()
                     End If
-                Case 15560
+                Case MSG_TYPE.Task_IN_Kill
                     LogObj.LogProgress("****** GalriNex posted a quit message", False)
                     NeedToClose = True
             End Select
@@ -391,11 +391,11 @@ Public Class CreateBitmapsForm
     End Sub
 
     Private Sub ContextMenu1_Popup(ByVal sender As Object, ByVal e As EventArgs) Handles ContextMenu1.Popup
-        Dim ms As MenuItem, iChecked As Integer
+        Dim ms As MenuItem, SelCount As Integer
         'Context menu popup
 
         Try
-            iChecked = listView1.SelectedItems.Count
+            SelCount = listView1.SelectedItems.Count
 
             ' The items are rebuilt on every popup, so the enabled and checked states match the
             ' current selection.
@@ -404,19 +404,19 @@ Public Class CreateBitmapsForm
                 ms = .MenuItems.Add("Add Folder", New EventHandler(AddressOf AddFolderMenu_Clicked))
 
                 ms = .MenuItems.Add("Include Sub-Folders", New EventHandler(AddressOf SubFoldersMenu_Clicked))
-                If iChecked = 0 Then
+                If SelCount = 0 Then
                     ms.Enabled = False
                 Else
                     ms.Checked = FolderItems(listView1.SelectedItems(0).Tag).IncludeSubFolders
                 End If
 
                 ms = .MenuItems.Add("Edit Folder", New EventHandler(AddressOf EditFolderMenu_Clicked))
-                If iChecked = 0 Then
+                If SelCount = 0 Then
                     ms.Enabled = False
                 End If
 
                 ms = .MenuItems.Add("Remove Folder", New EventHandler(AddressOf RemoveFolderMenu_Clicked))
-                If iChecked = 0 Then
+                If SelCount = 0 Then
                     ms.Enabled = False
                 End If
             End With
