@@ -157,8 +157,7 @@ Public Class FTPClass
             FileNameToUse = Path.GetFileName(FileToUpload)
         End If
 
-        ' Flags 0 is FTP_TRANSFER_TYPE_UNKNOWN.
-        If FtpPutFile(m_hConnection, FileToUpload, FileNameToUse, 0, 0) Then
+        If FtpPutFile(m_hConnection, FileToUpload, FileNameToUse, FTP_TRANSFER_TYPE_UNKNOWN, 0) Then
             Return True
         Else
             ShowError("Could not upload this file!")
@@ -291,12 +290,12 @@ Public Class FTPClass
     ''' </summary>
     Public Function Connect(ByVal IP As String, ByVal UserName As String, ByVal Password As String, Optional ByVal UserAgent As String = "") As Boolean
         If UserAgent = "" Then UserAgent = "ftpuser@vendor.example"
-        m_hOpen = InternetOpen(UserAgent, 0, Nothing, Nothing, 0)
+        m_hOpen = InternetOpen(UserAgent, INTERNET_OPEN_TYPE_PRECONFIG, Nothing, Nothing, 0)
         ' An empty UserName sends no credentials, which WinINet treats as an anonymous login.
         If UserName = "" Then
-            m_hConnection = InternetConnect(m_hOpen, IP, INTERNET_DEFAULT_FTP_PORT, Nothing, Nothing, 1, IIf(PassiveConnection, INTERNET_FLAG_PASSIVE, 0), 0)
+            m_hConnection = InternetConnect(m_hOpen, IP, INTERNET_DEFAULT_FTP_PORT, Nothing, Nothing, INTERNET_SERVICE_FTP, IIf(PassiveConnection, INTERNET_FLAG_PASSIVE, 0), 0)
         Else
-            m_hConnection = InternetConnect(m_hOpen, IP, INTERNET_DEFAULT_FTP_PORT, UserName, Password, 1, IIf(PassiveConnection, INTERNET_FLAG_PASSIVE, 0), 0)
+            m_hConnection = InternetConnect(m_hOpen, IP, INTERNET_DEFAULT_FTP_PORT, UserName, Password, INTERNET_SERVICE_FTP, IIf(PassiveConnection, INTERNET_FLAG_PASSIVE, 0), 0)
         End If
         If m_hConnection = 0 Then
             ShowError("Failed to connect to server!")
