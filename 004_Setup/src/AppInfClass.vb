@@ -1121,13 +1121,13 @@ NextIndx:
                     ' (after), and a "0" before the colon means no source folder. So "0:Bin" gives
                     ' FromPath "" and Path "Bin". Without a colon the whole field becomes FromPath
                     ' and Path is empty.
-                    Call mSplitString(ArrayOfValues(2), ":", 0, ThisPath, ThisFromPath)
-                    If ThisPath = "0" Then
+                    Call mSplitString(ArrayOfValues(2), ":", 0, ThisFromPath, ThisPath)
+                    If ThisFromPath = "0" Then
                         ThisList(UBound(ThisList)).FromPath = ""
                     Else
-                        ThisList(UBound(ThisList)).FromPath = ThisPath
+                        ThisList(UBound(ThisList)).FromPath = ThisFromPath
                     End If
-                    ThisList(UBound(ThisList)).Path = ThisFromPath
+                    ThisList(UBound(ThisList)).Path = ThisPath
                 End If
 
             End If
