@@ -779,26 +779,26 @@ Public Class AppInfClass
 
     ''' <summary>
     ''' Adds one FILE_STRUCT per line with at least five fields, across the sections listed by
-    ''' mGetFilterSections. With AddToArray False the list is reset and filled from index 0. With
+    ''' mGetFileSections. With AddToArray False the list is reset and filled from index 0. With
     ''' True the caller's array must already be allocated, since its UBound is taken.
     ''' </summary>
     Public Function GetFileList(ByRef ThisFileList() As FILE_STRUCT, _
                                 ByVal AddToArray As Boolean) As Boolean
         Dim mSect As SECTION_STRUCT
         Dim strTemp As String
-        Dim FilterSections(0) As FILE_SECTION_STRUCT
+        Dim FileSections(0) As FILE_SECTION_STRUCT
         Dim Indx As Integer
         Dim j As Integer
         Dim ArrayOfValues(0) As String
         Dim iReturn As Integer
 
-        Call mGetFilterSections(FilterSections)
+        Call mGetFileSections(FileSections)
         If AddToArray = False Then
             ReDim ThisFileList(-1)
         End If
 
-        For Indx = 1 To UBound(FilterSections)
-            mSect = mGetThisSection(FilterSections(Indx).Section)
+        For Indx = 1 To UBound(FileSections)
+            mSect = mGetThisSection(FileSections(Indx).Section)
             If mSect.BufLength = 0 Then
                 GoTo NextIndx
             End If
@@ -809,8 +809,8 @@ Public Class AppInfClass
                 iReturn = mGetArrayOfValues(strTemp, ",", ArrayOfValues)
                 If iReturn >= 5 Then
                     ReDim Preserve ThisFileList(UBound(ThisFileList) + 1)
-                    ThisFileList(UBound(ThisFileList)).InstallToPath = FilterSections(Indx).Path
-                    ThisFileList(UBound(ThisFileList)).FromPath = FilterSections(Indx).FromPath
+                    ThisFileList(UBound(ThisFileList)).InstallToPath = FileSections(Indx).Path
+                    ThisFileList(UBound(ThisFileList)).FromPath = FileSections(Indx).FromPath
                     ' Everything up to and including the first ":" in the file name is dropped, so
                     ' "2:app.exe" becomes "app.exe".
                     j = InStr(1, ArrayOfValues(1), ":", vbTextCompare)
@@ -1077,7 +1077,7 @@ NextIndx:
     ''' Fills ThisList from [app.copy.appstuff], starting at index 1. When that section is missing,
     ''' ThisList is left as passed.
     ''' </summary>
-    Private Sub mGetFilterSections(ByRef ThisList() As FILE_SECTION_STRUCT)
+    Private Sub mGetFileSections(ByRef ThisList() As FILE_SECTION_STRUCT)
         Dim mSect As SECTION_STRUCT
         Dim strTemp As String
         Dim IsExcluded As Boolean
