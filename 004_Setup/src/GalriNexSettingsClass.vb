@@ -36,8 +36,8 @@ Public Class GalriNexSettingsClass
     Private Function FindGalriNex(ByVal WhichVersion As Integer) As Boolean
         Dim galrinexpath As String = ""
 
-        Dim classesRoot As RegistryKey = Registry.CurrentUser
-        Dim regKey As RegistryKey = classesRoot.OpenSubKey("SOFTWARE\Dordevel Software\GalriNex")
+        Dim currentUser As RegistryKey = Registry.CurrentUser
+        Dim regKey As RegistryKey = currentUser.OpenSubKey("SOFTWARE\Dordevel Software\GalriNex")
 
         If Not (regKey Is Nothing) Then
             ' The shared key's Path is used only when Val of CurVer equals the requested
@@ -61,7 +61,7 @@ Public Class GalriNexSettingsClass
             Select Case WhichVersion
                 Case 14, 15
 
-                    regKey = classesRoot.OpenSubKey("SOFTWARE\Dordevel Software\GalriNex" & WhichVersion.ToString)
+                    regKey = currentUser.OpenSubKey("SOFTWARE\Dordevel Software\GalriNex" & WhichVersion.ToString)
                     If Not (regKey Is Nothing) Then
                         galrinexpath = regKey.GetValue("Path")
                     End If
