@@ -143,11 +143,11 @@ Public Class AppSettings
             Try
                 ' The native call receives no buffer size, so 256 characters must be enough
                 ' for the path.
-                Dim mSB As New StringBuilder(256)
+                Dim sb As New StringBuilder(256)
 
                 If value = True Then mThisObj = GetControl(12)
-                FLUserGetProfilePath(mThisObj, mSB)
-                mGalriNexIniFile = mSB.ToString
+                FLUserGetProfilePath(mThisObj, sb)
+                mGalriNexIniFile = sb.ToString
             Catch ex As Exception
                 HandleError(True, ex, "", "AppSettings.IsGalriNex")
             End Try
