@@ -96,7 +96,7 @@ Public Module Module1
     Public Function GetProgramGroupFromPrevInstall(ByVal InstallPath As String) As String
         Dim Log As InstallLogClass = OpenInstallLog(InstallPath, False)
         If Log Is Nothing Then Return ""
-        Return CStr(Log.ReadString("ProgramGroup")) & ""
+        Return Log.ReadString("ProgramGroup") & ""
     End Function
 
     ''' <summary>Keeps where a previous install in InstallDir kept its user settings (galrinex.ini IniLocation).</summary>
