@@ -789,11 +789,10 @@ ByVal e As System.ComponentModel.DoWorkEventArgs)
     ''' </summary>
     Private Sub lblButton_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles lblBackButton.Paint, lblNextButton.Paint, lblFrameworkButton.Paint
 
-        Const flags As Integer = StringFormatFlags.NoClip
         Dim lbl As Label = CType(sender, Label)
 
         If Not lbl.Enabled Then
-            Dim sf As New StringFormat(CType(flags, StringFormatFlags))
+            Dim sf As New StringFormat(StringFormatFlags.NoClip)
             sf.Alignment = StringAlignment.Center
             sf.LineAlignment = StringAlignment.Center
             e.Graphics.Clear(Color.Black)
