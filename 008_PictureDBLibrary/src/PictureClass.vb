@@ -651,7 +651,7 @@ Public Class PictureClass
     ''' if none matches.
     ''' </summary>
     Public Function AddPictureRecord(ByVal Info As PictureInfo, ByVal PictureBuff() As Byte) As Boolean
-        Dim TagHndl, FNfld, FPfld, FDfld, BMTfld, BHfld, BSfld, S1fld, ST1fld As IntPtr
+        Dim TagHndl, FNfld, FPfld, FDfld, BMTfld, BHfld, BSfld, BCfld, ST1fld As IntPtr
         Dim SizeStr As String
         Dim dbStatus As Short
         Dim testPath As String
@@ -719,10 +719,9 @@ Public Class PictureClass
             BMTfld = CodeBase.d4field(mCurFileID, "BMAP_TYPE")
             BHfld = CodeBase.d4field(mCurFileID, "BITMAP")
             BSfld = CodeBase.d4field(mCurFileID, "BMAP_SIZE")
-            ' S1fld here is the BMAP_COLOR field. SETTING_1 is not written by this method, so an
-            ' edited record keeps its old value and a new one keeps what d4blank or d4appendStart
-            ' left.
-            S1fld = CodeBase.d4field(mCurFileID, "BMAP_COLOR")
+            ' SETTING_1 is not written by this method, so an edited record keeps its old value and
+            ' a new one keeps what d4blank or d4appendStart left.
+            BCfld = CodeBase.d4field(mCurFileID, "BMAP_COLOR")
             ST1fld = CodeBase.d4field(mCurFileID, "SEARCH_TXT")
 
             CodeBase.f4assign(FNfld, Info.FileName)
@@ -733,7 +732,7 @@ Public Class PictureClass
             ' expect exactly this form.
             SizeStr = CStr(Info.BitmapSize.Width) & "," & CStr(Info.BitmapSize.Height)
             CodeBase.f4assign(BSfld, SizeStr)
-            CodeBase.f4assign(S1fld, Info.BitmapColor.ToString)
+            CodeBase.f4assign(BCfld, Info.BitmapColor.ToString)
             CodeBase.f4memoAssign(ST1fld, Info.SearchText)
             ' With an empty Info.Path the FILE_PATH field is not assigned, so an edit keeps the
             ' stored folder.
