@@ -167,60 +167,60 @@ Public Class PictureClass
                 End If
             End If
             ' Ten elements are declared, and only indexes 0 to 8 are set as fields.
-            Dim mCurFields(9) As CodeBase.FIELD4INFO
+            Dim NewFields(9) As CodeBase.FIELD4INFO
 
             ' File Fields
-            mCurFields(0).fName = "FILE_NAME"
-            mCurFields(0).ftype = "C"
-            mCurFields(0).flength = 100
-            mCurFields(0).fdecimals = 0
+            NewFields(0).fName = "FILE_NAME"
+            NewFields(0).ftype = "C"
+            NewFields(0).flength = 100
+            NewFields(0).fdecimals = 0
 
-            mCurFields(1).fName = "FILE_PATH"
-            mCurFields(1).ftype = "C"
-            mCurFields(1).flength = 250
-            mCurFields(1).fdecimals = 0
+            NewFields(1).fName = "FILE_PATH"
+            NewFields(1).ftype = "C"
+            NewFields(1).flength = 250
+            NewFields(1).fdecimals = 0
 
             ' FILE_DATE = SQL Date
-            mCurFields(2).fName = "FILE_DATE"
-            mCurFields(2).ftype = "C"
-            mCurFields(2).flength = 10
-            mCurFields(2).fdecimals = 0
+            NewFields(2).fName = "FILE_DATE"
+            NewFields(2).ftype = "C"
+            NewFields(2).flength = 10
+            NewFields(2).fdecimals = 0
 
             ' BMAP_TYPE = SQL Char * 4
-            mCurFields(3).fName = "BMAP_TYPE"
-            mCurFields(3).ftype = "C"
-            mCurFields(3).flength = 4
-            mCurFields(3).fdecimals = 0
+            NewFields(3).fName = "BMAP_TYPE"
+            NewFields(3).ftype = "C"
+            NewFields(3).flength = 4
+            NewFields(3).fdecimals = 0
 
             ' BITMAP = SQL Image
-            mCurFields(4).fName = "BITMAP"
-            mCurFields(4).ftype = "M"
-            mCurFields(4).flength = 10
-            mCurFields(4).fdecimals = 0
+            NewFields(4).fName = "BITMAP"
+            NewFields(4).ftype = "M"
+            NewFields(4).flength = 10
+            NewFields(4).fdecimals = 0
 
             ' SETTING_1 = C long
-            mCurFields(5).fName = "SETTING_1"
-            mCurFields(5).ftype = "N"
-            mCurFields(5).flength = 6
-            mCurFields(5).fdecimals = 0
+            NewFields(5).fName = "SETTING_1"
+            NewFields(5).ftype = "N"
+            NewFields(5).flength = 6
+            NewFields(5).fdecimals = 0
 
             ' BMAP_SIZE = SQL char * 7
-            mCurFields(6).fName = "BMAP_SIZE"
-            mCurFields(6).ftype = "C"
-            mCurFields(6).flength = 7
-            mCurFields(6).fdecimals = 0
+            NewFields(6).fName = "BMAP_SIZE"
+            NewFields(6).ftype = "C"
+            NewFields(6).flength = 7
+            NewFields(6).fdecimals = 0
 
             ' BMAP_COLOR = numeric (3,0)
-            mCurFields(7).fName = "BMAP_COLOR"
-            mCurFields(7).ftype = "N"
-            mCurFields(7).flength = 3
-            mCurFields(7).fdecimals = 0
+            NewFields(7).fName = "BMAP_COLOR"
+            NewFields(7).ftype = "N"
+            NewFields(7).flength = 3
+            NewFields(7).fdecimals = 0
 
             ' SEARCH_TXT = SQL Text type
-            mCurFields(8).fName = "SEARCH_TXT"
-            mCurFields(8).ftype = "M"
-            mCurFields(8).flength = 10
-            mCurFields(8).fdecimals = 0
+            NewFields(8).fName = "SEARCH_TXT"
+            NewFields(8).ftype = "M"
+            NewFields(8).flength = 10
+            NewFields(8).fdecimals = 0
 
             ' unique = 0 lets many records share a key. That covers all the "*f" folder records
             ' and the same file name stored under different folders.
@@ -236,7 +236,7 @@ Public Class PictureClass
             CodeBase.code4safety(CB, 1)
 
             Dim FileHndl As IntPtr
-            FileHndl = CodeBase.d4create(CB, DatabasePath & DatabaseName, mCurFields, createTags)
+            FileHndl = CodeBase.d4create(CB, DatabasePath & DatabaseName, NewFields, createTags)
 
             ' The table is created, closed, reopened deny-write to add the revision record, then
             ' closed again. True means all three steps worked, and the database is left closed.
