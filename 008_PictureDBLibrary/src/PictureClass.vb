@@ -228,9 +228,8 @@ Public Class PictureClass
             createTags(0).name = "FILE_NAME"
             createTags(0).expression = "FILE_NAME"
             createTags(0).unique = 0        ' DuplicateMode = Yes
-            ' Access mode 1 is OPEN4DENY_RW in the Access enum, so the new table is created for
-            ' exclusive use.
-            CodeBase.code4accessMode(CB, 1)
+            ' The new table is created for exclusive use.
+            CodeBase.code4accessMode(CB, Access.OPEN4DENY_RW)
             ' With safety on, d4create does not overwrite an existing table, so creating over an
             ' existing database fails and returns False.
             CodeBase.code4safety(CB, 1)
