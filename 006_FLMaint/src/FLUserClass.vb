@@ -43,7 +43,7 @@ Public Class FLUserClass
 
     Public Sub New(ByVal GalriNexVersion As Integer)
         Dim TempPath As String
-        Dim WinPath As String
+        Dim IniLocationBuffer As String
         Dim IniLocation As String = Nothing
         Dim UserRoot As RegistryKey = Registry.CurrentUser
 
@@ -55,12 +55,12 @@ Public Class FLUserClass
 
         ' The API writes into this buffer in place; 256 nulls leave room for 255 characters plus
         ' the terminator, and only the text before the first null is kept.
-        WinPath = New String(ControlChars.NullChar, mSize)
+        IniLocationBuffer = New String(ControlChars.NullChar, mSize)
         ' A missing file or entry yields the default, which selects the roaming application data
         ' folder.
-        GetPrivateProfileString("GALRINEX", "IniLocation", "CSIDL_APPDATA", WinPath, mSize, INIFile)
+        GetPrivateProfileString("GALRINEX", "IniLocation", "CSIDL_APPDATA", IniLocationBuffer, mSize, INIFile)
 
-        IniLocation = Left(WinPath, InStr(WinPath, ControlChars.NullChar) - 1)
+        IniLocation = Left(IniLocationBuffer, InStr(IniLocationBuffer, ControlChars.NullChar) - 1)
 
         Select Case IniLocation
             Case "CSIDL_LOCAL_APPDATA"
