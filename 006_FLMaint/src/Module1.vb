@@ -1194,7 +1194,7 @@ Module Module1
     Public Function DownloadFiles(ByVal FilesToCheck() As FILE_LIST) As Integer
         'returns 1 for sucess, -1 for download failure, -2 for failure to unzip.
         Dim IDX As Integer
-        Dim PathObj As ZipFile
+        Dim DownloadedZip As ZipFile
         Dim DL_Status As Integer = 1
         Dim ZipFileName As String
         Dim GotFile As Boolean = False
@@ -1271,16 +1271,16 @@ Module Module1
                         'now, unzip the file
                         If File.Exists(TmpPath & ZipFileName) Then
                             Try
-                                PathObj = ZipFile.Read(TmpPath & ZipFileName)
+                                DownloadedZip = ZipFile.Read(TmpPath & ZipFileName)
                             Catch ex As Exception
                                 DebugOutput("Unzip read failed: " & FilesToCheck(IDX).FileName & ", " & ex.Message)
                                 PostStatus("Unzip read failed: " & FilesToCheck(IDX).FileName, StatusObj, StatusListObj)
                                 DeleteFile(TmpPath & ZipFileName)
                                 Return (-2)
                             End Try
-                            If PathObj.Count > 0 Then
+                            If DownloadedZip.Count > 0 Then
                                 Try
-                                    PathObj.ExtractAll(LocalDownloadDir & FilesToCheck(IDX).LocalFolder,
+                                    DownloadedZip.ExtractAll(LocalDownloadDir & FilesToCheck(IDX).LocalFolder,
                                                        ExtractExistingFileAction.OverwriteSilently)
                                     If File.Exists(LocalDownloadDir & FilesToCheck(IDX).LocalFolder &
                                                    FilesToCheck(IDX).FileName) Then
@@ -1301,7 +1301,7 @@ Module Module1
                                 DL_Status = -1
                             End If
                             'done with file
-                            PathObj.Dispose()
+                            DownloadedZip.Dispose()
                             DeleteFile(TmpPath & ZipFileName)
                             'log that we updated the file
                             LogUpdate(FilesToCheck(IDX).LocalFolder & FilesToCheck(IDX).FileName)
