@@ -1567,23 +1567,23 @@ Module Module1
             UpdateString = CStr(Now) & "  " & UpdateString & vbCrLf
             Dim LogFile As String = FLPath & "updates\Maint_update.log"
             If KillLog And File.Exists(LogFile) Then DeleteFile(LogFile)
-            Dim Readstream As New FileStream(LogFile, FileMode.OpenOrCreate)
-            If Readstream.Length > 200000 Then
+            Dim LogStream As New FileStream(LogFile, FileMode.OpenOrCreate)
+            If LogStream.Length > 200000 Then
                 'kill this log, make a new one
                 Try
-                    Readstream.Close()
+                    LogStream.Close()
                     DeleteFile(LogFile)
-                    Readstream = New FileStream(LogFile, FileMode.OpenOrCreate)
+                    LogStream = New FileStream(LogFile, FileMode.OpenOrCreate)
                 Catch ex As Exception
                     'file must have busy - couldn't delete.
                     'In this case, we just append and hope for the best
                 End Try
             End If
-            Dim TxtWriter As New StreamWriter(Readstream)
-            Readstream.Seek(0, SeekOrigin.End)
+            Dim TxtWriter As New StreamWriter(LogStream)
+            LogStream.Seek(0, SeekOrigin.End)
             TxtWriter.WriteLine(UpdateString)
             TxtWriter.Close()
-            Readstream.Close()
+            LogStream.Close()
         Catch ex As Exception
             HandleError(True, ex,, "LogUpdate")
         End Try
@@ -1605,12 +1605,12 @@ Module Module1
                 Else
                     OutputStr = OutputStr
                 End If
-                Dim Readstream As New FileStream(LogFile, FileMode.OpenOrCreate)
-                Dim TxtWriter As New StreamWriter(Readstream)
-                Readstream.Seek(0, SeekOrigin.End)
+                Dim LogStream As New FileStream(LogFile, FileMode.OpenOrCreate)
+                Dim TxtWriter As New StreamWriter(LogStream)
+                LogStream.Seek(0, SeekOrigin.End)
                 TxtWriter.WriteLine(OutputStr)
                 TxtWriter.Close()
-                Readstream.Close()
+                LogStream.Close()
             End If
         Catch ex As System.Security.SecurityException
             IsDebug = False
@@ -1624,13 +1624,13 @@ Module Module1
         Try
             If LogFolder = "" Then Exit Sub
             Dim LogFile As String = LogFolder & "FL_Maint_Error.log"
-            Dim Readstream As New FileStream(LogFile, FileMode.OpenOrCreate)
-            If Readstream.Length > 200000 Then
+            Dim LogStream As New FileStream(LogFile, FileMode.OpenOrCreate)
+            If LogStream.Length > 200000 Then
                 'kill this log, make a new one
                 Try
-                    Readstream.Close()
+                    LogStream.Close()
                     DeleteFile(LogFile)
-                    Readstream = New FileStream(LogFile, FileMode.OpenOrCreate)
+                    LogStream = New FileStream(LogFile, FileMode.OpenOrCreate)
                 Catch ex As Exception
                     'file must have busy - couldn't delete.
                 End Try
@@ -1651,11 +1651,11 @@ Module Module1
             If Not exObj Is Nothing Then MsgText &= vbCrLf & " Debug: " & exObj.ToString
             MsgText &= vbCrLf
 
-            Dim TxtWriter As New StreamWriter(Readstream)
-            Readstream.Seek(0, SeekOrigin.End)
+            Dim TxtWriter As New StreamWriter(LogStream)
+            LogStream.Seek(0, SeekOrigin.End)
             TxtWriter.WriteLine(MsgText)
             TxtWriter.Close()
-            Readstream.Close()
+            LogStream.Close()
             If IsDebug Then
                 If ErrorStr <> "" Then
                     LogText = "Error: " & ErrorStr
