@@ -1329,8 +1329,8 @@ Module Module1
         'needed files to avoid duplicaion problems.
         'we need to not add files for dll where a newer dgn version is installed
         'and just create a check here for 
-        Dim IsFileThere As Boolean
-        Dim IsFileLM As Boolean
+        Dim Has32BitEngine As Boolean
+        Dim Has64BitEngine As Boolean
         Dim OsMatchs As Boolean
         'make sure that we are reading in with utf-8
         'this is the default for xml.load
@@ -1342,11 +1342,11 @@ Module Module1
 
             DebugOutput("in CreateListOfFilesToCheckFromXML")
             'we want to set needdownload to false if the db dll's and the dgn dlls are in the fldir
-            IsFileThere = False
-            IsFileLM = False
+            Has32BitEngine = False
+            Has64BitEngine = False
 
-            If File.Exists(FLPath & "fleng32.dll") Then IsFileThere = True
-            If File.Exists(FLPath & "flengine.dll") Then IsFileLM = True
+            If File.Exists(FLPath & "fleng32.dll") Then Has32BitEngine = True
+            If File.Exists(FLPath & "flengine.dll") Then Has64BitEngine = True
 
             Dim node As Xml.XmlNode = dom.SelectSingleNode("//maint/url")
             DownloadWebSite = node.InnerXml
@@ -1361,7 +1361,7 @@ Module Module1
                     Dim ListIDX As Integer
                     Dim OS As String = node.Attributes("os").Value.ToString
 
-                    OsMatchs = ((IsFileThere And OS = "32") Or (IsFileLM And OS = "64") Or
+                    OsMatchs = ((Has32BitEngine And OS = "32") Or (Has64BitEngine And OS = "64") Or
                                 OS = "dual")
                     If OsMatchs Then
                         ListIDX = UBound(ListOfFiles) + 1
