@@ -909,7 +909,7 @@ Module Module1
                 Else
                     'errors here are that we could not contact the server - we are behind a firewall, or the website is down (like during service)
                     DebugOutput("Could not contact server!")
-                    MsgboxA("Could not contact server!", AppTitle, 48)
+                    MsgboxA("Could not contact server!", AppTitle, MsgBoxStyle.Exclamation)
                 End If
             End If
             DebugOutput("finished RetrieveListOfDBMSRevisions")
