@@ -1602,8 +1602,6 @@ Module Module1
                     OutputStr &= vbCrLf & "DebugRev: " & DebugVersion
                     OutputStr &= vbCrLf & ".NET Version: " & Environment.Version.ToString
                     OutputStr &= vbCrLf
-                Else
-                    OutputStr = OutputStr
                 End If
                 Dim LogStream As New FileStream(LogFile, FileMode.OpenOrCreate)
                 Dim TxtWriter As New StreamWriter(LogStream)
