@@ -108,7 +108,7 @@ Module Module1
         ' the checklist window open.
         If IsSilentUninstall Then
             Dim SilentList() As String
-            Dim CurClass As String, OldClass As String, NewEXEPath As String
+            Dim CurClass As String, OldClass As String, OldEXEPath As String
             CurClass = FLReg.GetCurFLAppClassName
             ' If another version's class is the current one, it owns the associations, so only
             ' this class's entry is removed and its extensions are left alone.
@@ -136,13 +136,13 @@ Module Module1
             ' When an older version is recorded and its executable still exists, its extensions
             ' are pointed back at it and it becomes current again.
             If OldClass <> "" Then
-                NewEXEPath = FLReg.GetOldFLAppEXEPath
-                If Dir(NewEXEPath) <> "" Then
+                OldEXEPath = FLReg.GetOldFLAppEXEPath
+                If Dir(OldEXEPath) <> "" Then
                     ReDim SilentList(-1)
                     FLReg.GetGalriNexFileAssociationList(SilentList, OldClass)
                     For Each Ext As String In SilentList
                         If Ext <> "" Then
-                            FLReg.AddGalriNexAssossiation(Ext, NewEXEPath)
+                            FLReg.AddGalriNexAssossiation(Ext, OldEXEPath)
                         End If
                     Next
                     FLReg.SetThisFLClassAsCurrent(OldClass, False)
