@@ -479,7 +479,7 @@ Module Module1
         ' ends the scan. A rejected entry still advances the counter.
         Do Until SetInfo = ""
             ThisExt = New EXT_INFO
-            If GetFiletypeFromImport(SetInfo, ThisExt, True) Then
+            If GetFiletypeFromImport(SetInfo, ThisExt, cnstExcludeInso) Then
                 ReDim Preserve MainExtList(UBound(MainExtList) + 1)
                 MainExtList(UBound(MainExtList)) = ThisExt
                 MainExtList(UBound(MainExtList)).InListBox = True
