@@ -433,7 +433,7 @@ Module Module1
         If MyThemeStyle >= 0 Then
             frmMain.StyleManager1.ManagerStyle = CType(MyThemeStyle, DevComponents.DotNetBar.eStyle)
         Else
-            frmMain.StyleManager1.ManagerStyle = CType(2, DevComponents.DotNetBar.eStyle)
+            frmMain.StyleManager1.ManagerStyle = DevComponents.DotNetBar.eStyle.Office2007Black
         End If
         MyThemeTint = FLUser.ReadString("ThemeTint", "69,98,135")
         If MyThemeTint <> "" Then frmMain.StyleManager1.ManagerColorTint = ColorFromRGBString(MyThemeTint)
