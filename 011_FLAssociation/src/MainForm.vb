@@ -30,23 +30,23 @@ Public Class MainForm
             End If
         Next
 
-        Dim tmpstr() As String
-        tmpstr = txtExtraFormats.Text.Split(","c)
+        Dim ExtraExts() As String
+        ExtraExts = txtExtraFormats.Text.Split(","c)
 
-        For Each tmer As String In tmpstr
+        For Each ExtraExt As String In ExtraExts
             ' Doubled or trailing commas give empty entries, which are skipped here.
-            If tmer <> "" Then 'Eliminates any zero length entries
+            If ExtraExt <> "" Then 'Eliminates any zero length entries
                 ' Entries are used as typed, without trimming; "gtx" becomes ".gtx".
-                If Not tmer.StartsWith(".") Then tmer = "." & tmer
+                If Not ExtraExt.StartsWith(".") Then ExtraExt = "." & ExtraExt
 
-                kndx = FindIndexInMainList(tmer)
+                kndx = FindIndexInMainList(ExtraExt)
 
                 If kndx > -1 Then  'Is it in the master list?
                     MainExtList(kndx).Selected = True  'If so, mark it for selection.
                 Else
                     'Nope, we don't have this one - ADD
                     ReDim Preserve MainExtList(UBound(MainExtList) + 1)
-                    MainExtList(UBound(MainExtList)).Extension = tmer
+                    MainExtList(UBound(MainExtList)).Extension = ExtraExt
                     MainExtList(UBound(MainExtList)).InListBox = False
                     MainExtList(UBound(MainExtList)).PrevAssoc = False
                     MainExtList(UBound(MainExtList)).Selected = True
