@@ -482,11 +482,6 @@ Public Class FLAssociation
 
 
     Private Function FileExists(ByVal FileName As String) As Boolean
-        Dim TempVar As Boolean = False
-
-        If Dir(FileName) <> "" Then
-            TempVar = True
-        End If
-        Return TempVar
+        Return Dir(FileName) <> ""
     End Function
 End Class
