@@ -25,7 +25,7 @@ Public Class SlideForm
     Private Declare Function WritePrivateProfileString Lib "kernel32.dll" _
         Alias "WritePrivateProfileString" (ByVal fieldsection As String, _
                                            ByVal inifield As String, _
-                                           ByVal FLPath As String, _
+                                           ByVal lpString As String, _
                                            ByVal FLUserIni As String) As Integer
 
 
