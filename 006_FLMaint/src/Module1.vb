@@ -909,7 +909,7 @@ Module Module1
                 Else
                     'errors here are that we could not contact the server - we are behind a firewall, or the website is down (like during service)
                     DebugOutput("Could not contact server!")
-                    MsgboxA("Could not contact server!", AppTitle, 48)
+                    MsgboxA("Could not contact server!", AppTitle, MsgBoxStyle.Exclamation)
                 End If
             End If
             DebugOutput("finished RetrieveListOfDBMSRevisions")
@@ -1194,7 +1194,7 @@ Module Module1
     Public Function DownloadFiles(ByVal FilesToCheck() As FILE_LIST) As Integer
         'returns 1 for sucess, -1 for download failure, -2 for failure to unzip.
         Dim IDX As Integer
-        Dim PathObj As ZipFile
+        Dim DownloadedZip As ZipFile
         Dim DL_Status As Integer = 1
         Dim ZipFileName As String
         Dim GotFile As Boolean = False
@@ -1271,16 +1271,16 @@ Module Module1
                         'now, unzip the file
                         If File.Exists(TmpPath & ZipFileName) Then
                             Try
-                                PathObj = ZipFile.Read(TmpPath & ZipFileName)
+                                DownloadedZip = ZipFile.Read(TmpPath & ZipFileName)
                             Catch ex As Exception
                                 DebugOutput("Unzip read failed: " & FilesToCheck(IDX).FileName & ", " & ex.Message)
                                 PostStatus("Unzip read failed: " & FilesToCheck(IDX).FileName, StatusObj, StatusListObj)
                                 DeleteFile(TmpPath & ZipFileName)
                                 Return (-2)
                             End Try
-                            If PathObj.Count > 0 Then
+                            If DownloadedZip.Count > 0 Then
                                 Try
-                                    PathObj.ExtractAll(LocalDownloadDir & FilesToCheck(IDX).LocalFolder,
+                                    DownloadedZip.ExtractAll(LocalDownloadDir & FilesToCheck(IDX).LocalFolder,
                                                        ExtractExistingFileAction.OverwriteSilently)
                                     If File.Exists(LocalDownloadDir & FilesToCheck(IDX).LocalFolder &
                                                    FilesToCheck(IDX).FileName) Then
@@ -1301,7 +1301,7 @@ Module Module1
                                 DL_Status = -1
                             End If
                             'done with file
-                            PathObj.Dispose()
+                            DownloadedZip.Dispose()
                             DeleteFile(TmpPath & ZipFileName)
                             'log that we updated the file
                             LogUpdate(FilesToCheck(IDX).LocalFolder & FilesToCheck(IDX).FileName)
@@ -1329,8 +1329,8 @@ Module Module1
         'needed files to avoid duplicaion problems.
         'we need to not add files for dll where a newer dgn version is installed
         'and just create a check here for 
-        Dim IsFileThere As Boolean
-        Dim IsFileLM As Boolean
+        Dim Has32BitEngine As Boolean
+        Dim Has64BitEngine As Boolean
         Dim OsMatchs As Boolean
         'make sure that we are reading in with utf-8
         'this is the default for xml.load
@@ -1342,11 +1342,11 @@ Module Module1
 
             DebugOutput("in CreateListOfFilesToCheckFromXML")
             'we want to set needdownload to false if the db dll's and the dgn dlls are in the fldir
-            IsFileThere = False
-            IsFileLM = False
+            Has32BitEngine = False
+            Has64BitEngine = False
 
-            If File.Exists(FLPath & "fleng32.dll") Then IsFileThere = True
-            If File.Exists(FLPath & "flengine.dll") Then IsFileLM = True
+            If File.Exists(FLPath & "fleng32.dll") Then Has32BitEngine = True
+            If File.Exists(FLPath & "flengine.dll") Then Has64BitEngine = True
 
             Dim node As Xml.XmlNode = dom.SelectSingleNode("//maint/url")
             DownloadWebSite = node.InnerXml
@@ -1361,7 +1361,7 @@ Module Module1
                     Dim ListIDX As Integer
                     Dim OS As String = node.Attributes("os").Value.ToString
 
-                    OsMatchs = ((IsFileThere And OS = "32") Or (IsFileLM And OS = "64") Or
+                    OsMatchs = ((Has32BitEngine And OS = "32") Or (Has64BitEngine And OS = "64") Or
                                 OS = "dual")
                     If OsMatchs Then
                         ListIDX = UBound(ListOfFiles) + 1
@@ -1567,23 +1567,23 @@ Module Module1
             UpdateString = CStr(Now) & "  " & UpdateString & vbCrLf
             Dim LogFile As String = FLPath & "updates\Maint_update.log"
             If KillLog And File.Exists(LogFile) Then DeleteFile(LogFile)
-            Dim Readstream As New FileStream(LogFile, FileMode.OpenOrCreate)
-            If Readstream.Length > 200000 Then
+            Dim LogStream As New FileStream(LogFile, FileMode.OpenOrCreate)
+            If LogStream.Length > 200000 Then
                 'kill this log, make a new one
                 Try
-                    Readstream.Close()
+                    LogStream.Close()
                     DeleteFile(LogFile)
-                    Readstream = New FileStream(LogFile, FileMode.OpenOrCreate)
+                    LogStream = New FileStream(LogFile, FileMode.OpenOrCreate)
                 Catch ex As Exception
                     'file must have busy - couldn't delete.
                     'In this case, we just append and hope for the best
                 End Try
             End If
-            Dim TxtWriter As New StreamWriter(Readstream)
-            Readstream.Seek(0, SeekOrigin.End)
+            Dim TxtWriter As New StreamWriter(LogStream)
+            LogStream.Seek(0, SeekOrigin.End)
             TxtWriter.WriteLine(UpdateString)
             TxtWriter.Close()
-            Readstream.Close()
+            LogStream.Close()
         Catch ex As Exception
             HandleError(True, ex,, "LogUpdate")
         End Try
@@ -1602,15 +1602,13 @@ Module Module1
                     OutputStr &= vbCrLf & "DebugRev: " & DebugVersion
                     OutputStr &= vbCrLf & ".NET Version: " & Environment.Version.ToString
                     OutputStr &= vbCrLf
-                Else
-                    OutputStr = OutputStr
                 End If
-                Dim Readstream As New FileStream(LogFile, FileMode.OpenOrCreate)
-                Dim TxtWriter As New StreamWriter(Readstream)
-                Readstream.Seek(0, SeekOrigin.End)
+                Dim LogStream As New FileStream(LogFile, FileMode.OpenOrCreate)
+                Dim TxtWriter As New StreamWriter(LogStream)
+                LogStream.Seek(0, SeekOrigin.End)
                 TxtWriter.WriteLine(OutputStr)
                 TxtWriter.Close()
-                Readstream.Close()
+                LogStream.Close()
             End If
         Catch ex As System.Security.SecurityException
             IsDebug = False
@@ -1624,13 +1622,13 @@ Module Module1
         Try
             If LogFolder = "" Then Exit Sub
             Dim LogFile As String = LogFolder & "FL_Maint_Error.log"
-            Dim Readstream As New FileStream(LogFile, FileMode.OpenOrCreate)
-            If Readstream.Length > 200000 Then
+            Dim LogStream As New FileStream(LogFile, FileMode.OpenOrCreate)
+            If LogStream.Length > 200000 Then
                 'kill this log, make a new one
                 Try
-                    Readstream.Close()
+                    LogStream.Close()
                     DeleteFile(LogFile)
-                    Readstream = New FileStream(LogFile, FileMode.OpenOrCreate)
+                    LogStream = New FileStream(LogFile, FileMode.OpenOrCreate)
                 Catch ex As Exception
                     'file must have busy - couldn't delete.
                 End Try
@@ -1651,11 +1649,11 @@ Module Module1
             If Not exObj Is Nothing Then MsgText &= vbCrLf & " Debug: " & exObj.ToString
             MsgText &= vbCrLf
 
-            Dim TxtWriter As New StreamWriter(Readstream)
-            Readstream.Seek(0, SeekOrigin.End)
+            Dim TxtWriter As New StreamWriter(LogStream)
+            LogStream.Seek(0, SeekOrigin.End)
             TxtWriter.WriteLine(MsgText)
             TxtWriter.Close()
-            Readstream.Close()
+            LogStream.Close()
             If IsDebug Then
                 If ErrorStr <> "" Then
                     LogText = "Error: " & ErrorStr

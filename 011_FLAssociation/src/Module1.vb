@@ -108,7 +108,7 @@ Module Module1
         ' the checklist window open.
         If IsSilentUninstall Then
             Dim SilentList() As String
-            Dim CurClass As String, OldClass As String, NewEXEPath As String
+            Dim CurClass As String, OldClass As String, OldEXEPath As String
             CurClass = FLReg.GetCurFLAppClassName
             ' If another version's class is the current one, it owns the associations, so only
             ' this class's entry is removed and its extensions are left alone.
@@ -136,13 +136,13 @@ Module Module1
             ' When an older version is recorded and its executable still exists, its extensions
             ' are pointed back at it and it becomes current again.
             If OldClass <> "" Then
-                NewEXEPath = FLReg.GetOldFLAppEXEPath
-                If Dir(NewEXEPath) <> "" Then
+                OldEXEPath = FLReg.GetOldFLAppEXEPath
+                If Dir(OldEXEPath) <> "" Then
                     ReDim SilentList(-1)
                     FLReg.GetGalriNexFileAssociationList(SilentList, OldClass)
                     For Each Ext As String In SilentList
                         If Ext <> "" Then
-                            FLReg.AddGalriNexAssossiation(Ext, NewEXEPath)
+                            FLReg.AddGalriNexAssossiation(Ext, OldEXEPath)
                         End If
                     Next
                     FLReg.SetThisFLClassAsCurrent(OldClass, False)
@@ -433,7 +433,7 @@ Module Module1
         If MyThemeStyle >= 0 Then
             frmMain.StyleManager1.ManagerStyle = CType(MyThemeStyle, DevComponents.DotNetBar.eStyle)
         Else
-            frmMain.StyleManager1.ManagerStyle = CType(2, DevComponents.DotNetBar.eStyle)
+            frmMain.StyleManager1.ManagerStyle = DevComponents.DotNetBar.eStyle.Office2007Black
         End If
         MyThemeTint = FLUser.ReadString("ThemeTint", "69,98,135")
         If MyThemeTint <> "" Then frmMain.StyleManager1.ManagerColorTint = ColorFromRGBString(MyThemeTint)
@@ -479,7 +479,7 @@ Module Module1
         ' ends the scan. A rejected entry still advances the counter.
         Do Until SetInfo = ""
             ThisExt = New EXT_INFO
-            If GetFiletypeFromImport(SetInfo, ThisExt, True) Then
+            If GetFiletypeFromImport(SetInfo, ThisExt, cnstExcludeInso) Then
                 ReDim Preserve MainExtList(UBound(MainExtList) + 1)
                 MainExtList(UBound(MainExtList)) = ThisExt
                 MainExtList(UBound(MainExtList)).InListBox = True
