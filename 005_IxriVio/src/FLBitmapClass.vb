@@ -24,7 +24,7 @@ Public Class FLBitmapClass
     Private mBitmapForground As Color
     Private mBitMapChannel As Integer = 0
     Private mUnsupportedBitmap As Bitmap
-    Private mUnUnCatalogedBitmap As Bitmap
+    Private mUncatalogedBitmap As Bitmap
     Private mSupportedInProBitmap As Bitmap
     Private FilesAreBeingDisplayed As Boolean
     Private mFileList() As FILE_LIST_W_INFO
@@ -105,7 +105,7 @@ Public Class FLBitmapClass
         End Property
         Public Property X() As Single
             Get
-                Return CType(m_X, Single)
+                Return m_X
             End Get
             Set(ByVal value As Single)
                 m_X = value
@@ -113,7 +113,7 @@ Public Class FLBitmapClass
         End Property
         Public Property Y() As Single
             Get
-                Return CType(m_Y, Single)
+                Return m_Y
             End Get
             Set(ByVal value As Single)
                 m_Y = value
@@ -144,7 +144,7 @@ Public Class FLBitmapClass
             mIgnoreResizeEvent = True
             mParent = Parent
             mParent.Visible = True
-            CType(mParent, DevComponents.DotNetBar.PanelEx).AutoScroll = False
+            mParent.AutoScroll = False
             mDisplayPanel = New DevComponents.DotNetBar.PanelEx
             With mDisplayPanel
                 .Style.BackColor1.ColorSchemePart = DevComponents.DotNetBar.eColorSchemePart.BarBackground
@@ -499,9 +499,9 @@ Public Class FLBitmapClass
                 mUnsupportedBitmap.Dispose()
                 mUnsupportedBitmap = Nothing
             End If
-            If mUnUnCatalogedBitmap IsNot Nothing Then
-                mUnUnCatalogedBitmap.Dispose()
-                mUnUnCatalogedBitmap = Nothing
+            If mUncatalogedBitmap IsNot Nothing Then
+                mUncatalogedBitmap.Dispose()
+                mUncatalogedBitmap = Nothing
             End If
             Select Case FolderInfo.BitmapColor
                 Case 7
@@ -1191,22 +1191,22 @@ Public Class FLBitmapClass
             If mSupportedInProBitmap Is Nothing Then
                 mSupportedInProBitmap = New Bitmap(mBitmapWidth, mBitmapHeight)
                 Dim g As Graphics = Graphics.FromImage(mSupportedInProBitmap)
-                Dim MusIt As Integer
-                Dim mustDown As Integer
+                Dim TextX As Integer
+                Dim TextY As Integer
                 Dim b As New SolidBrush(mBitmapForground)
                 g.Clear(mBitmapBackground)
-                Dim NotCatalogedFont As New Font("Arial", 12, FontStyle.Bold)
+                Dim CaptionFont As New Font("Arial", 12, FontStyle.Bold)
                 Dim size As New SizeF
-                size = g.MeasureString("Supported in", NotCatalogedFont)
-                MusIt = (mBitmapWidth - size.Width) / 2
-                mustDown = (mBitmapHeight - NotCatalogedFont.Height * 2) / 2
-                g.DrawString("Supported in", NotCatalogedFont, b, MusIt, mustDown)
+                size = g.MeasureString("Supported in", CaptionFont)
+                TextX = (mBitmapWidth - size.Width) / 2
+                TextY = (mBitmapHeight - CaptionFont.Height * 2) / 2
+                g.DrawString("Supported in", CaptionFont, b, TextX, TextY)
 
                 'Now draw the next line
-                size = g.MeasureString("Pro Version", NotCatalogedFont)
-                MusIt = (mBitmapWidth - size.Width) / 2
-                mustDown = mustDown + size.Height
-                g.DrawString("Pro Version", NotCatalogedFont, b, MusIt, mustDown)
+                size = g.MeasureString("Pro Version", CaptionFont)
+                TextX = (mBitmapWidth - size.Width) / 2
+                TextY = TextY + size.Height
+                g.DrawString("Pro Version", CaptionFont, b, TextX, TextY)
 
             End If
             GetSupportedInProBitmap = mSupportedInProBitmap
@@ -1220,22 +1220,22 @@ Public Class FLBitmapClass
             If mUnsupportedBitmap Is Nothing Then
                 mUnsupportedBitmap = New Bitmap(mBitmapWidth, mBitmapHeight)
                 Dim g As Graphics = Graphics.FromImage(mUnsupportedBitmap)
-                Dim MusIt As Integer
-                Dim mustDown As Integer
+                Dim TextX As Integer
+                Dim TextY As Integer
                 Dim b As New SolidBrush(mBitmapForground)
                 g.Clear(mBitmapBackground)
-                Dim NotCatalogedFont As New Font("Arial", 12, FontStyle.Bold)
+                Dim CaptionFont As New Font("Arial", 12, FontStyle.Bold)
                 Dim size As New SizeF
-                size = g.MeasureString("Unsupported", NotCatalogedFont)
-                MusIt = (mBitmapWidth - size.Width) / 2
-                mustDown = (mBitmapHeight - NotCatalogedFont.Height * 2) / 2
-                g.DrawString("Unsupported", NotCatalogedFont, b, MusIt, mustDown)
+                size = g.MeasureString("Unsupported", CaptionFont)
+                TextX = (mBitmapWidth - size.Width) / 2
+                TextY = (mBitmapHeight - CaptionFont.Height * 2) / 2
+                g.DrawString("Unsupported", CaptionFont, b, TextX, TextY)
 
                 'Now draw the next line
-                size = g.MeasureString("FileType", NotCatalogedFont)
-                MusIt = (mBitmapWidth - size.Width) / 2
-                mustDown = mustDown + size.Height
-                g.DrawString("FileType", NotCatalogedFont, b, MusIt, mustDown)
+                size = g.MeasureString("FileType", CaptionFont)
+                TextX = (mBitmapWidth - size.Width) / 2
+                TextY = TextY + size.Height
+                g.DrawString("FileType", CaptionFont, b, TextX, TextY)
 
             End If
             GetUnsupportedBitmap = mUnsupportedBitmap
@@ -1246,24 +1246,24 @@ Public Class FLBitmapClass
     End Function
     Private Function GetUnCatalogedBitmap() As Bitmap
         Try
-            If mUnUnCatalogedBitmap Is Nothing Then
-                mUnUnCatalogedBitmap = New Bitmap(mBitmapWidth, mBitmapHeight)
-                Dim g As Graphics = Graphics.FromImage(mUnUnCatalogedBitmap)
+            If mUncatalogedBitmap Is Nothing Then
+                mUncatalogedBitmap = New Bitmap(mBitmapWidth, mBitmapHeight)
+                Dim g As Graphics = Graphics.FromImage(mUncatalogedBitmap)
                 g.Clear(mBitmapBackground)
 
-                Dim MusIt As Integer
-                Dim mustDown As Integer
-                Dim NotCatalogedFont As New Font("Arial", 12, FontStyle.Bold)
+                Dim TextX As Integer
+                Dim TextY As Integer
+                Dim CaptionFont As New Font("Arial", 12, FontStyle.Bold)
                 Dim size As New SizeF
-                size = g.MeasureString("Not Cataloged", NotCatalogedFont)
-                MusIt = (mBitmapWidth - size.Width) / 2
-                mustDown = (mBitmapHeight - NotCatalogedFont.Height) / 2
-                g.DrawString("Not Cataloged", NotCatalogedFont, New SolidBrush(mBitmapForground), MusIt, mustDown)
+                size = g.MeasureString("Not Cataloged", CaptionFont)
+                TextX = (mBitmapWidth - size.Width) / 2
+                TextY = (mBitmapHeight - CaptionFont.Height) / 2
+                g.DrawString("Not Cataloged", CaptionFont, New SolidBrush(mBitmapForground), TextX, TextY)
             End If
-            GetUnCatalogedBitmap = mUnUnCatalogedBitmap
+            GetUnCatalogedBitmap = mUncatalogedBitmap
         Catch ex As Exception
             HandleError(True, ex, , "FLBitmapClass.GetUnCatalogedBitmap")
-            GetUnCatalogedBitmap = mUnUnCatalogedBitmap
+            GetUnCatalogedBitmap = mUncatalogedBitmap
         End Try
     End Function
     Private Function GetBitMapFromDB(ByVal FileName As String) As BITMAP_RECORD
@@ -1451,8 +1451,8 @@ Public Class FLBitmapClass
             For i As Integer = 0 To UBound(mFoldersBeingCataloged)
                 If mFoldersBeingCataloged(i).Folder = m.CurFolder Then
                     If mFoldersBeingCataloged(i).Task_Window <> IntPtr.Zero Then
-                        DebugOutput("mbtnEndCatalog_Click, PostMessage: " & 15560 & " for hWnd: " & mFoldersBeingCataloged(i).Task_Window.ToString())
-                        PostMessage(mFoldersBeingCataloged(i).Task_Window, 15560, New IntPtr(i), IntPtr.Zero)
+                        DebugOutput("mbtnEndCatalog_Click, PostMessage: " & CInt(MessageWindowClass.MSG_TYPE.Bitmap_Task_Kill) & " for hWnd: " & mFoldersBeingCataloged(i).Task_Window.ToString())
+                        PostMessage(mFoldersBeingCataloged(i).Task_Window, MessageWindowClass.MSG_TYPE.Bitmap_Task_Kill, New IntPtr(i), IntPtr.Zero)
                     End If
                     mFoldersBeingCataloged(i).Folder = ""
                     Exit For
