@@ -113,7 +113,7 @@ Public Class GalriNexWindow
             mParentForm = Nothing
             mParentPanel = ThisPanel
             mParentHandle = ThisPanel.Handle
-            Return mOpenGalriNexWindow(mParentHandle, X, Y, W, H)
+            Return OpenOnHandle(mParentHandle, X, Y, W, H)
         Catch ex As Exception
             Module1.HandleError(True, ex, "", "GalriNexWindowCollection.OpenGalriNexWindow")
             ' 99 marks an exception here rather than a code returned by the viewer.
@@ -130,7 +130,7 @@ Public Class GalriNexWindow
         Try
             mParentForm = ThisForm
             mParentHandle = ThisForm.Handle
-            Return mOpenGalriNexWindow(mParentHandle, X, Y, W, H)
+            Return OpenOnHandle(mParentHandle, X, Y, W, H)
         Catch ex As Exception
             Module1.HandleError(True, ex, "", "GalriNexWindowCollection.OpenGalriNexWindow")
             mWindowOpenError = 99
@@ -141,7 +141,7 @@ Public Class GalriNexWindow
     ''' <summary>
     ''' Returns the channel opened, -10 when the viewer reports no room, or 0 for any other failure.
     ''' </summary>
-    Private Function mOpenGalriNexWindow(ByVal hWind As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer) As Integer
+    Private Function OpenOnHandle(ByVal hWind As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer) As Integer
         Dim ChanNum As Integer
         Dim ChanHwnd As System.IntPtr
         Dim NumAttempts As Integer
@@ -208,28 +208,28 @@ Public Class GalriNexWindow
             mCurWindowExtents.X2 = X2
             mCurWindowExtents.Y2 = Y2
 
-            Dim HasRuler As Integer = Declare_APIs.GetFLStatus(Channel, 3)
-            Dim HasVSlider As Integer = Declare_APIs.GetFLStatus(Channel, 101)
-            Dim HasHSlider As Integer = Declare_APIs.GetFLStatus(Channel, 35)
+            Dim HasScrollBars As Integer = Declare_APIs.GetFLStatus(Channel, STATUSTYPE.SCROLLBARS_ON)
+            Dim HasLayoutTabs As Integer = Declare_APIs.GetFLStatus(Channel, STATUSTYPE.LAYOUT_TABS_ON)
+            Dim HasGasGauge As Integer = Declare_APIs.GetFLStatus(Channel, STATUSTYPE.GASGAUGE_ON)
 
             'Figure out the pixel dimensions of the FL Window
             mFLWindowHeight = mParentPanel.Height
             mFLWindowWidth = mParentPanel.Width
 
-            ' Each status reads as present only when it equals 1. A ruler takes 16 pixels off both
+            ' Each status reads as present only when it equals 1. Scroll bars take 16 pixels off both
             ' height and width.
-            If HasRuler = 1 Then
+            If HasScrollBars = 1 Then
                 mFLWindowHeight = mParentPanel.Height - 16
                 mFLWindowWidth = mParentPanel.Width - 16
             End If
 
-            If HasHSlider = 1 Then
-                'Hmm, the slider must be hiding behind the ruler. Weird.
+            If HasGasGauge = 1 Then
+                'A gas gauge takes 8 pixels off the width.
                 mFLWindowWidth = mFLWindowWidth - 8
             End If
 
-            If HasVSlider = 1 Then
-                ' Resets the height to panel height minus 16 whether or not a ruler was found.
+            If HasLayoutTabs = 1 Then
+                ' Resets the height to panel height minus 16 whether or not scroll bars were found.
                 mFLWindowHeight = mParentPanel.Height - 16
             End If
 
