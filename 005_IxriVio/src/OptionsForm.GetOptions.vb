@@ -31,9 +31,9 @@ Partial Public Class OptionsForm
             ' A fresh DYNAMIC_SETTINGS is created on every load.
             DynamicSettings = New DYNAMIC_SETTINGS
 
-            GetFLConfig(gChannel, FTI_shrinkvectoroutput, lValue, strTemp)
+            GetFLConfig(gChannel, FTI_USE_BACKGROUND_IMAGE_COLOR, lValue, strTemp)
 
-            'Shrink Vector Output...format to text control
+            'Use Background Image Color...check box
 
             If lValue = 0 Then
                 Me.chkUseImageBackgroundColor.Checked = False
@@ -143,7 +143,7 @@ Partial Public Class OptionsForm
             'Printing last saved
             Me.rdoLastSaved.Checked = CBool(GetFLStatus(gChannel, FTS_PLOTLOADED))
 
-            GetFLConfig(gChannel, FTI_FUNCTIONTOOLBARCONTROL, lValue, strTemp)
+            GetFLConfig(gChannel, FTI_RASTER_CONTRAST, lValue, strTemp)
 
             ' Values outside 2 to 5 select none of these buttons.
             Select Case lValue
