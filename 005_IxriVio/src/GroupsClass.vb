@@ -291,7 +291,7 @@ Public Class GroupsClass
     End Property
 
     Public Sub AddTheseFilesToGroup(ByVal FileList() As String)
-        Dim printDialog As New GroupsForm
+        Dim GroupPicker As New GroupsForm
         Try
             ' Slot 0 of a file array is never used, so an upper bound of 0 means there are no
             ' files.
@@ -308,8 +308,8 @@ Public Class GroupsClass
             DefInstrText &= "moving the files.  By adding a file to a group, you are merely referencing the file where it currently resides."
             DefInstrText &= vbCrLf & vbCrLf & "If you rename, delete or move the file from it's current location, the "
             DefInstrText &= "SmartGroups reference will no longer be valid."
-            printDialog.Tag = "Groups"
-            With printDialog
+            GroupPicker.Tag = "Groups"
+            With GroupPicker
                 .btnNew.Text = "New Group"
                 .lblHeader.Text = DefInstrText
                 .Text = "Add Files to SmartGroup"
@@ -319,31 +319,31 @@ Public Class GroupsClass
                 .StartPosition = FormStartPosition.CenterScreen
 
                 'Set up the ListView:
-                printDialog.ListView1.SmallImageList = frmMain.ImageList1
-                printDialog.ListView1.Sorting = SortOrder.Ascending
-                printDialog.ListView1.View = View.List
+                GroupPicker.ListView1.SmallImageList = frmMain.ImageList1
+                GroupPicker.ListView1.Sorting = SortOrder.Ascending
+                GroupPicker.ListView1.View = View.List
 
 
             End With
 
             'Fill the list with current smartgroups:
-            FillGroupList(printDialog.ListView1)
+            FillGroupList(GroupPicker.ListView1)
 
-            printDialog.ShowDialog()
+            GroupPicker.ShowDialog()
 
             ' GroupsForm is expected to set Tag to "OK" when the user confirms. The starting value
             ' "Groups" is treated as a cancel.
-            If printDialog.Tag Is "OK" Then
+            If GroupPicker.Tag Is "OK" Then
                 'The user has selected an action:
-                If printDialog.ListView1.SelectedItems.Count > 0 Then
+                If GroupPicker.ListView1.SelectedItems.Count > 0 Then
                     Dim itm As ListViewItem
-                    itm = printDialog.ListView1.SelectedItems(0)
+                    itm = GroupPicker.ListView1.SelectedItems(0)
                     AddTheseFilesToThisGroup(FileList, itm.Text)
                 End If
             End If
         Catch ex As Exception
             HandleError(True, ex, "", "GroupsClass.AddTheseFilesToGroup")
-            printDialog.Close()
+            GroupPicker.Close()
         End Try
     End Sub
 
@@ -471,7 +471,7 @@ Public Class GroupsClass
         Dim itm As ListViewItem = Nothing
         Dim GroupFile As String
         Dim NewList(0) As String
-        Dim TestList(0) As String
+        Dim ExistingFiles(0) As String
         Dim RevStream As FileStream = Nothing
         Dim RevWriter As StreamWriter = Nothing
         Dim j As Int32
@@ -493,15 +493,15 @@ Public Class GroupsClass
             If GroupFile <> "" Then
                 If IO.File.Exists(GroupFile) = True Then
                     Try
-                        GetFilesFromGroup(GroupFile, TestList)
+                        GetFilesFromGroup(GroupFile, ExistingFiles)
                         'If there are already files in the file list, then grab
                         'the files from the files passed in that are not there,
                         'essentially masking out the duplicated files:
-                        If UBound(TestList) > 0 Then
+                        If UBound(ExistingFiles) > 0 Then
                             For i = 1 To UBound(FileList)
                                 Exists = False
-                                For j = 1 To UBound(TestList)
-                                    If LCase(FileList(i)) = LCase(TestList(j)) Then
+                                For j = 1 To UBound(ExistingFiles)
+                                    If LCase(FileList(i)) = LCase(ExistingFiles(j)) Then
                                         Exists = True
                                         Exit For
                                     End If
@@ -557,7 +557,7 @@ Public Class GroupsClass
     ''' item per group file. The item's Tag holds the file's full path.
     ''' </summary>
     Private Sub FillGroupList(Optional ByVal ThisList As ListView = Nothing)
-        Dim Test As String
+        Dim GroupFileName As String
         Dim GName As String
         Dim FI As ListViewItem
 
@@ -568,19 +568,19 @@ Public Class GroupsClass
             If mGroupsDir <> "" Then
                 ' Dir returns one matching file name per call and "" when there are no more, which
                 ' ends the loop.
-                Test = Dir(mGroupsDir & "*.flg")
-                Do While Test <> ""
-                    GName = GetGroupName(mGroupsDir & Test)
+                GroupFileName = Dir(mGroupsDir & "*.flg")
+                Do While GroupFileName <> ""
+                    GName = GetGroupName(mGroupsDir & GroupFileName)
                     ' Files whose first line is empty, and files that are completely empty, are
                     ' not listed as groups.
                     If GName <> "" Then
                         FI = New ListViewItem()
                         FI.ImageIndex = 2
                         FI.Text = GName
-                        FI.Tag = mGroupsDir & Test
+                        FI.Tag = mGroupsDir & GroupFileName
                         ThisList.Items.Add(FI)
                     End If
-                    Test = Dir()
+                    GroupFileName = Dir()
                 Loop
             End If
 
@@ -609,8 +609,8 @@ Public Class GroupsClass
     Private Function CreateThisGroup(ByVal GroupName As String, Optional ByVal SelectGroup As Boolean = False) As Boolean
         Dim i As Int32
         Dim FI As ListViewItem
-        Dim TestFile As FileStream = Nothing
-        Dim TestWriter As StreamWriter = Nothing
+        Dim GroupStream As FileStream = Nothing
+        Dim GroupWriter As StreamWriter = Nothing
         Dim GroupFile As String
         Dim FileExists, OK As Boolean
 
@@ -642,14 +642,14 @@ Public Class GroupsClass
         End If
         Try
             If FileExists Then
-                TestFile = New FileStream(GroupFile, FileMode.Append, FileAccess.Write)
+                GroupStream = New FileStream(GroupFile, FileMode.Append, FileAccess.Write)
             Else
-                TestFile = New FileStream(GroupFile, FileMode.CreateNew, FileAccess.ReadWrite)
+                GroupStream = New FileStream(GroupFile, FileMode.CreateNew, FileAccess.ReadWrite)
             End If
-            TestWriter = New StreamWriter(TestFile)
-            TestWriter.WriteLine(GroupName)
-            TestWriter.Close()
-            TestFile.Close()
+            GroupWriter = New StreamWriter(GroupStream)
+            GroupWriter.WriteLine(GroupName)
+            GroupWriter.Close()
+            GroupStream.Close()
 
             'Remove the "no groups found" item if it exists:
             If mGroupsList.Items.Count = 1 Then
@@ -674,8 +674,8 @@ Public Class GroupsClass
             MsgboxA("Could not create Group file, error: " & ex.Message, Nothing, MsgBoxStyle.OkOnly)
             Return False
         Finally
-            If TestWriter Is Nothing = False Then TestWriter.Close()
-            If TestFile Is Nothing = False Then TestFile.Close()
+            If GroupWriter Is Nothing = False Then GroupWriter.Close()
+            If GroupStream Is Nothing = False Then GroupStream.Close()
         End Try
 
     End Function
@@ -694,7 +694,7 @@ Public Class GroupsClass
     ''' </summary>
     Private Function RenameThisGroup(ByVal IndxNo As Int32, ByVal NewName As String) As Boolean
         Dim GroupFile, NewGroupFile, Tmp As String
-        Dim Cntr As Int32
+        Dim FirstLineEnd As Int32
         Dim ReadStream As FileStream = Nothing
         Dim ReadReader As StreamReader = Nothing
         Dim WriteStream As FileStream = Nothing
@@ -739,12 +739,12 @@ Public Class GroupsClass
                     ReadReader.Close()
                     ReadStream.Close()
 
-                    ' Cntr > 0 requires a non-empty first line ended by CRLF. Otherwise the rename
+                    ' FirstLineEnd > 0 requires a non-empty first line ended by CRLF. Otherwise the rename
                     ' is refused. The substring keeps that CRLF and every line after it, so "Old"
                     ' + CRLF + "C:\a.dwg" becomes "New" + CRLF + "C:\a.dwg".
-                    Cntr = Tmp.IndexOf(vbCrLf)
-                    If Cntr > 0 Then
-                        Tmp = Tmp.Substring(Cntr)
+                    FirstLineEnd = Tmp.IndexOf(vbCrLf)
+                    If FirstLineEnd > 0 Then
+                        Tmp = Tmp.Substring(FirstLineEnd)
                         Tmp = NewName & Tmp
 
                         'Write it back currently existing at the 
@@ -820,13 +820,13 @@ Public Class GroupsClass
     ''' </summary>
     Private Function GetGroupName(ByVal GroupFile As String) As String
         If IO.File.Exists(GroupFile) Then
-            Dim TestFile As FileStream
+            Dim GroupStream As FileStream
 
-            TestFile = New FileStream(GroupFile, FileMode.Open, FileAccess.Read)
-            Dim TestReader As New StreamReader(TestFile, True)
+            GroupStream = New FileStream(GroupFile, FileMode.Open, FileAccess.Read)
+            Dim GroupReader As New StreamReader(GroupStream, True)
             Dim Tmp As String
-            Tmp = TestReader.ReadLine
-            TestReader.Close()
+            Tmp = GroupReader.ReadLine
+            GroupReader.Close()
             If Tmp Is Nothing Then
                 Return ""
             Else : Return Tmp
@@ -855,17 +855,17 @@ Public Class GroupsClass
         ' back empty, with only slot 0.
         FileList = New String(0) {}
 
-        Dim TestFile As FileStream = Nothing
-        Dim TestReader As StreamReader = Nothing
+        Dim GroupStream As FileStream = Nothing
+        Dim GroupReader As StreamReader = Nothing
 
         If IO.File.Exists(GroupFile) Then
             Try
-                TestFile = New FileStream(GroupFile, FileMode.Open, FileAccess.Read)
-                TestReader = New StreamReader(TestFile, True)
+                GroupStream = New FileStream(GroupFile, FileMode.Open, FileAccess.Read)
+                GroupReader = New StreamReader(GroupStream, True)
                 'Dump the group name:
-                If TestReader.ReadLine Is Nothing = False Then
+                If GroupReader.ReadLine Is Nothing = False Then
                     Do
-                        Tmp = TestReader.ReadLine
+                        Tmp = GroupReader.ReadLine
                         ' Blank lines are skipped, so stray empty lines in a group file never show
                         ' up as entries.
                         If Tmp Is Nothing = False And Tmp <> "" Then
@@ -879,11 +879,11 @@ Public Class GroupsClass
             Catch ex As Exception
                 HandleError(True, ex, "", "GroupsClass.GetFilesFromGroup")
             Finally
-                If Not TestReader Is Nothing Then
-                    TestReader.Close()
+                If Not GroupReader Is Nothing Then
+                    GroupReader.Close()
                 End If
-                If Not TestFile Is Nothing Then
-                    TestFile.Close()
+                If Not GroupStream Is Nothing Then
+                    GroupStream.Close()
                 End If
             End Try
         End If
@@ -895,8 +895,8 @@ Public Class GroupsClass
     ''' </summary>
     Private Sub DeleteSelectedFilesFromSeletedGroup()
         Dim GName, GFile, FilePath As String
-        Dim TestFile As FileStream = Nothing
-        Dim TestWriter As StreamWriter = Nothing
+        Dim GroupStream As FileStream = Nothing
+        Dim GroupWriter As StreamWriter = Nothing
         Dim i As Int32
 
         If mFileList.SelectedItems.Count > 0 And mGroupsList.SelectedItems.Count > 0 Then
@@ -909,8 +909,8 @@ Public Class GroupsClass
                     ' path still shown in the file list after the selected items are removed. If
                     ' the list is displayed sorted, the file is rewritten in sorted order.
                     IO.File.Delete(GFile)
-                    TestFile = New FileStream(GFile, FileMode.Create)
-                    TestWriter = New StreamWriter(TestFile)
+                    GroupStream = New FileStream(GFile, FileMode.Create)
+                    GroupWriter = New StreamWriter(GroupStream)
 
                     'Indx i goes from the highest index value to the lowest
                     For i = mFileList.SelectedItems.Count - 1 To 0 Step -1
@@ -919,14 +919,14 @@ Public Class GroupsClass
                         mFileList.Items.Remove(mFileList.SelectedItems(i))
                     Next
 
-                    TestFile.Seek(0, SeekOrigin.Begin)
+                    GroupStream.Seek(0, SeekOrigin.Begin)
                     'Write the group name as the first item
                     'in the list:
-                    TestWriter.WriteLine(GName)
+                    GroupWriter.WriteLine(GName)
                     For i = 0 To mFileList.Items.Count - 1
                         FilePath = CType(mFileList.Items(i), List_Item).FullPath
                         If FilePath <> "" Then
-                            TestWriter.WriteLine(FilePath)
+                            GroupWriter.WriteLine(FilePath)
                         End If
                     Next
 
@@ -934,11 +934,11 @@ Public Class GroupsClass
                     HandleError(True, ex, "", "GroupsClass.DeleteSelectedFilesFromSeletedGroup")
                     Exit Sub
                 Finally
-                    If Not TestWriter Is Nothing Then
-                        TestWriter.Close()
+                    If Not GroupWriter Is Nothing Then
+                        GroupWriter.Close()
                     End If
-                    If Not TestFile Is Nothing Then
-                        TestFile.Close()
+                    If Not GroupStream Is Nothing Then
+                        GroupStream.Close()
                     End If
                 End Try
             End If
@@ -1304,7 +1304,7 @@ Public Class GroupsClass
         Try
             Dim lst As ListBox
             Dim i As Int32
-            Dim test As List_Item
+            Dim SelectedFile As List_Item
             If LeftMouseDown.MouseIsDown = True Then
                 ' A drag starts only after the pointer moves more than 3 pixels on either axis
                 ' from the press point, so ordinary clicks still select. MouseIsDown is cleared
@@ -1325,8 +1325,8 @@ Public Class GroupsClass
                         If mFileCopyIsAllowed = True Then
 
                             For i = 0 To mFileList.SelectedItems.Count - 1
-                                test = CType(mFileList.SelectedItems(i), List_Item)
-                                SelFiles(i) = test.FullPath
+                                SelectedFile = CType(mFileList.SelectedItems(i), List_Item)
+                                SelFiles(i) = SelectedFile.FullPath
                             Next
 
                             oData.SetData(DataFormats.FileDrop, SelFiles)
@@ -1339,8 +1339,8 @@ Public Class GroupsClass
                             ' separator. GetFilesFromDropString reverses this format.
                             SelStr = "FLFILES="
                             For i = 0 To mFileList.SelectedItems.Count - 1
-                                test = CType(mFileList.SelectedItems(i), List_Item)
-                                SelStr &= test.FullPath & "|"
+                                SelectedFile = CType(mFileList.SelectedItems(i), List_Item)
+                                SelStr &= SelectedFile.FullPath & "|"
                             Next
                             If SelStr.EndsWith("|") = True Then SelStr = Left(SelStr, SelStr.Length - 1)
                             oData.SetData(DataFormats.Text, SelStr)
@@ -1422,9 +1422,9 @@ Public Class GroupsClass
                     Dim GroupName As String
                     'This brute force method seems to be the only way to do this.
                     Dim Strs() As String
-                    Dim Str, sOK As String
+                    Dim Str, DroppedPath As String
                     Dim MyFiles(0) As String
-                    sOK = ""
+                    DroppedPath = ""
 
                     GroupName = mGroupsList.SelectedItems(0).Text
                     ' MyFiles keeps slot 0 unused, matching what AddTheseFilesToThisGroup expects.
@@ -1432,10 +1432,10 @@ Public Class GroupsClass
                     Strs = CType(e.Data.GetData(DataFormats.FileDrop), String())
                     If Strs.Length > 0 Then
                         For Each Str In Strs
-                            sOK = Str
-                            If sOK <> "" Then
+                            DroppedPath = Str
+                            If DroppedPath <> "" Then
                                 ReDim Preserve MyFiles(UBound(MyFiles) + 1)
-                                MyFiles(UBound(MyFiles)) = sOK
+                                MyFiles(UBound(MyFiles)) = DroppedPath
                             End If
 
                         Next
@@ -1448,19 +1448,19 @@ Public Class GroupsClass
                     Dim GroupName As String
                     'This brute force method seems to be the only way to do this.
                     Dim Strs() As String
-                    Dim Str, sOK, TestVal As String
+                    Dim Str, DroppedPath, DroppedText As String
                     Dim MyFiles(0) As String
-                    sOK = ""
+                    DroppedPath = ""
                     GroupName = mGroupsList.SelectedItems(0).Text
-                    TestVal = CType(e.Data.GetData(DataFormats.Text), String)
+                    DroppedText = CType(e.Data.GetData(DataFormats.Text), String)
 
-                    Strs = GetFilesFromDropString(TestVal)
+                    Strs = GetFilesFromDropString(DroppedText)
                     If Strs.Length > 0 Then
                         For Each Str In Strs
-                            sOK = Str
-                            If sOK <> "" Then
+                            DroppedPath = Str
+                            If DroppedPath <> "" Then
                                 ReDim Preserve MyFiles(UBound(MyFiles) + 1)
-                                MyFiles(UBound(MyFiles)) = sOK
+                                MyFiles(UBound(MyFiles)) = DroppedPath
                             End If
 
                         Next
@@ -1477,21 +1477,21 @@ Public Class GroupsClass
     End Sub
 
     Private Function GetFilesFromDropString(ByVal DropString As String) As String()
-        Dim sOK As Int32
+        Dim EqualsIndex As Int32
         ' This is a zero-length array, so callers see Length = 0 when the string is empty, lacks
         ' the "FLFILES" prefix, or has nothing after the "=".
         Dim retVal(-1) As String
         Dim SourceName, FileStr As String
         Try
             If DropString <> "" Then
-                sOK = DropString.IndexOf("=")
+                EqualsIndex = DropString.IndexOf("=")
                 ' IndexOf must be greater than 0, so there must be at least one character before
                 ' "=". The next test requires at least one character after it.
-                If sOK > 0 Then
-                    SourceName = DropString.Substring(0, sOK)
+                If EqualsIndex > 0 Then
+                    SourceName = DropString.Substring(0, EqualsIndex)
                     If SourceName = "FLFILES" Then
-                        If sOK < DropString.Length - 1 Then
-                            FileStr = DropString.Substring(sOK + 1)
+                        If EqualsIndex < DropString.Length - 1 Then
+                            FileStr = DropString.Substring(EqualsIndex + 1)
                             ' Unlike the other lists in this class, the result is zero-based with
                             ' no unused slot. For example, "FLFILES=a|b" gives {"a", "b"}.
                             ' DragDrop copies these into a slot-0-unused array before adding them.
