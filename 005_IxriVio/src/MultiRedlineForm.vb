@@ -77,10 +77,10 @@ Public Class MultiRedlineForm
             ' tests, tooltips and drawing all share these two values.
             Me.mTextLeft = Me.mLightBulbLeft + Me.bmLayerOn.Width + 1
 
-            Dim x As New ImageList
+            Dim RowImages As New ImageList
             ' In Details view the small image list height sets the row height, so rows here are 15
             ' pixels tall.
-            x.ImageSize = New System.Drawing.Size(12, 15)
+            RowImages.ImageSize = New System.Drawing.Size(12, 15)
 
             With Me.ListView1
                 .OwnerDraw = True
@@ -91,7 +91,7 @@ Public Class MultiRedlineForm
                 ' One headerless column holds the whole row; Activated widens it to the list
                 ' width.
                 .HeaderStyle = ColumnHeaderStyle.None
-                .SmallImageList = x
+                .SmallImageList = RowImages
                 .AllowDrop = True
                 .HideSelection = False
             End With
@@ -208,7 +208,7 @@ Public Class MultiRedlineForm
                 Next
 
                 ' The command goes once after all files are processed, not once per file.
-                SendFLCommand(gChannel, 103, 0)
+                SendFLCommand(gChannel, FLCommand.CMD_REDRAW, 0)
                 Me.SuppressRedraw = False
                 RefreshList()
                 NotifyRedStatusChange(False)
@@ -232,7 +232,7 @@ Public Class MultiRedlineForm
                     TurnReferenceOnOff(ListItem.FileName, On_Off_State.TurnOff)
                 Next
 
-                SendFLCommand(gChannel, 103, 0)
+                SendFLCommand(gChannel, FLCommand.CMD_REDRAW, 0)
                 Me.SuppressRedraw = False
                 RefreshList()
                 NotifyRedStatusChange(False)
@@ -256,7 +256,7 @@ Public Class MultiRedlineForm
                     TurnReferenceOnOff(ListItem.FileName, On_Off_State.TurnOn)
                 Next
 
-                SendFLCommand(gChannel, 103, 0)
+                SendFLCommand(gChannel, FLCommand.CMD_REDRAW, 0)
                 Me.SuppressRedraw = False
                 RefreshList()
                 NotifyRedStatusChange(False)
@@ -466,7 +466,7 @@ Public Class MultiRedlineForm
                     'Just selecting an item shouldn't change the status
                     ItemUnderMouse.Selected = False
                     TurnReferenceOnOff(ListItem.FileName, On_Off_State.Toggle)
-                    SendFLCommand(gChannel, 103, 0)
+                    SendFLCommand(gChannel, FLCommand.CMD_REDRAW, 0)
                     RefreshList()
                     NotifyRedStatusChange(False)
                 End If
@@ -547,20 +547,20 @@ Public Class MultiRedlineForm
 
     Private Sub ListView1_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawListViewItemEventArgs) Handles ListView1.DrawItem
         Try
-            Dim ListBox As ListView
-            Dim BoxColor, BackColor As Color
+            Dim RedlineList As ListView
+            Dim TextColor, DefaultTextColor As Color
             Dim f As Font
             Dim x As Integer
             Dim y As Integer
             Dim ListItem As ListItem
 
-            ListBox = CType(sender, ListView)
+            RedlineList = CType(sender, ListView)
 
             If e.Item Is Nothing Then Exit Sub
 
-            BoxColor = Color.Black
-            BackColor = ListBox.ForeColor
-            f = ListBox.Font
+            TextColor = Color.Black
+            DefaultTextColor = RedlineList.ForeColor
+            f = RedlineList.Font
 
             ListItem = CType(e.Item.Tag, ListItem)
 
@@ -591,16 +591,16 @@ Public Class MultiRedlineForm
             ' The editable file is always drawn red and bold, even when selected. Other selected
             ' rows are white, and unselected rows use the list's ForeColor.
             If ListItem.FileName = Me.mCurrentEditableFile Then
-                BoxColor = Color.Red
+                TextColor = Color.Red
                 f = New Font(f, FontStyle.Bold)
             ElseIf e.Item.Selected Then
-                BoxColor = Color.White
+                TextColor = Color.White
             Else
-                BoxColor = BackColor
+                TextColor = DefaultTextColor
             End If
 
             Dim sText As String = ListItem.Text
-            e.Graphics.DrawString(sText, f, New SolidBrush(BoxColor), CSng(x), CSng(e.Bounds.Y + 2))
+            e.Graphics.DrawString(sText, f, New SolidBrush(TextColor), CSng(x), CSng(e.Bounds.Y + 2))
         Catch ex As Exception
             HandleError(True, ex, "", "RefreshList.ListView1_DrawItem")
         End Try
