@@ -25,13 +25,13 @@ Public Class MessageFilterClass
             If m.Msg = WM_KEYDOWN Or m.Msg = WM_KEYUP Then ' Ignore other messages
                 ' Keeps the low 16 bits of wParam, the virtual-key code, so it compares directly
                 ' with Keys values; e.g. F5 gives &H74.
-                Dim ModifierKeyCode As Integer = m.WParam.ToInt32 And &HFFFF ' The standard arg containing the vkey and extended key flags
-                Select Case ModifierKeyCode
+                Dim VirtualKeyCode As Integer = m.WParam.ToInt32 And &HFFFF ' The standard arg containing the vkey and extended key flags
+                Select Case VirtualKeyCode
                     ' These are consumed whichever form is active and whatever modifiers are held,
                     ' on both key down and key up.
                     Case Keys.F5, Keys.F11, Keys.F12
-                        DebugOutput("PreFilterMessage: " & ModifierKeyCode.ToString)
-                        HandleKeyEvent(ModifierKeyCode, m.Msg)
+                        DebugOutput("PreFilterMessage: " & VirtualKeyCode.ToString)
+                        HandleKeyEvent(VirtualKeyCode, m.Msg)
                         Return True
 
                     Case Keys.Enter, Keys.Up, Keys.Down, Keys.Left, Keys.Right
@@ -92,17 +92,17 @@ Public Class MessageFilterClass
 
                     Case Keys.V
                         If (Control.ModifierKeys And Keys.Control) Then
-                            DebugOutput("PreFilterMessage: " & ModifierKeyCode.ToString)
+                            DebugOutput("PreFilterMessage: " & VirtualKeyCode.ToString)
                             ' In this mode Ctrl+V goes on to the focused control untouched.
                             If gVars.AcornFindDrawingMode Then Return False
-                            HandleKeyEvent(ModifierKeyCode, m.Msg)
+                            HandleKeyEvent(VirtualKeyCode, m.Msg)
                             Return True
                         End If
 
                     Case &H42, &H46, &H49, &H50, &H52, &H54
                         If (Control.ModifierKeys And Keys.Control) Then
-                            DebugOutput("PreFilterMessage: " & ModifierKeyCode.ToString)
-                            HandleKeyEvent(ModifierKeyCode, m.Msg)
+                            DebugOutput("PreFilterMessage: " & VirtualKeyCode.ToString)
+                            HandleKeyEvent(VirtualKeyCode, m.Msg)
                             Return True
                         End If
 
