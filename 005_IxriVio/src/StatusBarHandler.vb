@@ -131,21 +131,21 @@ Public Class StatusBarHandler
 
     Public Sub Refresh()
         ' Holds the last step reached so the error message tells where Refresh failed.
-        Dim test As String = ""
+        Dim LastStep As String = ""
         Try
             If mRedlineIndicatorOn Then
-                test = "setting mRedIndicator.Tooltip"
+                LastStep = "setting mRedIndicator.Tooltip"
                 mRedIndicator.Tooltip = "Redline file is displayed."
             Else
                 mRedIndicator.Tooltip = ""
             End If
             If mLinkIndicatorOn Then
-                test = "setting mLinkIndicator.Tooltip"
+                LastStep = "setting mLinkIndicator.Tooltip"
                 mLinkIndicator.Tooltip = "Link file is displayed."
             Else
                 mLinkIndicator.Tooltip = ""
             End If
-            test = "before mRedIndicator.Image"
+            LastStep = "before mRedIndicator.Image"
             ' Layout is suspended so both image swaps cause a single relayout.
             mStatusBar.SuspendLayout()
             If mRedlineIndicatorOn Then
@@ -153,7 +153,7 @@ Public Class StatusBarHandler
             Else
                 mRedIndicator.Image = iList.Images.Item(0)
             End If
-            test = "before mLinkIndicator.Image"
+            LastStep = "before mLinkIndicator.Image"
             If mLinkIndicatorOn Then
                 mLinkIndicator.Image = iList.Images.Item(1)
             Else
@@ -164,7 +164,7 @@ Public Class StatusBarHandler
             ' must allow for reentry.
             Application.DoEvents()
         Catch ex As Exception
-            HandleError(True, ex, "", "StatusBarHandler.Refresh: " + test)
+            HandleError(True, ex, "", "StatusBarHandler.Refresh: " + LastStep)
         End Try
     End Sub
 
