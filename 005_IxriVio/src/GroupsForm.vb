@@ -26,14 +26,14 @@ Public Class GroupsForm
         Dim mode As String = Me.Tag.ToString
         If mode = "Groups" Then
             Dim newGroupName As String = ""
-            Dim mSearchString As String = ""
-            If GroupsObj.CreateAGroup(newGroupName, mSearchString, False) Then
+            Dim newGroupFile As String = ""
+            If GroupsObj.CreateAGroup(newGroupName, newGroupFile, False) Then
                 ' A "|New" first item is removed before the first real group is added.
                 If Me.ListView1.Items(0).Tag Is "|New" Then Me.ListView1.Items.Clear()
                 Dim item As ListViewItem = New ListViewItem
                 item.ImageIndex = 2
                 item.Text = newGroupName
-                item.Tag = mSearchString
+                item.Tag = newGroupFile
                 Me.ListView1.SelectedItems.Clear()
                 item.Selected = True
                 Me.ListView1.Items.Add(item)
