@@ -35,7 +35,6 @@ Public Class ReportProblemForm
         End If
 
         Try
-            Dim FirstFileName As String
             Dim SaveFileDialog1 As New SaveFileDialog()
 
             SaveFileDialog1.InitialDirectory = gVars.FL_TempPath & "\"
@@ -44,8 +43,7 @@ Public Class ReportProblemForm
             SaveFileDialog1.FilterIndex = 0
 
             If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
-                FirstFileName = SaveFileDialog1.FileName
-                If CreateProblemReportFile(FirstFileName, Me.txtSubject.Text, Me.txtDesc.Text) <> 1 Then
+                If CreateProblemReportFile(SaveFileDialog1.FileName, Me.txtSubject.Text, Me.txtDesc.Text) <> 1 Then
                     HandleError(True, Nothing, "Could not create the problem report!", "ReportProblemForm.btnSave_Click")
                 Else
                     MsgboxA("The Report has been saved.", Nothing, MsgBoxStyle.OkOnly)
@@ -74,7 +72,7 @@ Public Class ReportProblemForm
         ' mail client.
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Hide()
-        Dim ts As String = ""
+        Dim ZipPath As String = ""
         Try
             Dim FileToAttach As String
             Dim s As String
@@ -123,10 +121,10 @@ Public Class ReportProblemForm
                                         Next FileToAttach
                                     End If
                                 Next s
-                                ' ts holds the zip path. The Finally block below uses it to delete
-                                ' the zip after sending, including when an error occurs.
-                                If arrAllFilesList.Length > 0 AndAlso CreateZipFile(arrAllFilesList, ts) Then
-                                    mapi.AddAttachment(ts)
+                                ' The Finally block below uses ZipPath to delete the zip after
+                                ' sending, including when an error occurs.
+                                If arrAllFilesList.Length > 0 AndAlso CreateZipFile(arrAllFilesList, ZipPath) Then
+                                    mapi.AddAttachment(ZipPath)
                                 End If
                             End If
                         End If
@@ -155,8 +153,8 @@ Public Class ReportProblemForm
         Catch ex As Exception
             HandleError(True, ex, "", "ReportProblemForm.btnEmail_Click")
         Finally
-            If ts <> "" AndAlso IO.File.Exists(ts) Then
-                IO.File.Delete(ts)
+            If ZipPath <> "" AndAlso IO.File.Exists(ZipPath) Then
+                IO.File.Delete(ZipPath)
             End If
         End Try
     End Sub
