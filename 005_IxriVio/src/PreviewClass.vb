@@ -58,10 +58,10 @@ Public Class PreviewClass
             Dim bFirstTime As Boolean
             Dim X As Integer, Y As Integer
             Dim Width As Integer, Height As Integer
-            Dim APos As String
-            Dim APoss() As String
-            Dim ABar As DevComponents.DotNetBar.Bar
-            Dim APoint As Point
+            Dim PosText As String
+            Dim PosParts() As String
+            Dim ActiveBar As DevComponents.DotNetBar.Bar
+            Dim Origin As Point
 
 
             DebugOutput("in PreviewThisFile")
@@ -80,26 +80,26 @@ Public Class PreviewClass
                     .StartPosition = FormStartPosition.Manual
                     ' The default position is just right of the active tab's bar, or the main
                     ' form's top-left corner when there is no bar. The default size is 200x180.
-                    ABar = frmMain.DotNetBarManager1.GetItemBar(frmMain.DotNetBarManager1.GetItem(gVars.ActiveTabName))
-                    If Not ABar Is Nothing Then
-                        APoint = frmMain.PointToScreen(New Point(ABar.Width, 0))
+                    ActiveBar = frmMain.DotNetBarManager1.GetItemBar(frmMain.DotNetBarManager1.GetItem(gVars.ActiveTabName))
+                    If Not ActiveBar Is Nothing Then
+                        Origin = frmMain.PointToScreen(New Point(ActiveBar.Width, 0))
                     Else
-                        APoint = frmMain.PointToScreen(New Point(0, 0))
+                        Origin = frmMain.PointToScreen(New Point(0, 0))
                     End If
-                    APos = APoint.X & "," & APoint.Y & ",200,180"
+                    PosText = Origin.X & "," & Origin.Y & ",200,180"
                     ' The saved "PreviewPos" value overrides the default. Form_Closing writes it
                     ' in the same X,Y,W,H order.
-                    APos = FLUser.ReadString("PreviewPos", APos)
+                    PosText = FLUser.ReadString("PreviewPos", PosText)
 
-                    APoss = APos.Split(","c)
+                    PosParts = PosText.Split(","c)
                     ' Any other number of parts leaves the form at its default location and size.
-                    If APoss.Length = 4 Then
+                    If PosParts.Length = 4 Then
                         ' Val yields 0 for non-numeric text, and the clamps below then apply. For
                         ' example, "-5,10,8,300" gives location (0,10) and size 20x300.
-                        X = CInt(Val(APoss(0)))
-                        Y = CInt(Val(APoss(1)))
-                        Width = CInt(Val(APoss(2)))
-                        Height = CInt(Val(APoss(3)))
+                        X = CInt(Val(PosParts(0)))
+                        Y = CInt(Val(PosParts(1)))
+                        Width = CInt(Val(PosParts(2)))
+                        Height = CInt(Val(PosParts(3)))
 
                         If X < 0 Then X = 0
                         If Y < 0 Then Y = 0
@@ -171,11 +171,11 @@ Public Class PreviewClass
 
     Private Sub Form_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
 
-        Dim ADim As String
+        Dim PosText As String
 
         ' The order must match what PreviewThisFile parses: X,Y,Width,Height.
-        ADim = mPrevForm.Location.X & "," & mPrevForm.Location.Y & "," & mPrevForm.Size.Width & "," & mPrevForm.Size.Height
-        FLUser.WriteString("PreviewPos", ADim)
+        PosText = mPrevForm.Location.X & "," & mPrevForm.Location.Y & "," & mPrevForm.Size.Width & "," & mPrevForm.Size.Height
+        FLUser.WriteString("PreviewPos", PosText)
 
     End Sub
 
