@@ -60,15 +60,11 @@ Public Class OverLookClass : Implements IDisposable
             With mpnlButtons
                 .Height = 20
                 .Dock = DockStyle.Bottom
-                .Style.BackColor1.ColorSchemePart = CType( _
-                 (DevComponents.DotNetBar.eColorSchemePart.PanelBackground), Integer)
-                .Style.BackColor2.ColorSchemePart = CType( _
-                    (DevComponents.DotNetBar.eColorSchemePart.PanelBackground2), Integer)
+                .Style.BackColor1.ColorSchemePart = DevComponents.DotNetBar.eColorSchemePart.PanelBackground
+                .Style.BackColor2.ColorSchemePart = DevComponents.DotNetBar.eColorSchemePart.PanelBackground2
                 .Style.Border = DevComponents.DotNetBar.eBorderType.None
-                .Style.BorderColor.ColorSchemePart = CType( _
-                  (DevComponents.DotNetBar.eColorSchemePart.PanelBorder), Integer)
-                .Style.ForeColor.ColorSchemePart = CType( _
-                    (DevComponents.DotNetBar.eColorSchemePart.PanelText), Integer)
+                .Style.BorderColor.ColorSchemePart = DevComponents.DotNetBar.eColorSchemePart.PanelBorder
+                .Style.ForeColor.ColorSchemePart = DevComponents.DotNetBar.eColorSchemePart.PanelText
                 .Style.GradientAngle = 90
                 .ColorSchemeStyle = DevComponents.DotNetBar.eDotNetBarStyle.VS2005
             End With
@@ -250,7 +246,7 @@ Public Class OverLookClass : Implements IDisposable
         End Get
         Set(ByVal value As Color)
             mBorderColor = value
-            mRefresh()
+            ApplyReticle()
         End Set
     End Property
 
@@ -260,7 +256,7 @@ Public Class OverLookClass : Implements IDisposable
         End Get
         Set(ByVal value As Color)
             mHighlightColor = value
-            mRefresh()
+            ApplyReticle()
         End Set
     End Property
 
@@ -270,7 +266,7 @@ Public Class OverLookClass : Implements IDisposable
         End Get
         Set(ByVal value As Reticle_Style)
             mReticleStyle = value
-            mRefresh()
+            ApplyReticle()
             ' Each style enables only the pickers it uses: Standard uses the border colour,
             ' Highlight uses the highlight colour, and Highlight_Border uses both. Values outside
             ' the enum leave both pickers as they were.
@@ -304,7 +300,7 @@ Public Class OverLookClass : Implements IDisposable
         ' A single flag with no counting, so one Refresh resumes updates however many
         ' SuspendRefresh calls came before it.
         mSuspendRefresh = False
-        mRefresh()
+        ApplyReticle()
 
     End Sub
 
@@ -313,9 +309,9 @@ Public Class OverLookClass : Implements IDisposable
         mSuspendRefresh = True
 
     End Sub
-    Private Sub mRefresh()
+    Private Sub ApplyReticle()
 
-        Dim AHighlight As String, ABorder As String
+        Dim HighlightRgb As String, BorderRgb As String
 
         If mSuspendRefresh = True Then
             Exit Sub
@@ -324,10 +320,10 @@ Public Class OverLookClass : Implements IDisposable
         Try
             ' Colours are sent as decimal "R,G,B" with alpha dropped. The default yellow becomes
             ' "254,255,90".
-            AHighlight = mHighlightColor.R.ToString & "," & mHighlightColor.G.ToString & "," & mHighlightColor.B.ToString
-            ABorder = mBorderColor.R.ToString & "," & mBorderColor.G.ToString & "," & mBorderColor.B.ToString
+            HighlightRgb = mHighlightColor.R.ToString & "," & mHighlightColor.G.ToString & "," & mHighlightColor.B.ToString
+            BorderRgb = mBorderColor.R.ToString & "," & mBorderColor.G.ToString & "," & mBorderColor.B.ToString
 
-            EmbeddedOverlookSetReticleStyle(mReticleStyle, AHighlight, ABorder)
+            EmbeddedOverlookSetReticleStyle(mReticleStyle, HighlightRgb, BorderRgb)
         Catch ex As System.Exception
             HandleError(True, ex, "", "OverLookClass.mRefresh")
         End Try
