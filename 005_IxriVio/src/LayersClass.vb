@@ -197,7 +197,7 @@ Public Class LayersClass
             ' DEFAULT LAYER CONFIG Bttn
 
             With btnDefaultLayerConfig
-                .Image = frmMain.Ilist_Buttons.Images(17)
+                .Image = frmMain.Ilist_Buttons.Images(Buttons.ID_DefaultLayerConfig)
                 .Size = New Size(20, 20)
                 .Tooltip = "Modify Layer Configurations."
                 .ColorTable = eButtonColor.OrangeWithBackground
@@ -316,10 +316,10 @@ Public Class LayersClass
                     If Me.mHasLayerConfigPermission = True Then TempEnabled = 1 Else TempEnabled = 0
                     ' Same rule as ResetPermissions: configuration controls are enabled only when
                     ' the panel is enabled and the permission flag is set.
-                    btnSaveAs.Enabled = CBool(CInt(mEnabled) * CInt(TempEnabled))
-                    cboLayerConfig.Enabled = CBool(CInt(mEnabled) * CInt(TempEnabled))
-                    lblLayerConfig.Enabled = CBool(CInt(mEnabled) * CInt(TempEnabled))
-                    btnDefaultLayerConfig.Enabled = CBool(CInt(mEnabled) * CInt(TempEnabled))
+                    btnSaveAs.Enabled = CBool(CInt(mEnabled) * TempEnabled)
+                    cboLayerConfig.Enabled = CBool(CInt(mEnabled) * TempEnabled)
+                    lblLayerConfig.Enabled = CBool(CInt(mEnabled) * TempEnabled)
+                    btnDefaultLayerConfig.Enabled = CBool(CInt(mEnabled) * TempEnabled)
                 Catch ex As Exception
                     HandleError(True, ex, "LayersClass.Enabled.Set", "")
                 End Try
