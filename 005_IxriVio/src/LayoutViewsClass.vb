@@ -86,10 +86,10 @@ Public Class LayoutViewsClass
                     sParentName = s.ToString
                     ' Empty names get no node, but the loop still advances to the next name.
                     If sParentName = "" Then GoTo SkipMe
-                    Dim lvT2 As System.Windows.Forms.TreeNode = mViewsList.Nodes.Add(sParentName)
-                    lvT2.ImageIndex = ImageIndex.Layout
-                    lvT2.SelectedImageIndex = lvT2.ImageIndex
-                    lvT2.Tag = "Layout"
+                    Dim LayoutNode As System.Windows.Forms.TreeNode = mViewsList.Nodes.Add(sParentName)
+                    LayoutNode.ImageIndex = ImageIndex.Layout
+                    LayoutNode.SelectedImageIndex = LayoutNode.ImageIndex
+                    LayoutNode.Tag = "Layout"
 SkipMe:
                     lRet = GetNextLayoutName(gChannel, s)
                 Loop
@@ -112,25 +112,25 @@ SkipMe:
                                 ' Layout matching ignores case; a view whose layout name matches
                                 ' no node is not added at all.
                                 If ((VB.LCase(nodNode.Text)) = VB.LCase(sParentName)) Then
-                                    Dim lvT As System.Windows.Forms.TreeNode = nodNode.Nodes.Add(sChildName)
-                                    lvT.ImageIndex = ImageIndex.Model
-                                    lvT.SelectedImageIndex = lvT.ImageIndex
-                                    lvT.Tag = "View"
+                                    Dim ViewNode As System.Windows.Forms.TreeNode = nodNode.Nodes.Add(sChildName)
+                                    ViewNode.ImageIndex = ImageIndex.Model
+                                    ViewNode.SelectedImageIndex = ViewNode.ImageIndex
+                                    ViewNode.Tag = "View"
                                     Exit For
                                 End If
                             Next
                         Else
-                            Dim lvT As System.Windows.Forms.TreeNode = mViewsList.Nodes.Add(sChildName)
-                            lvT.ImageIndex = ImageIndex.Model
-                            lvT.SelectedImageIndex = lvT.ImageIndex
-                            lvT.Tag = "View"
+                            Dim ViewNode As System.Windows.Forms.TreeNode = mViewsList.Nodes.Add(sChildName)
+                            ViewNode.ImageIndex = ImageIndex.Model
+                            ViewNode.SelectedImageIndex = ViewNode.ImageIndex
+                            ViewNode.Tag = "View"
                         End If
                     Else
                         ' With no layouts, every view is listed at the top level.
-                        Dim lvT As System.Windows.Forms.TreeNode = mViewsList.Nodes.Add(sChildName)
-                        lvT.ImageIndex = ImageIndex.Model
-                        lvT.SelectedImageIndex = lvT.ImageIndex
-                        lvT.Tag = "View"
+                        Dim ViewNode As System.Windows.Forms.TreeNode = mViewsList.Nodes.Add(sChildName)
+                        ViewNode.ImageIndex = ImageIndex.Model
+                        ViewNode.SelectedImageIndex = ViewNode.ImageIndex
+                        ViewNode.Tag = "View"
                     End If
 Skip:
                     lRet = GetNextViewName(gChannel, s)
