@@ -293,7 +293,7 @@ Public Class FLColorClass
                 ' Only R, G and B are sent, so alpha is dropped. Color.FromArgb(0, 255, 0, 0)
                 ' arrives exactly like opaque red, as 255, 0, 0. Each channel is a Byte, so the
                 ' three Integers are always in the range 0 to 255.
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.TabControl), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.TabControl), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 ' Any return other than exactly 1 counts as failure, including 0 and 2. The
                 ' failure goes to HandleError with the subtype as a number, e.g. "SubType = 12".
                 ' The method then carries on, so the debug line below is still written for a
@@ -355,7 +355,7 @@ Public Class FLColorClass
             End Property
 
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.TabControl), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.TabControl), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "Tab Selected color could not be set: SubType = " & SubType.ToString, "TabSelectedState.SetColor")
                 End If
@@ -409,7 +409,7 @@ Public Class FLColorClass
             End Property
 
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.TabControl), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.TabControl), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "Tab MouseOver color could not be set: SubType = " & SubType.ToString, "TabMouseOverState.SetColor")
                 End If
@@ -462,7 +462,7 @@ Public Class FLColorClass
         ''' Selected and MouseOver, each with its own SetColor.
         ''' </summary>
         Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-            Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.TabControl), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+            Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.TabControl), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
             If RetVal <> 1 Then
                 HandleError(True, Nothing, "Tab Control color could not be set: SubType = " & SubType.ToString, "TabControl.SetColor")
             End If
@@ -492,7 +492,7 @@ Public Class FLColorClass
         <EditorBrowsable(EditorBrowsableState.Never)>
         Public Class ButtonDefaultState
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.ComboBox), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.ComboBox), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "ComboDefault button color could not be set: SubType = " & SubType.ToString, "ComboButtonDefaultState.SetColor")
                 End If
@@ -538,7 +538,7 @@ Public Class FLColorClass
         <EditorBrowsable(EditorBrowsableState.Never)>
         Public Class ButtonDisabledState
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.ComboBox), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.ComboBox), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "ComboDisabled button color could not be set: SubType = " & SubType.ToString, "ComboButtonDisabledState.SetColor")
                 End If
@@ -584,7 +584,7 @@ Public Class FLColorClass
         <EditorBrowsable(EditorBrowsableState.Never)>
         Public Class ButtonCheckedState
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.ComboBox), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.ComboBox), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "ComboChecked button color could not be set: SubType = " & SubType.ToString, "ComboButtonCheckedState.SetColor")
                 End If
@@ -631,7 +631,7 @@ Public Class FLColorClass
         <EditorBrowsable(EditorBrowsableState.Never)>
         Public Class ButtonMouseOverState
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.ComboBox), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.ComboBox), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "ComboMouseOver button color could not be set: SubType = " & SubType.ToString, "ComboButtonMouseOverState.SetColor")
                 End If
@@ -732,7 +732,7 @@ Public Class FLColorClass
         ''' (EnableGlass) is never passed here; it is sent only by the EnableGlass setter.
         ''' </summary>
         Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-            Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Form), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+            Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Form), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
             If RetVal <> 1 Then
                 HandleError(True, Nothing, "Form color could not be set: SubType = " & SubType.ToString, "FormObj.SetColor")
             End If
@@ -822,7 +822,7 @@ Public Class FLColorClass
         Public Class CheckBoxDefaultState
 
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.CheckBox), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.CheckBox), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "Default button color could not be set: SubType = " & SubType.ToString, "CheckboxDefaultState.SetColor")
                 End If
@@ -876,7 +876,7 @@ Public Class FLColorClass
         <EditorBrowsable(EditorBrowsableState.Never)>
         Public Class CheckBoxDisabledState
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.CheckBox), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.CheckBox), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "Disabled button color could not be set: SubType = " & SubType.ToString, "CheckboxDisabledState.SetColor")
                 End If
@@ -931,7 +931,7 @@ Public Class FLColorClass
         <EditorBrowsable(EditorBrowsableState.Never)>
         Public Class CheckBoxMouseOverState
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.CheckBox), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.CheckBox), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "MouseOver button color could not be set: SubType = " & SubType.ToString, "CheckboxMouseOverState.SetColor")
                 End If
@@ -1025,7 +1025,7 @@ Public Class FLColorClass
     Public Class GroupPanelObj
 
         Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-            Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.GroupPanel), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+            Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.GroupPanel), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
             If RetVal <> 1 Then
                 HandleError(True, Nothing, "Group Panel color could not be set: SubType = " & SubType.ToString, "GroupPanelObj.SetColor")
             End If
@@ -1090,7 +1090,7 @@ Public Class FLColorClass
         Public Class ButtonDefaultState
 
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Button), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Button), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "Default button color could not be set: SubType = " & SubType.ToString, "ButtonDefaultState.SetColor")
                 End If
@@ -1138,7 +1138,7 @@ Public Class FLColorClass
         <EditorBrowsable(EditorBrowsableState.Never)>
         Public Class ButtonDisabledState
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Button), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Button), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "Disabled button color could not be set: SubType = " & SubType.ToString, "ButtonDisabledState.SetColor")
                 End If
@@ -1186,7 +1186,7 @@ Public Class FLColorClass
         <EditorBrowsable(EditorBrowsableState.Never)>
         Public Class ButtonCheckedState
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Button), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Button), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "Checked button color could not be set: SubType = " & SubType.ToString, "ButtonCheckedState.SetColor")
                 End If
@@ -1234,7 +1234,7 @@ Public Class FLColorClass
         <EditorBrowsable(EditorBrowsableState.Never)>
         Public Class ButtonMouseOverState
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Button), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Button), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "MouseOver button color could not be set: SubType = " & SubType.ToString, "ButtonMouseOverState.SetColor")
                 End If
@@ -1282,7 +1282,7 @@ Public Class FLColorClass
         <EditorBrowsable(EditorBrowsableState.Never)>
         Public Class ButtonPressedState
             Private Sub SetColor(ByVal SubType As Integer, ByVal thisColor As Color)
-                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Button), CInt(SubType), CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
+                Dim RetVal As Integer = Declare_APIs.FLSetDialogControlColors(CInt(Color_Type.Button), SubType, CInt(thisColor.R), CInt(thisColor.G), CInt(thisColor.B))
                 If RetVal <> 1 Then
                     HandleError(True, Nothing, "Pressed button color could not be set: SubType = " & SubType.ToString, "ButtonPressedState.SetColor")
                 End If
