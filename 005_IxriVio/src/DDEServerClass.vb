@@ -178,7 +178,7 @@ Public Class DDEServerClass
             'Register callback AddressOf delegate
             DDE_Delegate = AddressOf DDECallback
             'Initialize DDE service
-            If (DdeInitialize(lInstID, DDE_Delegate, APPCMD_FILTERINITS, 0) <> CInt(DMLERR_NO_ERROR)) Then
+            If (DdeInitialize(lInstID, DDE_Delegate, APPCMD_FILTERINITS, 0) <> DMLERR_NO_ERROR) Then
                 Exit Sub
             End If
             hszDDEServer = DdeCreateStringHandle(lInstID, ServerName, CP_WINANSI)
@@ -187,7 +187,7 @@ Public Class DDEServerClass
             mTopic = Topic
             'Check connection
             Dim pCC As Integer = 0
-            If (DdeConnect(lInstID, hszDDEServer, hszDDETopic, pCC) <> CInt(DMLERR_NO_ERROR)) Then
+            If (DdeConnect(lInstID, hszDDEServer, hszDDETopic, pCC) <> DMLERR_NO_ERROR) Then
                 Close()
                 Exit Sub
             End If
