@@ -76,9 +76,9 @@ Public Class ChildForm
                         NeedToResizeOnActivate = False
                     End If
                     If FirstActivate Then
-                        PostMessage(MsgWindow.Handle, 15565, New IntPtr(mMyFLChannel), IntPtr.Zero)
+                        PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.FL_ChangeChannel, New IntPtr(mMyFLChannel), IntPtr.Zero)
                     Else
-                        PostMessage(MsgWindow.Handle, 15565, New IntPtr(mMyFLChannel), IntPtr.Zero)
+                        PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.FL_ChangeChannel, New IntPtr(mMyFLChannel), IntPtr.Zero)
                     End If
                     DebugOutput("FirstActivate = " & FirstActivate)
 

@@ -49,7 +49,7 @@ Public Class DummyForm
         End If
     End Sub
     Private Sub DummyForm_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
-        If MsgWindow IsNot Nothing Then PostMessage(MsgWindow.Handle, 15562, IntPtr.Zero, IntPtr.Zero)
+        If MsgWindow IsNot Nothing Then PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.FL_BringToTop, IntPtr.Zero, IntPtr.Zero)
     End Sub
 
 End Class

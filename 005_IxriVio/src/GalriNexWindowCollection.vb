@@ -180,7 +180,7 @@ Public Class GalriNexWindowCollection
         Dim Channel As Integer = ChannelForThisTab(e.NewTab)
         If Channel > 0 And Channel <> gChannel Then
             gChannel = Channel
-            If MsgWindow IsNot Nothing Then PostMessage(MsgWindow.Handle, 15565, New IntPtr(Channel), IntPtr.Zero)
+            If MsgWindow IsNot Nothing Then PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.FL_ChangeChannel, New IntPtr(Channel), IntPtr.Zero)
         End If
     End Sub
 
