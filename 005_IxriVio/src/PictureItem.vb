@@ -147,23 +147,23 @@ Public Class PictureItem
             Try
                 mFileName = Value
 
-                Dim mLabelSize As System.Drawing.Size
-                Dim mShortName As String = System.IO.Path.GetFileName(mFileName)
-                mLabelSize = TextMeasurer.MeasureString(mShortName, mFileLabel.Font)
+                Dim LabelSize As System.Drawing.Size
+                Dim ShortName As String = System.IO.Path.GetFileName(mFileName)
+                LabelSize = TextMeasurer.MeasureString(ShortName, mFileLabel.Font)
 
                 'the string was too long for the label, shorten it
-                If mLabelSize.Width > mFileLabel.Width Then
+                If LabelSize.Width > mFileLabel.Width Then
                     ' CInt rounds the average character width to whole pixels before it is
                     ' stored as a Single.
-                    Dim mCharSize As Single = CInt(mLabelSize.Width / mShortName.Length)
+                    Dim CharSize As Single = CInt(LabelSize.Width / ShortName.Length)
                     ' Worked example: a 30-character name measuring 150 px in a 100 px label
                     ' gives a char size of 5, so the end index is CInt(30 - 50 / 5 - 1) = 19,
                     ' and 19 characters plus "..." are shown.
-                    Dim mEndCharIndex As Integer = CInt(mShortName.Length - (mLabelSize.Width - mFileLabel.Width) / mCharSize - 1.0F)
+                    Dim EndCharIndex As Integer = CInt(ShortName.Length - (LabelSize.Width - mFileLabel.Width) / CharSize - 1.0F)
 
-                    mFileLabel.Text = mShortName.Substring(0, mEndCharIndex) + "..."
+                    mFileLabel.Text = ShortName.Substring(0, EndCharIndex) + "..."
                 Else
-                    mFileLabel.Text = mShortName
+                    mFileLabel.Text = ShortName
                 End If
             Catch ex As Exception
                 HandleError(True, ex, "", "PictureItem.FileName.Set")
