@@ -78,10 +78,10 @@ Module Module1
                 Return Nothing
             End If
             ' Both builders get 100 characters of capacity for GetColorInfo2 to fill.
-            Dim colorName As New System.Text.StringBuilder(100)
             Dim RGBString As New System.Text.StringBuilder(100)    'Get enough room for an RGB string R,G,B
-            Declare_APIs.GetColorInfo2(FLColor, colorName, RGBString)
-            Return GetColorFromRGBString(colorName.ToString)
+            Dim colorName As New System.Text.StringBuilder(100)
+            Declare_APIs.GetColorInfo2(FLColor, RGBString, colorName)
+            Return GetColorFromRGBString(RGBString.ToString)
         Catch ex As Exception
             MsgBox(ex.ToString)
             Return Nothing
