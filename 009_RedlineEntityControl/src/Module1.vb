@@ -247,8 +247,6 @@ Module Module1
                     OutputStr = OutputStr & vbCrLf & "DebugRev: " & CStr(debugRev)
                     OutputStr = OutputStr & vbCrLf & ".NET Version: " & System.Environment.Version.ToString
                     OutputStr = OutputStr & vbCrLf
-                Else
-                    OutputStr = OutputStr
                 End If
 
                 ' OpenOrCreate followed by seeking to the end appends to an existing log.
