@@ -19,8 +19,8 @@ Public Class CommentForm
 
     Private Sub pbColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbColor.Click
         Dim p As System.Drawing.Point
-        Dim sName As New System.Text.StringBuilder(100)
-        Dim nameAPI As New System.Text.StringBuilder(100)
+        Dim sRGB As New System.Text.StringBuilder(100)
+        Dim sColorName As New System.Text.StringBuilder(100)
 
         ' The swatch sits in a panel docked at the form's origin, so its panel coordinates serve
         ' as form coordinates here.
@@ -38,7 +38,7 @@ Public Class CommentForm
         lngColor = DirectCast(pbColor.Tag, Integer)
 
         ' Only a result of 1 changes the swatch; otherwise colour and Tag stay as they were.
-        If GetPaletteIndex2(Me.Handle, lngX, lngY, lngColor, sName, nameAPI) = 1 Then
+        If GetPaletteIndex2(Me.Handle, lngX, lngY, lngColor, sRGB, sColorName) = 1 Then
             pbColor.BackColor = GetColorForThisFLColor(lngColor)
             pbColor.Tag = lngColor
         End If
