@@ -3208,14 +3208,14 @@ Public Class RedlineEntityControl
 
                             ElseIf e.X > 29 And e.X < 43 AndAlso mInEditMode Then
                                 Dim LayerColorIndex As Integer = Node.LayerColorIndex
-                                Dim pPate1 As New StringBuilder(100)
-                                Dim pPate2 As New StringBuilder(100)
+                                Dim RGBStr As New StringBuilder(100)
+                                Dim ColorNameStr As New StringBuilder(100)
                                 Dim p As New Point(29, e.Y)
                                 p = lstEntities.PointToScreen(p)
                                 ' The palette opens at the swatch's left edge, x 29 in the
                                 ' row, converted to screen coordinates. A return of 1 means a
                                 ' colour was picked.
-                                Dim retVal As Integer = GetPaletteIndex2(lstEntities.Handle, p.X, p.Y, LayerColorIndex, pPate1, pPate2)
+                                Dim retVal As Integer = GetPaletteIndex2(lstEntities.Handle, p.X, p.Y, LayerColorIndex, RGBStr, ColorNameStr)
                                 If retVal = 1 Then
                                     SetRedLayerSettings(mChannel, Node.Layer, 2, LayerColorIndex.ToString)
                                     Me.RefreshList()
