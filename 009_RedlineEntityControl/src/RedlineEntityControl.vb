@@ -1268,7 +1268,7 @@ Public Class RedlineEntityControl
         Dim CommentName As String = ""
         Dim CommentText As String = ""
         Dim User As String = ""
-        Dim LngDateTime As String = ""
+        Dim DateCreatedStr As String = ""
         Dim IsVisible As Boolean
         Dim tDate As Date
         Dim PrevComment As COMMENT_ITEM
@@ -1296,7 +1296,7 @@ Public Class RedlineEntityControl
 
                     Y.Length = 0
                     lRet = GetRedlineGroupProperties(mChannel, CommentName, 4, Y)
-                    LngDateTime = Y.ToString
+                    DateCreatedStr = Y.ToString
 
                     Y.Length = 0
                     lRet = GetRedlineGroupProperties(mChannel, CommentName, 6, Y)
@@ -1312,7 +1312,7 @@ Public Class RedlineEntityControl
                     CommentList(jLoop).IsVisible = IsVisible
                     ' Date.Parse throws on an empty or unparseable date. The catch then ends
                     ' the scan, and the remaining groups and the None group are not added.
-                    tDate = Date.Parse(LngDateTime)
+                    tDate = Date.Parse(DateCreatedStr)
                     CommentList(jLoop).DateCreated = tDate
                     ' New groups default to expanded. A group found in PrevCommentList by
                     ' exact name keeps its earlier state.
