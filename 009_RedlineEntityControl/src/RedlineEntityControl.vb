@@ -2932,13 +2932,13 @@ Public Class RedlineEntityControl
         Dim Node As ListTreeItem
         Dim NewColor As Color
         Dim NewFont As Font
-        Dim BackColor As Color
+        Dim TextColor As Color
         Dim DrawString As String
         L = CType(sender, System.Windows.Forms.ListView)
 
         If e.Item Is Nothing = False Then
             Try
-                BackColor = L.ForeColor
+                TextColor = L.ForeColor
                 NewFont = L.Font
                 Node = CType(e.Item.Tag, ListTreeItem)
                 e.DrawBackground()
@@ -2998,7 +2998,7 @@ Public Class RedlineEntityControl
                         ElseIf Node.Enabled = False Then
                             NewColor = Color.LightGray
                         Else
-                            NewColor = BackColor
+                            NewColor = TextColor
                         End If
                         e.Graphics.DrawString(DrawString, NewFont, New SolidBrush(NewColor), iXPosition, e.Bounds.Y + 2)
 
@@ -3040,7 +3040,7 @@ Public Class RedlineEntityControl
                             NewColor = Color.Red
                             NewFont = New Font(NewFont, FontStyle.Bold)
                         Else
-                            NewColor = BackColor
+                            NewColor = TextColor
                         End If
 
                         DrawString = Node.Layer
@@ -3086,7 +3086,7 @@ Public Class RedlineEntityControl
                             If Node.Selected = True Then
                                 NewColor = Color.White
                             Else
-                                NewColor = BackColor
+                                NewColor = TextColor
                             End If
                             e.Graphics.FillRectangle(New SolidBrush(Node.Color), e.Bounds.X + iXPosition, e.Bounds.Y + iYPosition, 8, 8)
                             e.Graphics.DrawRectangle(New Pen(Color.Black), e.Bounds.X + iXPosition, e.Bounds.Y + iYPosition, 8, 8)
