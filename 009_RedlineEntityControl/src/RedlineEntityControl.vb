@@ -2830,12 +2830,12 @@ Public Class RedlineEntityControl
             If e.Data.GetDataPresent("SourceName") AndAlso CStr(e.Data.GetData("SourceName")) = "lstEntities" Then
                 Dim Pt As Point
                 Pt = lstEntities.PointToClient(New Point(e.X, e.Y))
-                Dim ListIndex As ListViewItem
-                ListIndex = lstEntities.GetItemAt(Pt.X, Pt.Y)
-                If ListIndex Is Nothing Then
+                Dim TargetItem As ListViewItem
+                TargetItem = lstEntities.GetItemAt(Pt.X, Pt.Y)
+                If TargetItem Is Nothing Then
                     e.Effect = DragDropEffects.None
                 Else
-                    Select Case CType(ListIndex.Tag, ListTreeItem).ItemType
+                    Select Case CType(TargetItem.Tag, ListTreeItem).ItemType
                         Case ListTreeItem.Item_Type.Layer
                             e.Effect = DragDropEffects.Move
                         Case ListTreeItem.Item_Type.Comment
@@ -2861,12 +2861,12 @@ Public Class RedlineEntityControl
             If e.Data.GetDataPresent("SourceName") AndAlso CStr(e.Data.GetData("SourceName")) = "lstEntities" Then
                 Dim Pt As Point
                 Pt = lstEntities.PointToClient(New Point(e.X, e.Y))
-                Dim ListIndex As ListViewItem
-                ListIndex = lstEntities.GetItemAt(Pt.X, Pt.Y)
-                If ListIndex Is Nothing Then Exit Sub
+                Dim TargetItem As ListViewItem
+                TargetItem = lstEntities.GetItemAt(Pt.X, Pt.Y)
+                If TargetItem Is Nothing Then Exit Sub
 
                 Dim SelectIt As ListTreeItem
-                SelectIt = CType(ListIndex.Tag, ListTreeItem)
+                SelectIt = CType(TargetItem.Tag, ListTreeItem)
                 Select Case SelectIt.ItemType
                     Case ListTreeItem.Item_Type.Layer
                         Newlayer = SelectIt.Layer
