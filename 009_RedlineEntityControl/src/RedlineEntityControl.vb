@@ -1571,13 +1571,13 @@ Public Class RedlineEntityControl
             GroupItem = ThisList.FindItemWithText(LayerName)
             If GroupItem Is Nothing Then Exit Sub
 
-            Dim LayerIndex As Integer
+            Dim InsertAt As Integer
             RowArr = EntDT.Select("[Layer] = '" & Replace(LayerName, "'", "''") & "'")
             For Each EntityRow In RowArr
                 ' GroupItem is reassigned below to the row just inserted, so each new row goes
                 ' directly after the previous one. The entities therefore keep DataTable order
                 ' under the layer row.
-                LayerIndex = GroupItem.Index + 1
+                InsertAt = GroupItem.Index + 1
 
                 Item = New ListTreeItem(ListTreeItem.Item_Type.Entity)
                 Item.CommentName = ""
@@ -1600,8 +1600,8 @@ Public Class RedlineEntityControl
 
                 GroupItem = New ListViewItem
                 GroupItem.Tag = Item
-                ThisList.Items.Insert(LayerIndex, GroupItem)
-                LayerIndex = LayerIndex + 1
+                ThisList.Items.Insert(InsertAt, GroupItem)
+                InsertAt = InsertAt + 1
             Next EntityRow
 
         Catch ex As System.Exception
@@ -1654,7 +1654,7 @@ Public Class RedlineEntityControl
         Dim Item As ListTreeItem
         Dim RowArr() As DataRow
         Dim EntityRow As DataRow
-        Dim jLoop As Integer
+        Dim InsertAt As Integer
         Dim GroupItem As ListViewItem
 
         Try
@@ -1665,7 +1665,7 @@ Public Class RedlineEntityControl
                 ' GroupItem is reassigned below to the row just inserted, so each new row goes
                 ' directly after the previous one. The entities therefore keep DataTable order
                 ' under the group row.
-                jLoop = GroupItem.Index + 1
+                InsertAt = GroupItem.Index + 1
 
                 Item = New ListTreeItem(ListTreeItem.Item_Type.Entity)
                 Item.CommentName = CommentName
@@ -1688,8 +1688,8 @@ Public Class RedlineEntityControl
 
                 GroupItem = New ListViewItem
                 GroupItem.Tag = Item
-                ThisList.Items.Insert(jLoop, GroupItem)
-                jLoop = jLoop + 1
+                ThisList.Items.Insert(InsertAt, GroupItem)
+                InsertAt = InsertAt + 1
             Next EntityRow
 
         Catch ex As System.Exception
