@@ -1989,17 +1989,17 @@ Public Class RedlineEntityControl
         End Try
     End Sub
 
-    Private Function GetRedEntityBoundingRect(ByVal HandleListStr As String, ByRef X As Double, ByRef Y As Double, ByRef X2 As Double, ByRef Y2 As Double) As Boolean
+    Private Function GetRedEntityBoundingRect(ByVal EntHandle As String, ByRef X As Double, ByRef Y As Double, ByRef X2 As Double, ByRef Y2 As Double) As Boolean
 
         Dim Z As StringBuilder
         Dim BoundsStr As String
         Dim TmpArray() As String
 
         Try
-            If HandleListStr <> "" Then
+            If EntHandle <> "" Then
                 'Get the Redline entity's bound extents information.
                 Z = New StringBuilder(256)
-                GetRedEntityProperties(mChannel, HandleListStr, 15, Z)
+                GetRedEntityProperties(mChannel, EntHandle, 15, Z)
                 BoundsStr = Z.ToString
                 If BoundsStr <> "" Then
                     ' The extents must be four comma-separated numbers, x1,y1,x2,y2. Val turns
