@@ -1822,18 +1822,18 @@ Public Class RedlineEntityControl
     Private Sub RenameLayerOrComment()
         ' Needs at least one selected row. Only layer and group rows open the editor.
         Dim ThisItem As ListTreeItem = CType(lstEntities.SelectedItems(0).Tag, ListTreeItem)
-        Dim vRet As Rectangle = Nothing
-        Dim x As System.Windows.Forms.ListViewItem
-        Dim Prop1 As String
+        Dim ItemBounds As Rectangle = Nothing
+        Dim SelItem As System.Windows.Forms.ListViewItem
+        Dim CurrentName As String
         Dim TextX As Integer
         Try
             Select Case ThisItem.ItemType
                 Case ListTreeItem.Item_Type.Layer
                     TextX = mLayerTextX
-                    Prop1 = ThisItem.Layer
+                    CurrentName = ThisItem.Layer
                 Case ListTreeItem.Item_Type.Comment
                     TextX = mCommentTextX
-                    Prop1 = ThisItem.CommentName
+                    CurrentName = ThisItem.CommentName
                 Case Else
                     Exit Sub
             End Select
@@ -1851,19 +1851,19 @@ Public Class RedlineEntityControl
                 lstEntities.Controls.Add(mtxtEdit)
             End If
 
-            x = lstEntities.SelectedItems(0)
-            vRet = x.GetBounds(ItemBoundsPortion.Entire)
-            If vRet = Nothing Then Exit Sub
+            SelItem = lstEntities.SelectedItems(0)
+            ItemBounds = SelItem.GetBounds(ItemBoundsPortion.Entire)
+            If ItemBounds = Nothing Then Exit Sub
 
             'Place the editor and enter the appropriate text.
             With mtxtEdit
                 ' The box starts where ListBox_DrawItem last began the text for this kind of
                 ' row, and runs to the row's right edge.
                 .Left = TextX
-                .Top = vRet.Top
-                .Height = vRet.Height
-                .Width = vRet.Width - TextX
-                .Text = Prop1
+                .Top = ItemBounds.Top
+                .Height = ItemBounds.Height
+                .Width = ItemBounds.Width - TextX
+                .Text = CurrentName
                 .Tag = CType(ThisItem, Object)
                 .Visible = True
                 .Focus()
