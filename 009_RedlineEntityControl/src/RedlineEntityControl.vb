@@ -724,7 +724,7 @@ Public Class RedlineEntityControl
             cIF.txtCommentName.Text = ""
             cIF.txtUserName.Text = mUserName
             cIF.txtNotes.Text = ""
-            cIF.pbColor.Tag = CType(2, Object)
+            cIF.pbColor.Tag = 2
 
             If cIF.ShowDialog = DialogResult.OK Then
                 CItem.CommentName = cIF.txtCommentName.Text
@@ -1864,7 +1864,7 @@ Public Class RedlineEntityControl
                 .Height = ItemBounds.Height
                 .Width = ItemBounds.Width - TextX
                 .Text = CurrentName
-                .Tag = CType(ThisItem, Object)
+                .Tag = ThisItem
                 .Visible = True
                 .Focus()
             End With
@@ -2692,7 +2692,7 @@ Public Class RedlineEntityControl
             Dim pt As Point = System.Windows.Forms.Cursor.Position
             ' The clicked row is stored on the menu before it opens, because
             ' mCommentContextMenu_PopupShowing reads it from Tag.
-            CType(mCommentContextMenu, BaseItem).Tag = CType(ThisListItem, Object)
+            mCommentContextMenu.Tag = ThisListItem
             mCommentContextMenu.PopupMenu(pt)
         Catch ex As System.Exception
             HandleError(True, ex, "", "RedlineEntityControl.ShowCommentContextMenu")
@@ -2702,7 +2702,7 @@ Public Class RedlineEntityControl
     Private Sub mCommentContextMenu_PopupShowing(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             Dim Y As ListTreeItem
-            Y = CType(CType(mCommentContextMenu, BaseItem).Tag, ListTreeItem)
+            Y = CType(mCommentContextMenu.Tag, ListTreeItem)
 
             mCommentContextMenu.SubItems("cmCurrentComment").Enabled = True
             If lstEntities.SelectedItems.Count <> 1 Then mCommentContextMenu.SubItems("cmCurrentComment").Enabled = False
@@ -3059,7 +3059,7 @@ Public Class RedlineEntityControl
                         End Select
                         iYPosition = CInt((e.Bounds.Height - 8) / 2)
                         DrawString = Node.ToString
-                        If mDisplaySymbolName And CStr(Node.SymbolName) <> "" Then
+                        If mDisplaySymbolName And Node.SymbolName <> "" Then
                             DrawString = DrawString & ": """ & Node.SymbolName & """"
                         End If
                         If mDisplayID Then DrawString = DrawString & " [" & Node.Handle & "]"
