@@ -914,24 +914,24 @@ Partial Public Class FLSymbolControl
                 ' If either size lookup does not return 1, the factor stays at the user value.
                 If GetRedSymbolSize(mChannel, i.Name, "", FLSymbolSizex, FLSymbolSizey) = 1 Then
                     If GetWindowCoords(mChannel, FLswx, FLswy, FLew, FLeh) = 1 Then
-                        Dim windWidth As Double = Math.Abs(FLeh - FLswy)
-                        Dim windHeight As Double = Math.Abs(FLew - FLswx)
+                        Dim windHeight As Double = Math.Abs(FLeh - FLswy)
+                        Dim windWidth As Double = Math.Abs(FLew - FLswx)
                         ' A symbol smaller than 3% of the window in either direction is scaled up
                         ' to 3%. A symbol taller than 80% is scaled down to 80%. The scale comes
                         ' from whichever dimension differs more from the window. For example, with
-                        ' windWidth 1000, windHeight 800, FLSymbolSizey 10 and FLSymbolSizex 20,
+                        ' windHeight 1000, windWidth 800, FLSymbolSizey 10 and FLSymbolSizex 20,
                         ' |10-1000| = 990 beats |20-800| = 780, so the factor is 30 / 10 = 3.
-                        If FLSymbolSizey < (windWidth * 0.03) Or FLSymbolSizex < (windHeight * 0.03) Then
-                            If Math.Abs(FLSymbolSizey - windWidth) > Math.Abs(FLSymbolSizex - windHeight) Then
-                                FLSymbolScaleFactor = (windWidth * 0.03) / FLSymbolSizey
+                        If FLSymbolSizey < (windHeight * 0.03) Or FLSymbolSizex < (windWidth * 0.03) Then
+                            If Math.Abs(FLSymbolSizey - windHeight) > Math.Abs(FLSymbolSizex - windWidth) Then
+                                FLSymbolScaleFactor = (windHeight * 0.03) / FLSymbolSizey
                             Else
-                                FLSymbolScaleFactor = (windHeight * 0.03) / FLSymbolSizex
+                                FLSymbolScaleFactor = (windWidth * 0.03) / FLSymbolSizex
                             End If
-                        ElseIf FLSymbolSizey > (windWidth * 0.8) Then
-                            If Math.Abs(FLSymbolSizey - windWidth) > Math.Abs(FLSymbolSizex - windHeight) Then
-                                FLSymbolScaleFactor = (windWidth * 0.8) / FLSymbolSizey
+                        ElseIf FLSymbolSizey > (windHeight * 0.8) Then
+                            If Math.Abs(FLSymbolSizey - windHeight) > Math.Abs(FLSymbolSizex - windWidth) Then
+                                FLSymbolScaleFactor = (windHeight * 0.8) / FLSymbolSizey
                             Else
-                                FLSymbolScaleFactor = (windHeight * 0.8) / FLSymbolSizex
+                                FLSymbolScaleFactor = (windWidth * 0.8) / FLSymbolSizex
                             End If
                         End If
                     End If
