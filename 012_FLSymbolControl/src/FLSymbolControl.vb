@@ -376,7 +376,7 @@ Partial Public Class FLSymbolControl
                 NumSymbols = GetFirstLinkSymbolName(Me.mChannel, SymbolName)
             End If
 
-            Dim blackPen As System.Drawing.Pen = Nothing
+            Dim borderPen As System.Drawing.Pen = Nothing
             Dim rRect As System.Drawing.Rectangle = Nothing
 
             Me.DebugOutput("NumSymbols = " & NumSymbols.ToString)
@@ -411,11 +411,11 @@ Partial Public Class FLSymbolControl
 
                             ' One pen is created on first use and shared by every large and small
                             ' image in this load.
-                            If blackPen Is Nothing Then
-                                blackPen = New System.Drawing.Pen(Me.mImageBorderColor)
+                            If borderPen Is Nothing Then
+                                borderPen = New System.Drawing.Pen(Me.mImageBorderColor)
                             End If
                             rRect = New System.Drawing.Rectangle(0, 0, symbolImage.Width - 1, symbolImage.Height - 1)
-                            System.Drawing.Graphics.FromImage(symbolImage).DrawRectangle(blackPen, rRect)
+                            System.Drawing.Graphics.FromImage(symbolImage).DrawRectangle(borderPen, rRect)
                         End If
                         Me.mLargeImageList.Images.Add(symbolImage)
                         Dim Item As ListViewItem
@@ -443,12 +443,12 @@ Partial Public Class FLSymbolControl
                         Dim symbolImage As System.Drawing.Image = System.Drawing.Image.FromHbitmap(ImageBitmap)
                         If mImageBorderColor <> Nothing Then
                             Me.DebugOutput("mImageBorderColor = " & Me.mImageBorderColor.ToString)
-                            If blackPen Is Nothing Then
-                                blackPen = New System.Drawing.Pen(Me.mImageBorderColor)
+                            If borderPen Is Nothing Then
+                                borderPen = New System.Drawing.Pen(Me.mImageBorderColor)
                             End If
                             rRect = New System.Drawing.Rectangle(0, 0, symbolImage.Width - 1, symbolImage.Height - 1)
 
-                            System.Drawing.Graphics.FromImage(symbolImage).DrawRectangle(blackPen, rRect)
+                            System.Drawing.Graphics.FromImage(symbolImage).DrawRectangle(borderPen, rRect)
                         End If
                         Me.mSmallImageList.Images.Add(Symbol, symbolImage)
                         DeleteObject(ImageBitmap)
