@@ -1140,8 +1140,8 @@ Partial Public Class FLSymbolControl
     End Sub
     Private Sub mpnlOptions_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         'Handles painting the option panel
-        Dim SymbolSize As SizeF
-        Dim TextWidth, YCoord As Integer
+        Dim CaptionSize As SizeF
+        Dim TextOffset, YCoord As Integer
         Dim TextColor As System.Drawing.Color = Me.mpnlOptions.ColorScheme.PanelText
         Dim ArrowHorzMargin As Integer = 3
         Dim ArrowHeight As Integer = 6
@@ -1149,32 +1149,32 @@ Partial Public Class FLSymbolControl
 
         Try
             If Me.mSettingsBarCaption <> "" Then
-                SymbolSize = e.Graphics.MeasureString(Me.mSettingsBarCaption, Me.mpnlOptions.Font)
+                CaptionSize = e.Graphics.MeasureString(Me.mSettingsBarCaption, Me.mpnlOptions.Font)
 
                 Select Case Me.mpnlOptions.Dock
                     Case System.Windows.Forms.DockStyle.Top, System.Windows.Forms.DockStyle.Bottom
-                        TextWidth = CInt((e.ClipRectangle.Width - SymbolSize.Width) / 2)
-                        YCoord = CInt((e.ClipRectangle.Height - SymbolSize.Height) / 2)
+                        TextOffset = CInt((e.ClipRectangle.Width - CaptionSize.Width) / 2)
+                        YCoord = CInt((e.ClipRectangle.Height - CaptionSize.Height) / 2)
                         ' The caption is clamped to start after the arrow: 3 px margin + 10 px
                         ' arrow + 2 px gap = 15 px. On a bar too narrow to centre the text, it
                         ' begins at x = 15.
-                        If TextWidth < ArrowHorzMargin + ArrowWidth + 2 Then TextWidth = ArrowHorzMargin + ArrowWidth + 2
+                        If TextOffset < ArrowHorzMargin + ArrowWidth + 2 Then TextOffset = ArrowHorzMargin + ArrowWidth + 2
 
-                        e.Graphics.DrawString(Me.mSettingsBarCaption, Me.mpnlOptions.Font, New SolidBrush(TextColor), TextWidth, YCoord)
+                        e.Graphics.DrawString(Me.mSettingsBarCaption, Me.mpnlOptions.Font, New SolidBrush(TextColor), TextOffset, YCoord)
                     Case System.Windows.Forms.DockStyle.Left, System.Windows.Forms.DockStyle.Right
-                        YCoord = CInt((e.ClipRectangle.Width - SymbolSize.Height) / 2)
-                        TextWidth = CInt(e.ClipRectangle.Height - (e.ClipRectangle.Height - SymbolSize.Width) / 2)
-                        If TextWidth < ArrowHorzMargin + ArrowWidth + 2 Then TextWidth = ArrowHorzMargin + ArrowWidth + 2
+                        YCoord = CInt((e.ClipRectangle.Width - CaptionSize.Height) / 2)
+                        TextOffset = CInt(e.ClipRectangle.Height - (e.ClipRectangle.Height - CaptionSize.Width) / 2)
+                        If TextOffset < ArrowHorzMargin + ArrowWidth + 2 Then TextOffset = ArrowHorzMargin + ArrowWidth + 2
 
                         ' On a side-docked bar the origin moves to the bottom of the text run, and
                         ' the text is rotated -90 degrees so it reads upward.
-                        e.Graphics.TranslateTransform(YCoord, TextWidth)
+                        e.Graphics.TranslateTransform(YCoord, TextOffset)
                         e.Graphics.RotateTransform(-90)
                         e.Graphics.DrawString(Me.mSettingsBarCaption, Me.mpnlOptions.Font, New SolidBrush(TextColor), 0, 0)
 
                 End Select
 
-                e.Graphics.DrawString(Me.mSettingsBarCaption, Me.mpnlOptions.Font, New SolidBrush(TextColor), TextWidth, YCoord)
+                e.Graphics.DrawString(Me.mSettingsBarCaption, Me.mpnlOptions.Font, New SolidBrush(TextColor), TextOffset, YCoord)
                 ' The transform must be reset before the arrow is drawn, otherwise a vertical
                 ' bar's arrow would be rotated and moved along with the caption.
                 e.Graphics.ResetTransform()
