@@ -186,9 +186,8 @@ Partial Public Class FLSymbolControl
             mImageUseBackColorAsTransparency = True
             mImageUseOriginalSymbolColors = True
             mImageBackColor = System.Drawing.Color.AliceBlue
-            Dim Col As System.Drawing.Color
-            ' Col is an empty colour, which means no border around symbol images.
-            mImageBorderColor = Col
+            ' An empty colour means no border around symbol images.
+            mImageBorderColor = System.Drawing.Color.Empty
             mImageForeColor = System.Drawing.Color.Red
             mSettingsBarCaption = "Symbols"
             mSymbolRotation = Rotation.Degrees_0
@@ -267,8 +266,7 @@ Partial Public Class FLSymbolControl
         'If in debug mode then output debug info to log file
         Try
             If mInDebugMode Then
-                Dim MyFile As String = Me.mDebugFile
-                Dim fs As New System.IO.FileStream(MyFile, System.IO.FileMode.OpenOrCreate)
+                Dim fs As New System.IO.FileStream(Me.mDebugFile, System.IO.FileMode.OpenOrCreate)
                 Dim w As New System.IO.StreamWriter(fs, System.Text.Encoding.Unicode)
                 ' OpenOrCreate starts at position 0. Without seeking to the end, the new line
                 ' would overwrite the start of the file.
@@ -1791,8 +1789,7 @@ Partial Public Class FLSymbolControl
 
             frmConfig.pnlBackColor.BackColor = Me.ImageBackColor
             If Me.ImageForeColor = Nothing Then
-                Dim DefaultColor As Color
-                frmConfig.pnlForeColor.BackColor = DefaultColor
+                frmConfig.pnlForeColor.BackColor = Color.Empty
                 frmConfig.chkForceForeColor.Checked = False
             Else
                 frmConfig.pnlForeColor.BackColor = Me.ImageForeColor
@@ -1852,8 +1849,7 @@ Partial Public Class FLSymbolControl
                 If frmConfig.chkDrawBorder.Checked Then
                     Me.ImageBorderColor = frmConfig.pnlBorderColor.BackColor
                 Else
-                    Dim Col As System.Drawing.Color
-                    Me.ImageBorderColor = Col
+                    Me.ImageBorderColor = System.Drawing.Color.Empty
                 End If
                 Me.SymbolColorIndex = CInt(frmConfig.txtSymbolColorIndex.Text)
 
