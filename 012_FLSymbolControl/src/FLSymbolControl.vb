@@ -777,7 +777,7 @@ Partial Public Class FLSymbolControl
 
             ' There is no selection check here; the menu item is enabled only when exactly one
             ' item is selected.
-            Item = CType(Me.ListView1.SelectedItems.Item(0), ListViewItem)
+            Item = Me.ListView1.SelectedItems.Item(0)
             'Create text box editor if necessary
             If Me.mtxtEdit Is Nothing Then
                 ' The text box is created once. It is a child of the list, so item bounds can be
