@@ -724,7 +724,7 @@ Public Class RedlineEntityControl
             cIF.txtCommentName.Text = ""
             cIF.txtUserName.Text = mUserName
             cIF.txtNotes.Text = ""
-            cIF.pbColor.Tag = CType(2, Object)
+            cIF.pbColor.Tag = 2
 
             If cIF.ShowDialog = DialogResult.OK Then
                 CItem.CommentName = cIF.txtCommentName.Text
@@ -1268,7 +1268,7 @@ Public Class RedlineEntityControl
         Dim CommentName As String = ""
         Dim CommentText As String = ""
         Dim User As String = ""
-        Dim LngDateTime As String = ""
+        Dim DateCreatedStr As String = ""
         Dim IsVisible As Boolean
         Dim tDate As Date
         Dim PrevComment As COMMENT_ITEM
@@ -1296,7 +1296,7 @@ Public Class RedlineEntityControl
 
                     Y.Length = 0
                     lRet = GetRedlineGroupProperties(mChannel, CommentName, 4, Y)
-                    LngDateTime = Y.ToString
+                    DateCreatedStr = Y.ToString
 
                     Y.Length = 0
                     lRet = GetRedlineGroupProperties(mChannel, CommentName, 6, Y)
@@ -1312,7 +1312,7 @@ Public Class RedlineEntityControl
                     CommentList(jLoop).IsVisible = IsVisible
                     ' Date.Parse throws on an empty or unparseable date. The catch then ends
                     ' the scan, and the remaining groups and the None group are not added.
-                    tDate = Date.Parse(LngDateTime)
+                    tDate = Date.Parse(DateCreatedStr)
                     CommentList(jLoop).DateCreated = tDate
                     ' New groups default to expanded. A group found in PrevCommentList by
                     ' exact name keeps its earlier state.
@@ -1571,13 +1571,13 @@ Public Class RedlineEntityControl
             GroupItem = ThisList.FindItemWithText(LayerName)
             If GroupItem Is Nothing Then Exit Sub
 
-            Dim LayerIndex As Integer
+            Dim InsertAt As Integer
             RowArr = EntDT.Select("[Layer] = '" & Replace(LayerName, "'", "''") & "'")
             For Each EntityRow In RowArr
                 ' GroupItem is reassigned below to the row just inserted, so each new row goes
                 ' directly after the previous one. The entities therefore keep DataTable order
                 ' under the layer row.
-                LayerIndex = GroupItem.Index + 1
+                InsertAt = GroupItem.Index + 1
 
                 Item = New ListTreeItem(ListTreeItem.Item_Type.Entity)
                 Item.CommentName = ""
@@ -1600,8 +1600,8 @@ Public Class RedlineEntityControl
 
                 GroupItem = New ListViewItem
                 GroupItem.Tag = Item
-                ThisList.Items.Insert(LayerIndex, GroupItem)
-                LayerIndex = LayerIndex + 1
+                ThisList.Items.Insert(InsertAt, GroupItem)
+                InsertAt = InsertAt + 1
             Next EntityRow
 
         Catch ex As System.Exception
@@ -1654,7 +1654,7 @@ Public Class RedlineEntityControl
         Dim Item As ListTreeItem
         Dim RowArr() As DataRow
         Dim EntityRow As DataRow
-        Dim jLoop As Integer
+        Dim InsertAt As Integer
         Dim GroupItem As ListViewItem
 
         Try
@@ -1665,7 +1665,7 @@ Public Class RedlineEntityControl
                 ' GroupItem is reassigned below to the row just inserted, so each new row goes
                 ' directly after the previous one. The entities therefore keep DataTable order
                 ' under the group row.
-                jLoop = GroupItem.Index + 1
+                InsertAt = GroupItem.Index + 1
 
                 Item = New ListTreeItem(ListTreeItem.Item_Type.Entity)
                 Item.CommentName = CommentName
@@ -1688,8 +1688,8 @@ Public Class RedlineEntityControl
 
                 GroupItem = New ListViewItem
                 GroupItem.Tag = Item
-                ThisList.Items.Insert(jLoop, GroupItem)
-                jLoop = jLoop + 1
+                ThisList.Items.Insert(InsertAt, GroupItem)
+                InsertAt = InsertAt + 1
             Next EntityRow
 
         Catch ex As System.Exception
@@ -1822,18 +1822,18 @@ Public Class RedlineEntityControl
     Private Sub RenameLayerOrComment()
         ' Needs at least one selected row. Only layer and group rows open the editor.
         Dim ThisItem As ListTreeItem = CType(lstEntities.SelectedItems(0).Tag, ListTreeItem)
-        Dim vRet As Rectangle = Nothing
-        Dim x As System.Windows.Forms.ListViewItem
-        Dim Prop1 As String
+        Dim ItemBounds As Rectangle = Nothing
+        Dim SelItem As System.Windows.Forms.ListViewItem
+        Dim CurrentName As String
         Dim TextX As Integer
         Try
             Select Case ThisItem.ItemType
                 Case ListTreeItem.Item_Type.Layer
                     TextX = mLayerTextX
-                    Prop1 = ThisItem.Layer
+                    CurrentName = ThisItem.Layer
                 Case ListTreeItem.Item_Type.Comment
                     TextX = mCommentTextX
-                    Prop1 = ThisItem.CommentName
+                    CurrentName = ThisItem.CommentName
                 Case Else
                     Exit Sub
             End Select
@@ -1851,20 +1851,20 @@ Public Class RedlineEntityControl
                 lstEntities.Controls.Add(mtxtEdit)
             End If
 
-            x = lstEntities.SelectedItems(0)
-            vRet = x.GetBounds(ItemBoundsPortion.Entire)
-            If vRet = Nothing Then Exit Sub
+            SelItem = lstEntities.SelectedItems(0)
+            ItemBounds = SelItem.GetBounds(ItemBoundsPortion.Entire)
+            If ItemBounds = Nothing Then Exit Sub
 
             'Place the editor and enter the appropriate text.
             With mtxtEdit
                 ' The box starts where ListBox_DrawItem last began the text for this kind of
                 ' row, and runs to the row's right edge.
                 .Left = TextX
-                .Top = vRet.Top
-                .Height = vRet.Height
-                .Width = vRet.Width - TextX
-                .Text = Prop1
-                .Tag = CType(ThisItem, Object)
+                .Top = ItemBounds.Top
+                .Height = ItemBounds.Height
+                .Width = ItemBounds.Width - TextX
+                .Text = CurrentName
+                .Tag = ThisItem
                 .Visible = True
                 .Focus()
             End With
@@ -1989,17 +1989,17 @@ Public Class RedlineEntityControl
         End Try
     End Sub
 
-    Private Function GetRedEntityBoundingRect(ByVal HandleListStr As String, ByRef X As Double, ByRef Y As Double, ByRef X2 As Double, ByRef Y2 As Double) As Boolean
+    Private Function GetRedEntityBoundingRect(ByVal EntHandle As String, ByRef X As Double, ByRef Y As Double, ByRef X2 As Double, ByRef Y2 As Double) As Boolean
 
         Dim Z As StringBuilder
         Dim BoundsStr As String
         Dim TmpArray() As String
 
         Try
-            If HandleListStr <> "" Then
+            If EntHandle <> "" Then
                 'Get the Redline entity's bound extents information.
                 Z = New StringBuilder(256)
-                GetRedEntityProperties(mChannel, HandleListStr, 15, Z)
+                GetRedEntityProperties(mChannel, EntHandle, 15, Z)
                 BoundsStr = Z.ToString
                 If BoundsStr <> "" Then
                     ' The extents must be four comma-separated numbers, x1,y1,x2,y2. Val turns
@@ -2692,7 +2692,7 @@ Public Class RedlineEntityControl
             Dim pt As Point = System.Windows.Forms.Cursor.Position
             ' The clicked row is stored on the menu before it opens, because
             ' mCommentContextMenu_PopupShowing reads it from Tag.
-            CType(mCommentContextMenu, BaseItem).Tag = CType(ThisListItem, Object)
+            mCommentContextMenu.Tag = ThisListItem
             mCommentContextMenu.PopupMenu(pt)
         Catch ex As System.Exception
             HandleError(True, ex, "", "RedlineEntityControl.ShowCommentContextMenu")
@@ -2702,7 +2702,7 @@ Public Class RedlineEntityControl
     Private Sub mCommentContextMenu_PopupShowing(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             Dim Y As ListTreeItem
-            Y = CType(CType(mCommentContextMenu, BaseItem).Tag, ListTreeItem)
+            Y = CType(mCommentContextMenu.Tag, ListTreeItem)
 
             mCommentContextMenu.SubItems("cmCurrentComment").Enabled = True
             If lstEntities.SelectedItems.Count <> 1 Then mCommentContextMenu.SubItems("cmCurrentComment").Enabled = False
@@ -2830,12 +2830,12 @@ Public Class RedlineEntityControl
             If e.Data.GetDataPresent("SourceName") AndAlso CStr(e.Data.GetData("SourceName")) = "lstEntities" Then
                 Dim Pt As Point
                 Pt = lstEntities.PointToClient(New Point(e.X, e.Y))
-                Dim ListIndex As ListViewItem
-                ListIndex = lstEntities.GetItemAt(Pt.X, Pt.Y)
-                If ListIndex Is Nothing Then
+                Dim TargetItem As ListViewItem
+                TargetItem = lstEntities.GetItemAt(Pt.X, Pt.Y)
+                If TargetItem Is Nothing Then
                     e.Effect = DragDropEffects.None
                 Else
-                    Select Case CType(ListIndex.Tag, ListTreeItem).ItemType
+                    Select Case CType(TargetItem.Tag, ListTreeItem).ItemType
                         Case ListTreeItem.Item_Type.Layer
                             e.Effect = DragDropEffects.Move
                         Case ListTreeItem.Item_Type.Comment
@@ -2861,12 +2861,12 @@ Public Class RedlineEntityControl
             If e.Data.GetDataPresent("SourceName") AndAlso CStr(e.Data.GetData("SourceName")) = "lstEntities" Then
                 Dim Pt As Point
                 Pt = lstEntities.PointToClient(New Point(e.X, e.Y))
-                Dim ListIndex As ListViewItem
-                ListIndex = lstEntities.GetItemAt(Pt.X, Pt.Y)
-                If ListIndex Is Nothing Then Exit Sub
+                Dim TargetItem As ListViewItem
+                TargetItem = lstEntities.GetItemAt(Pt.X, Pt.Y)
+                If TargetItem Is Nothing Then Exit Sub
 
                 Dim SelectIt As ListTreeItem
-                SelectIt = CType(ListIndex.Tag, ListTreeItem)
+                SelectIt = CType(TargetItem.Tag, ListTreeItem)
                 Select Case SelectIt.ItemType
                     Case ListTreeItem.Item_Type.Layer
                         Newlayer = SelectIt.Layer
@@ -2932,13 +2932,13 @@ Public Class RedlineEntityControl
         Dim Node As ListTreeItem
         Dim NewColor As Color
         Dim NewFont As Font
-        Dim BackColor As Color
+        Dim TextColor As Color
         Dim DrawString As String
         L = CType(sender, System.Windows.Forms.ListView)
 
         If e.Item Is Nothing = False Then
             Try
-                BackColor = L.ForeColor
+                TextColor = L.ForeColor
                 NewFont = L.Font
                 Node = CType(e.Item.Tag, ListTreeItem)
                 e.DrawBackground()
@@ -2998,7 +2998,7 @@ Public Class RedlineEntityControl
                         ElseIf Node.Enabled = False Then
                             NewColor = Color.LightGray
                         Else
-                            NewColor = BackColor
+                            NewColor = TextColor
                         End If
                         e.Graphics.DrawString(DrawString, NewFont, New SolidBrush(NewColor), iXPosition, e.Bounds.Y + 2)
 
@@ -3040,7 +3040,7 @@ Public Class RedlineEntityControl
                             NewColor = Color.Red
                             NewFont = New Font(NewFont, FontStyle.Bold)
                         Else
-                            NewColor = BackColor
+                            NewColor = TextColor
                         End If
 
                         DrawString = Node.Layer
@@ -3059,7 +3059,7 @@ Public Class RedlineEntityControl
                         End Select
                         iYPosition = CInt((e.Bounds.Height - 8) / 2)
                         DrawString = Node.ToString
-                        If mDisplaySymbolName And CStr(Node.SymbolName) <> "" Then
+                        If mDisplaySymbolName And Node.SymbolName <> "" Then
                             DrawString = DrawString & ": """ & Node.SymbolName & """"
                         End If
                         If mDisplayID Then DrawString = DrawString & " [" & Node.Handle & "]"
@@ -3086,7 +3086,7 @@ Public Class RedlineEntityControl
                             If Node.Selected = True Then
                                 NewColor = Color.White
                             Else
-                                NewColor = BackColor
+                                NewColor = TextColor
                             End If
                             e.Graphics.FillRectangle(New SolidBrush(Node.Color), e.Bounds.X + iXPosition, e.Bounds.Y + iYPosition, 8, 8)
                             e.Graphics.DrawRectangle(New Pen(Color.Black), e.Bounds.X + iXPosition, e.Bounds.Y + iYPosition, 8, 8)
@@ -3208,14 +3208,14 @@ Public Class RedlineEntityControl
 
                             ElseIf e.X > 29 And e.X < 43 AndAlso mInEditMode Then
                                 Dim LayerColorIndex As Integer = Node.LayerColorIndex
-                                Dim pPate1 As New StringBuilder(100)
-                                Dim pPate2 As New StringBuilder(100)
+                                Dim RGBStr As New StringBuilder(100)
+                                Dim ColorNameStr As New StringBuilder(100)
                                 Dim p As New Point(29, e.Y)
                                 p = lstEntities.PointToScreen(p)
                                 ' The palette opens at the swatch's left edge, x 29 in the
                                 ' row, converted to screen coordinates. A return of 1 means a
                                 ' colour was picked.
-                                Dim retVal As Integer = GetPaletteIndex2(lstEntities.Handle, p.X, p.Y, LayerColorIndex, pPate1, pPate2)
+                                Dim retVal As Integer = GetPaletteIndex2(lstEntities.Handle, p.X, p.Y, LayerColorIndex, RGBStr, ColorNameStr)
                                 If retVal = 1 Then
                                     SetRedLayerSettings(mChannel, Node.Layer, 2, LayerColorIndex.ToString)
                                     Me.RefreshList()

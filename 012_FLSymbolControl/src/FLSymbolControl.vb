@@ -186,9 +186,8 @@ Partial Public Class FLSymbolControl
             mImageUseBackColorAsTransparency = True
             mImageUseOriginalSymbolColors = True
             mImageBackColor = System.Drawing.Color.AliceBlue
-            Dim Col As System.Drawing.Color
-            ' Col is an empty colour, which means no border around symbol images.
-            mImageBorderColor = Col
+            ' An empty colour means no border around symbol images.
+            mImageBorderColor = System.Drawing.Color.Empty
             mImageForeColor = System.Drawing.Color.Red
             mSettingsBarCaption = "Symbols"
             mSymbolRotation = Rotation.Degrees_0
@@ -267,8 +266,7 @@ Partial Public Class FLSymbolControl
         'If in debug mode then output debug info to log file
         Try
             If mInDebugMode Then
-                Dim MyFile As String = Me.mDebugFile
-                Dim fs As New System.IO.FileStream(MyFile, System.IO.FileMode.OpenOrCreate)
+                Dim fs As New System.IO.FileStream(Me.mDebugFile, System.IO.FileMode.OpenOrCreate)
                 Dim w As New System.IO.StreamWriter(fs, System.Text.Encoding.Unicode)
                 ' OpenOrCreate starts at position 0. Without seeking to the end, the new line
                 ' would overwrite the start of the file.
@@ -376,7 +374,7 @@ Partial Public Class FLSymbolControl
                 NumSymbols = GetFirstLinkSymbolName(Me.mChannel, SymbolName)
             End If
 
-            Dim blackPen As System.Drawing.Pen = Nothing
+            Dim borderPen As System.Drawing.Pen = Nothing
             Dim rRect As System.Drawing.Rectangle = Nothing
 
             Me.DebugOutput("NumSymbols = " & NumSymbols.ToString)
@@ -411,11 +409,11 @@ Partial Public Class FLSymbolControl
 
                             ' One pen is created on first use and shared by every large and small
                             ' image in this load.
-                            If blackPen Is Nothing Then
-                                blackPen = New System.Drawing.Pen(Me.mImageBorderColor)
+                            If borderPen Is Nothing Then
+                                borderPen = New System.Drawing.Pen(Me.mImageBorderColor)
                             End If
                             rRect = New System.Drawing.Rectangle(0, 0, symbolImage.Width - 1, symbolImage.Height - 1)
-                            System.Drawing.Graphics.FromImage(symbolImage).DrawRectangle(blackPen, rRect)
+                            System.Drawing.Graphics.FromImage(symbolImage).DrawRectangle(borderPen, rRect)
                         End If
                         Me.mLargeImageList.Images.Add(symbolImage)
                         Dim Item As ListViewItem
@@ -443,12 +441,12 @@ Partial Public Class FLSymbolControl
                         Dim symbolImage As System.Drawing.Image = System.Drawing.Image.FromHbitmap(ImageBitmap)
                         If mImageBorderColor <> Nothing Then
                             Me.DebugOutput("mImageBorderColor = " & Me.mImageBorderColor.ToString)
-                            If blackPen Is Nothing Then
-                                blackPen = New System.Drawing.Pen(Me.mImageBorderColor)
+                            If borderPen Is Nothing Then
+                                borderPen = New System.Drawing.Pen(Me.mImageBorderColor)
                             End If
                             rRect = New System.Drawing.Rectangle(0, 0, symbolImage.Width - 1, symbolImage.Height - 1)
 
-                            System.Drawing.Graphics.FromImage(symbolImage).DrawRectangle(blackPen, rRect)
+                            System.Drawing.Graphics.FromImage(symbolImage).DrawRectangle(borderPen, rRect)
                         End If
                         Me.mSmallImageList.Images.Add(Symbol, symbolImage)
                         DeleteObject(ImageBitmap)
@@ -779,7 +777,7 @@ Partial Public Class FLSymbolControl
 
             ' There is no selection check here; the menu item is enabled only when exactly one
             ' item is selected.
-            Item = CType(Me.ListView1.SelectedItems.Item(0), ListViewItem)
+            Item = Me.ListView1.SelectedItems.Item(0)
             'Create text box editor if necessary
             If Me.mtxtEdit Is Nothing Then
                 ' The text box is created once. It is a child of the list, so item bounds can be
@@ -914,24 +912,24 @@ Partial Public Class FLSymbolControl
                 ' If either size lookup does not return 1, the factor stays at the user value.
                 If GetRedSymbolSize(mChannel, i.Name, "", FLSymbolSizex, FLSymbolSizey) = 1 Then
                     If GetWindowCoords(mChannel, FLswx, FLswy, FLew, FLeh) = 1 Then
-                        Dim windWidth As Double = Math.Abs(FLeh - FLswy)
-                        Dim windHeight As Double = Math.Abs(FLew - FLswx)
+                        Dim windHeight As Double = Math.Abs(FLeh - FLswy)
+                        Dim windWidth As Double = Math.Abs(FLew - FLswx)
                         ' A symbol smaller than 3% of the window in either direction is scaled up
                         ' to 3%. A symbol taller than 80% is scaled down to 80%. The scale comes
                         ' from whichever dimension differs more from the window. For example, with
-                        ' windWidth 1000, windHeight 800, FLSymbolSizey 10 and FLSymbolSizex 20,
+                        ' windHeight 1000, windWidth 800, FLSymbolSizey 10 and FLSymbolSizex 20,
                         ' |10-1000| = 990 beats |20-800| = 780, so the factor is 30 / 10 = 3.
-                        If FLSymbolSizey < (windWidth * 0.03) Or FLSymbolSizex < (windHeight * 0.03) Then
-                            If Math.Abs(FLSymbolSizey - windWidth) > Math.Abs(FLSymbolSizex - windHeight) Then
-                                FLSymbolScaleFactor = (windWidth * 0.03) / FLSymbolSizey
+                        If FLSymbolSizey < (windHeight * 0.03) Or FLSymbolSizex < (windWidth * 0.03) Then
+                            If Math.Abs(FLSymbolSizey - windHeight) > Math.Abs(FLSymbolSizex - windWidth) Then
+                                FLSymbolScaleFactor = (windHeight * 0.03) / FLSymbolSizey
                             Else
-                                FLSymbolScaleFactor = (windHeight * 0.03) / FLSymbolSizex
+                                FLSymbolScaleFactor = (windWidth * 0.03) / FLSymbolSizex
                             End If
-                        ElseIf FLSymbolSizey > (windWidth * 0.8) Then
-                            If Math.Abs(FLSymbolSizey - windWidth) > Math.Abs(FLSymbolSizex - windHeight) Then
-                                FLSymbolScaleFactor = (windWidth * 0.8) / FLSymbolSizey
+                        ElseIf FLSymbolSizey > (windHeight * 0.8) Then
+                            If Math.Abs(FLSymbolSizey - windHeight) > Math.Abs(FLSymbolSizex - windWidth) Then
+                                FLSymbolScaleFactor = (windHeight * 0.8) / FLSymbolSizey
                             Else
-                                FLSymbolScaleFactor = (windHeight * 0.8) / FLSymbolSizex
+                                FLSymbolScaleFactor = (windWidth * 0.8) / FLSymbolSizex
                             End If
                         End If
                     End If
@@ -1140,8 +1138,8 @@ Partial Public Class FLSymbolControl
     End Sub
     Private Sub mpnlOptions_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         'Handles painting the option panel
-        Dim SymbolSize As SizeF
-        Dim TextWidth, YCoord As Integer
+        Dim CaptionSize As SizeF
+        Dim TextOffset, YCoord As Integer
         Dim TextColor As System.Drawing.Color = Me.mpnlOptions.ColorScheme.PanelText
         Dim ArrowHorzMargin As Integer = 3
         Dim ArrowHeight As Integer = 6
@@ -1149,32 +1147,32 @@ Partial Public Class FLSymbolControl
 
         Try
             If Me.mSettingsBarCaption <> "" Then
-                SymbolSize = e.Graphics.MeasureString(Me.mSettingsBarCaption, Me.mpnlOptions.Font)
+                CaptionSize = e.Graphics.MeasureString(Me.mSettingsBarCaption, Me.mpnlOptions.Font)
 
                 Select Case Me.mpnlOptions.Dock
                     Case System.Windows.Forms.DockStyle.Top, System.Windows.Forms.DockStyle.Bottom
-                        TextWidth = CInt((e.ClipRectangle.Width - SymbolSize.Width) / 2)
-                        YCoord = CInt((e.ClipRectangle.Height - SymbolSize.Height) / 2)
+                        TextOffset = CInt((e.ClipRectangle.Width - CaptionSize.Width) / 2)
+                        YCoord = CInt((e.ClipRectangle.Height - CaptionSize.Height) / 2)
                         ' The caption is clamped to start after the arrow: 3 px margin + 10 px
                         ' arrow + 2 px gap = 15 px. On a bar too narrow to centre the text, it
                         ' begins at x = 15.
-                        If TextWidth < ArrowHorzMargin + ArrowWidth + 2 Then TextWidth = ArrowHorzMargin + ArrowWidth + 2
+                        If TextOffset < ArrowHorzMargin + ArrowWidth + 2 Then TextOffset = ArrowHorzMargin + ArrowWidth + 2
 
-                        e.Graphics.DrawString(Me.mSettingsBarCaption, Me.mpnlOptions.Font, New SolidBrush(TextColor), TextWidth, YCoord)
+                        e.Graphics.DrawString(Me.mSettingsBarCaption, Me.mpnlOptions.Font, New SolidBrush(TextColor), TextOffset, YCoord)
                     Case System.Windows.Forms.DockStyle.Left, System.Windows.Forms.DockStyle.Right
-                        YCoord = CInt((e.ClipRectangle.Width - SymbolSize.Height) / 2)
-                        TextWidth = CInt(e.ClipRectangle.Height - (e.ClipRectangle.Height - SymbolSize.Width) / 2)
-                        If TextWidth < ArrowHorzMargin + ArrowWidth + 2 Then TextWidth = ArrowHorzMargin + ArrowWidth + 2
+                        YCoord = CInt((e.ClipRectangle.Width - CaptionSize.Height) / 2)
+                        TextOffset = CInt(e.ClipRectangle.Height - (e.ClipRectangle.Height - CaptionSize.Width) / 2)
+                        If TextOffset < ArrowHorzMargin + ArrowWidth + 2 Then TextOffset = ArrowHorzMargin + ArrowWidth + 2
 
                         ' On a side-docked bar the origin moves to the bottom of the text run, and
                         ' the text is rotated -90 degrees so it reads upward.
-                        e.Graphics.TranslateTransform(YCoord, TextWidth)
+                        e.Graphics.TranslateTransform(YCoord, TextOffset)
                         e.Graphics.RotateTransform(-90)
                         e.Graphics.DrawString(Me.mSettingsBarCaption, Me.mpnlOptions.Font, New SolidBrush(TextColor), 0, 0)
 
                 End Select
 
-                e.Graphics.DrawString(Me.mSettingsBarCaption, Me.mpnlOptions.Font, New SolidBrush(TextColor), TextWidth, YCoord)
+                e.Graphics.DrawString(Me.mSettingsBarCaption, Me.mpnlOptions.Font, New SolidBrush(TextColor), TextOffset, YCoord)
                 ' The transform must be reset before the arrow is drawn, otherwise a vertical
                 ' bar's arrow would be rotated and moved along with the caption.
                 e.Graphics.ResetTransform()
@@ -1791,8 +1789,7 @@ Partial Public Class FLSymbolControl
 
             frmConfig.pnlBackColor.BackColor = Me.ImageBackColor
             If Me.ImageForeColor = Nothing Then
-                Dim DefaultColor As Color
-                frmConfig.pnlForeColor.BackColor = DefaultColor
+                frmConfig.pnlForeColor.BackColor = Color.Empty
                 frmConfig.chkForceForeColor.Checked = False
             Else
                 frmConfig.pnlForeColor.BackColor = Me.ImageForeColor
@@ -1852,8 +1849,7 @@ Partial Public Class FLSymbolControl
                 If frmConfig.chkDrawBorder.Checked Then
                     Me.ImageBorderColor = frmConfig.pnlBorderColor.BackColor
                 Else
-                    Dim Col As System.Drawing.Color
-                    Me.ImageBorderColor = Col
+                    Me.ImageBorderColor = System.Drawing.Color.Empty
                 End If
                 Me.SymbolColorIndex = CInt(frmConfig.txtSymbolColorIndex.Text)
 
