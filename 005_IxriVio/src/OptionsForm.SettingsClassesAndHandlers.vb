@@ -35,23 +35,23 @@ Partial Public Class OptionsForm
         ''' "Upper Left (Has Stamp)". A Position outside the six cases gives an empty name.
         ''' </summary>
         Public Overrides Function ToString() As String
-            Dim Position2 As String = ""
+            Dim PositionName As String = ""
             Select Case Position
                 Case FLPrintPositionType.UpperLeft
-                    Position2 = "Upper Left"
+                    PositionName = "Upper Left"
                 Case FLPrintPositionType.UpperCenter
-                    Position2 = "Upper Center"
+                    PositionName = "Upper Center"
                 Case FLPrintPositionType.UpperRight
-                    Position2 = "Upper Right"
+                    PositionName = "Upper Right"
                 Case FLPrintPositionType.LowerLeft
-                    Position2 = "Lower Left"
+                    PositionName = "Lower Left"
                 Case FLPrintPositionType.LowerCenter
-                    Position2 = "Lower Center"
+                    PositionName = "Lower Center"
                 Case FLPrintPositionType.LowerRight
-                    Position2 = "Lower Right"
+                    PositionName = "Lower Right"
             End Select
-            If Text <> "" Then Position2 = Position2 & " (Has Stamp)"
-            Return Position2
+            If Text <> "" Then PositionName = PositionName & " (Has Stamp)"
+            Return PositionName
         End Function
     End Class
 
@@ -211,7 +211,7 @@ Partial Public Class OptionsForm
     End Sub
 
 
-    Private Sub ButtonX1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRemoveXrefPath.Click
+    Private Sub btnRemoveXrefPath_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRemoveXrefPath.Click
         If mlstXref.SelectedIndex > -1 Then
             mlstXref.Items.RemoveAt(mlstXref.SelectedIndex)
         End If
