@@ -35,14 +35,14 @@ Partial Public Class OptionsForm
             End If
 
             'Reposition the buttons.
-            Dim InpW As Integer
+            Dim ButtonsWidth As Integer
 
-            ' InpW leaves out the two 6 px gaps. With three 75 px buttons and a 400 px panel, OK
+            ' ButtonsWidth leaves out the two 6 px gaps. With three 75 px buttons and a 400 px panel, OK
             ' goes at 155, Save at 236 and Cancel at 317. Cancel's right edge then sits at 392, 8
             ' px from the panel edge.
-            InpW = btnOK.Width + btnSave.Width + btnCancel.Width
+            ButtonsWidth = btnOK.Width + btnSave.Width + btnCancel.Width
             With btnOK
-                .Left = pnlButtons.Width - InpW - 20
+                .Left = pnlButtons.Width - ButtonsWidth - 20
                 ' Centres vertically. CInt rounds half to even, so a 40 px panel with a 23 px
                 ' button gives 8.5, which becomes 8.
                 .Top = CInt((pnlButtons.Height - btnOK.Height) / 2)
@@ -158,7 +158,7 @@ Partial Public Class OptionsForm
             End If
             ' Runs whether or not a backup was restored, passing back the values held in
             ' PCPsettings.
-            SetFLConfig(gChannel, 25, PCPsettings.UsePCP, PCPsettings.PcpFile)
+            SetFLConfig(gChannel, CFGTYPE.USE_CTB_MODE, PCPsettings.UsePCP, PCPsettings.PcpFile)
 
             DynamicSettings.RevertToPreviousSettings()
         Catch ex As Exception
@@ -338,7 +338,7 @@ Partial Public Class OptionsForm
                 End If
 
                 ' Remembers this stamp so the next selection change can store its edits.
-                cboStampPosition.Tag = CObj(stamp)
+                cboStampPosition.Tag = stamp
             End If
         Catch ex As Exception
             HandleError(True, ex, "", "cboStampPosition_SelectedIndexChanged")
@@ -478,7 +478,7 @@ Partial Public Class OptionsForm
             End If
 
             ' These run after any backup, so the copy holds the file as it was before these calls.
-            SetFLConfig(gChannel, 25, 2, txtPCPFile.Text)  'We set to FL use.
+            SetFLConfig(gChannel, CFGTYPE.USE_CTB_MODE, 2, txtPCPFile.Text)  'We set to FL use.
             SetFLConfig(gChannel, 36, 0, "")
         Catch ex As Exception
             HandleError(True, ex, "", "FLPCPSettingsDialog")
