@@ -21,11 +21,11 @@ Partial Public Class OptionsForm
             For ThisStamp = 1 To 6
                 ' A call with a zero buffer returns the stored length. Zero means the slot is
                 ' empty and is skipped.
-                FLCfgLen = Declare_APIs.GetFLConfigNull(gChannel, 66, ThisStamp, 0)
+                FLCfgLen = Declare_APIs.GetFLConfigNull(gChannel, CFGTYPE.PRINT_STAMPS, ThisStamp, 0)
                 If FLCfgLen > 0 Then
                     ' One extra character of capacity is reserved beyond the reported length.
                     StampStr = New System.Text.StringBuilder(FLCfgLen + 1)
-                    Declare_APIs.GetFLConfig(gChannel, 66, ThisStamp, StampStr)
+                    Declare_APIs.GetFLConfig(gChannel, CFGTYPE.PRINT_STAMPS, ThisStamp, StampStr)
                     ParseStampString(ThisStamp, StampStr.ToString)
                 End If
             Next
@@ -49,7 +49,7 @@ Partial Public Class OptionsForm
         Dim ThisStr As String
         Dim Position As Integer
         Dim Start As Integer
-        Dim StampStr2 As String
+        Dim Ch As String
         Dim RetStr As String
         Dim ItemPosition As Integer
 
@@ -72,12 +72,12 @@ Partial Public Class OptionsForm
                     RetStr = ""
                     Start = Position + 1
                     Do While Start <= SourceStr.Length - 1
-                        StampStr2 = SourceStr.Substring(Start, 1)
-                        If StampStr2 = "]" Then
+                        Ch = SourceStr.Substring(Start, 1)
+                        If Ch = "]" Then
                             Start = Start + 1  'Skip over the "]"
                             Exit Do
                         Else
-                            RetStr = RetStr & StampStr2
+                            RetStr = RetStr & Ch
                         End If
                         Start = Start + 1
                     Loop
@@ -95,8 +95,8 @@ Partial Public Class OptionsForm
                 ElseIf ThisStr = vbCr Then
                     StampStr = StampStr & "^R"  'carriage return
                     Position = Position + 1
-                    StampStr2 = SourceStr.Substring(Position, 1)
-                    If StampStr2 = vbLf Then 'Skip over the Line Feed char
+                    Ch = SourceStr.Substring(Position, 1)
+                    If Ch = vbLf Then 'Skip over the Line Feed char
                         Position = Position + 1
                     End If
                 Else
@@ -209,34 +209,34 @@ Partial Public Class OptionsForm
                                 Loop
                             Case "S", "s"
                                 ' Font Style starts here
-                                Dim TempData2 As String = ""
+                                Dim StyleDigits As String = ""
                                 Position = Position + 1
                                 Do While Position <= StampStr.Length - 1
                                     ThisStr = StampStr.Substring(Position, 1)
                                     If ThisStr = "^" Then
                                         Exit Do
                                     Else
-                                        TempData2 = TempData2 & ThisStr
+                                        StyleDigits = StyleDigits & ThisStr
                                     End If
                                     Position = Position + 1
                                 Loop
-                                StampItem.FontStyle = CInt(Val(TempData2))
+                                StampItem.FontStyle = CInt(Val(StyleDigits))
                             Case "P", "p"
                                 ' Font Size starts here
-                                Dim TempData2 As String = ""
+                                Dim SizeDigits As String = ""
                                 Position = Position + 1
                                 Do While Position <= StampStr.Length - 1
                                     ThisStr = StampStr.Substring(Position, 1)
                                     If ThisStr = "^" Then
                                         Exit Do
                                     Else
-                                        TempData2 = TempData2 & ThisStr
+                                        SizeDigits = SizeDigits & ThisStr
                                     End If
                                     Position = Position + 1
                                 Loop
                                 ' Val then CInt keeps a whole number, so a stored "10.5" becomes
                                 ' 10.
-                                StampItem.FontSize = CInt(Val(TempData2))
+                                StampItem.FontSize = CInt(Val(SizeDigits))
                             Case "B", "b"
                                 'transparent background
                                 Position = Position + 1
@@ -324,7 +324,7 @@ Partial Public Class OptionsForm
                     Else
                         StampStyle = StampItem.FontStyle
                     End If
-                    StampItem.MyFont = New System.Drawing.Font(StampItem.FontName, StampItem.FontSize, CType(StampStyle, System.Drawing.FontStyle))
+                    StampItem.MyFont = New System.Drawing.Font(StampItem.FontName, StampItem.FontSize, StampStyle)
                 End If
 
             Catch ex As System.Exception
