@@ -147,13 +147,13 @@ Partial Public Class OptionsForm
 
             ' Values outside 2 to 5 select none of these buttons.
             Select Case lValue
-                Case 2
+                Case LUMINANCE.BRIGHTEST
                     Me.rdoLightest.Checked = True
-                Case 3
+                Case LUMINANCE.BRIGHT
                     Me.rdoLight.Checked = True
-                Case 4
+                Case LUMINANCE.DARK
                     Me.rdoDark.Checked = True
-                Case 5
+                Case LUMINANCE.DARKEST
                     Me.rdoDarkest.Checked = True
             End Select
 
@@ -185,7 +185,7 @@ Partial Public Class OptionsForm
             GetFLConfig(gChannel, FTI_PICKBOX_SIZE, lValue, strTemp)
             ' The slider and the pick box preview both use the same stored size.
             Me.slPickBox.Value = (lValue)
-            DrawPickBox(CInt(lValue))
+            DrawPickBox(lValue)
 
 
             'Long Distance Multiplier
@@ -200,16 +200,16 @@ Partial Public Class OptionsForm
             ' values select no unit button.
             Me.txtMultiplier.Enabled = False
             Select Case lValue
-                Case 0 ' Inches 
+                Case Units.INCHES ' Inches 
                     Me.rdoInches.Checked = True
-                Case 1 ' Feet 
+                Case Units.FEET ' Feet 
                     Me.rdoFeet.Checked = True
-                Case 2 ' Other 
+                Case Units.USER_DEFINED ' Other 
                     Me.rdoUserUnits.Checked = True
                     Me.txtMultiplier.Enabled = True
-                Case 3 'Centimeters
+                Case Units.CENTIMETERS 'Centimeters
                     Me.rdoCentimeters.Checked = True
-                Case 4 'Meters
+                Case Units.METERS 'Meters
                     Me.rdoMeters.Checked = True
             End Select
 
@@ -221,11 +221,11 @@ Partial Public Class OptionsForm
             ' Measure Units
             GetFLConfig(gChannel, FTI_MEASUREUNITS, lValue, strTemp)
             Select Case lValue
-                Case 0 ' DGN Master
+                Case CADUNIT.MASTER ' DGN Master
                     Me.rdoMasterUnits.Checked = True
-                Case 1 ' DGN Sub
+                Case CADUNIT.SUB ' DGN Sub
                     Me.rdoSubUnits.Checked = True
-                Case 2 ' Drawing
+                Case CADUNIT.DESIGN ' Drawing
                     Me.rdoDesignUnits.Checked = True
             End Select
 
@@ -308,11 +308,11 @@ Partial Public Class OptionsForm
             GetFLConfig(gChannel, FTI_FILEOPENMODE, lValue, strTemp)
 
             Select Case lValue
-                Case 0 'model space
+                Case VMVIEW.MODELSPACE 'model space
                     rdoVMModelSpace.Checked = True
-                Case 1 'last saved
+                Case VMVIEW.LASTSAVED 'last saved
                     rdoVMLastSaved.Checked = True
-                Case 2 'Paper space
+                Case VMVIEW.PAPERSPACE 'Paper space
                     rdoVMPaperSpace.Checked = True
             End Select
 
@@ -538,7 +538,7 @@ Partial Public Class OptionsForm
 
             'Link file folder
             strTemp.Length = 0
-            GetFLConfig(gChannel, 13, lValue, strTemp)
+            GetFLConfig(gChannel, CFGTYPE.USE_GLOBAL_LINKFILES, lValue, strTemp)
             Me.chkUseLinkFileFolder.Checked = CBool(lValue)
             Me.txtLinkFileFolder.Text = strTemp.ToString
 
