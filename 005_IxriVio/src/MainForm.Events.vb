@@ -59,7 +59,7 @@ Partial Public Class MainForm
 
     End Sub
     '*****************************************************************
-    Private Sub Form1_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated
+    Private Sub MainForm_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated
 
         Try
 
@@ -107,7 +107,7 @@ Partial Public Class MainForm
 
     End Sub
     '******************************************************************
-    Private Sub Form1_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub MainForm_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
         Try
             'cleanup / close associated resources here.
@@ -161,14 +161,14 @@ Partial Public Class MainForm
 
     End Sub
     '******************************************************************
-    Private Sub Form1_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Closed
+    Private Sub MainForm_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Closed
         'should never get here
 
         DebugOutput("in Form1.Closed")
 
     End Sub
     '*****************************************************************
-    Private Sub Form1_MouseWheel(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
+    Private Sub MainForm_MouseWheel(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
 
         If gVars.ActiveTabName = "tbPreview" Then
             PreviewObj.Scroll(eventArgs.Delta)
@@ -176,7 +176,7 @@ Partial Public Class MainForm
 
     End Sub
     '*****************************************************************
-    Private Sub Form1_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+    Private Sub MainForm_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode
         Select Case KeyCode
 
@@ -597,7 +597,7 @@ Partial Public Class MainForm
                 Activate()
 
             ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
-                ' The quick-response form is created on first use and then reused. Form1_Closing
+                ' The quick-response form is created on first use and then reused. MainForm_Closing
                 ' closes it.
                 If IR_Form Is Nothing Then
                     IR_Form = New InstantResponseForm

@@ -412,7 +412,7 @@ Public Class SearchForFilesForm
         End Try
     End Sub
 
-    Private Sub Form1_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub SearchForFilesForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         Try
             Dim r1 As DevComponents.DotNetBar.Rendering.Office2007Renderer = CType(DevComponents.DotNetBar.Rendering.GlobalManager.Renderer, DevComponents.DotNetBar.Rendering.Office2007Renderer)
             ' This is read on every activation, before the guard, so the colour used to reset the
@@ -477,7 +477,7 @@ Public Class SearchForFilesForm
         End Try
     End Sub
 
-    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub SearchForFilesForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Try
             ' Closing aborts any running search. Errors from the abort are ignored so closing
             ' cannot fail.
