@@ -51,7 +51,7 @@ Partial Public Class MainForm
                 With mItem1
                     .Category = "Function"
                     .GlobalName = "ID_3DRotate"
-                    .ImageIndex = 0
+                    .ImageIndex = Buttons.ID_3DRotate
                     .Name = "ID_3DRotate"
                     .Text = "3D Rotate"
                     .Tooltip = "3D Rotate"
@@ -107,7 +107,7 @@ Partial Public Class MainForm
                 With mItem2
                     .Category = "Function"
                     .GlobalName = "ID_AssocFiles"
-                    .ImageIndex = 2
+                    .ImageIndex = Buttons.ID_AssocFiles
                     .Name = "ID_AssocFiles"
                     ' The caption and tooltip contain a double space. Any code or settings that
                     ' compare this text must match it exactly, spaces included.
@@ -120,7 +120,7 @@ Partial Public Class MainForm
                 With mItem3
                     .Category = "Function"
                     .GlobalName = "ID_BlockAttr"
-                    .ImageIndex = 4
+                    .ImageIndex = Buttons.ID_BlockAttr
                     .Name = "ID_BlockAttr"
                     .Text = "Get Block Attributes"
                     .Tooltip = "Get Block Attributes"
@@ -131,7 +131,7 @@ Partial Public Class MainForm
                 With mItem4
                     .Category = "Function"
                     .GlobalName = "ID_Blocks"
-                    .ImageIndex = 5
+                    .ImageIndex = Buttons.ID_Blocks
                     .Name = "ID_Blocks"
                     .Text = "Blocks..."
                     .Tooltip = "Blocks"
@@ -142,7 +142,7 @@ Partial Public Class MainForm
                 With mItem5
                     .Category = "Function"
                     .GlobalName = "ID_CalcCombDist"
-                    .ImageIndex = 6
+                    .ImageIndex = Buttons.ID_CalcCombDist
                     .Name = "ID_CalcCombDist"
                     .Text = "Calculate Combined Distance"
                     .Tooltip = "Calculate Combined Distance"
@@ -153,7 +153,7 @@ Partial Public Class MainForm
                 With mItem6
                     .Category = "Function"
                     .GlobalName = "ID_CalcDist"
-                    .ImageIndex = 7
+                    .ImageIndex = Buttons.ID_CalcDist
                     .Name = "ID_CalcDist"
                     .Text = "Calculate Distance"
                     .Tooltip = "Calculate Distance"
@@ -164,7 +164,7 @@ Partial Public Class MainForm
                 With mItem7
                     .Category = "Function"
                     .GlobalName = "ID_CalcPolyArea"
-                    .ImageIndex = 8
+                    .ImageIndex = Buttons.ID_CalcPolyArea
                     .Name = "ID_CalcPolyArea"
                     .Text = "Calculate Polygon Area"
                     .Tooltip = "Calculate Polygon Area"
@@ -175,7 +175,7 @@ Partial Public Class MainForm
                 With mItem7_5
                     .Category = "Function"
                     .GlobalName = "ID_Cascade"
-                    .ImageIndex = 104
+                    .ImageIndex = Buttons.ID_Cascade
                     .Name = "ID_Cascade"
                     .Text = "Cascade"
                     .Tooltip = "Cascade"
@@ -186,7 +186,7 @@ Partial Public Class MainForm
                 With mItem8
                     .Category = "Function"
                     .GlobalName = "ID_CalibrateMeasure"
-                    .ImageIndex = 9
+                    .ImageIndex = Buttons.ID_CalibrateMeasure
                     .Name = "ID_CalibrateMeasure"
                     .Text = "Calibrate Measure"
                     .Tooltip = "Calibrate Measure"
@@ -197,7 +197,7 @@ Partial Public Class MainForm
                 With mItem8_5
                     .Category = "Function"
                     .GlobalName = "ID_CloseAllWindows"
-                    .ImageIndex = 103
+                    .ImageIndex = Buttons.ID_CloseAllWindows
                     .Name = "ID_CloseAllWindows"
                     .Text = "Close All Windows"
                     .Tooltip = "Close All Windows"
@@ -208,7 +208,7 @@ Partial Public Class MainForm
                 With mItem9
                     .Category = "Function"
                     .GlobalName = "ID_Compare"
-                    .ImageIndex = 10
+                    .ImageIndex = Buttons.ID_Compare
                     .Name = "ID_Compare"
                     .Text = "Compare Files"
                     .Tooltip = "Compare Files"
@@ -219,7 +219,7 @@ Partial Public Class MainForm
                 With mItem10
                     .Category = "Function"
                     .GlobalName = "ID_Config"
-                    .ImageIndex = 11
+                    .ImageIndex = Buttons.ID_Config
                     .Name = "ID_Config"
                     .Text = "Configuration"
                     .Tooltip = "Configuration"
@@ -230,7 +230,7 @@ Partial Public Class MainForm
                 With mItem10_5
                     .Category = "Function"
                     .GlobalName = "ID_Contrast"
-                    .ImageIndex = 100
+                    .ImageIndex = Buttons.ID_Contrast
                     .Name = "ID_Contrast"
                     .Text = "Contrast"
                     .Tooltip = "Contrast"
@@ -273,7 +273,7 @@ Partial Public Class MainForm
                 With mItem11
                     .Category = "Function"
                     .GlobalName = "ID_DefaultLayerConfig"
-                    .ImageIndex = 17
+                    .ImageIndex = Buttons.ID_DefaultLayerConfig
                     .Name = "ID_DefaultLayerConfig"
                     .Text = "Default Layer Config..."
                     .Tooltip = "Default Layer Config"
@@ -284,7 +284,7 @@ Partial Public Class MainForm
                 With mItem12
                     .Category = "Function"
                     .GlobalName = "ID_Export"
-                    .ImageIndex = 22
+                    .ImageIndex = Buttons.ID_Export
                     .Name = "ID_Export"
                     .Text = "Export File..."
                     .Tooltip = "Export File"
@@ -295,7 +295,7 @@ Partial Public Class MainForm
                 With mItem13
                     .Category = "Function"
                     .GlobalName = "ID_FirstPage"
-                    .ImageIndex = 23
+                    .ImageIndex = Buttons.ID_FirstPage
                     .Name = "ID_FirstPage"
                     .Text = "First Page"
                     .Tooltip = "First Page"
@@ -306,7 +306,7 @@ Partial Public Class MainForm
                 With mItem14
                     .Category = "Function"
                     .GlobalName = "ID_PreviousPage"
-                    .ImageIndex = 52
+                    .ImageIndex = Buttons.ID_PreviousPage
                     .Name = "ID_PreviousPage"
                     .Text = "Previous Page"
                     .Tooltip = "Previous Page"
@@ -317,7 +317,7 @@ Partial Public Class MainForm
                 With mItem15
                     .Category = "Function"
                     .GlobalName = "ID_NextPage"
-                    .ImageIndex = 47
+                    .ImageIndex = Buttons.ID_NextPage
                     .Name = "ID_NextPage"
                     .Text = "Next Page"
                     .Tooltip = "Next Page"
@@ -328,7 +328,7 @@ Partial Public Class MainForm
                 With mItem16
                     .Category = "Function"
                     .GlobalName = "ID_LastPage"
-                    .ImageIndex = 42
+                    .ImageIndex = Buttons.ID_LastPage
                     .Name = "ID_LastPage"
                     .Text = "Last Page"
                     .Tooltip = "Last Page"
@@ -339,7 +339,7 @@ Partial Public Class MainForm
                 With mItem17
                     .Category = "Function"
                     .GlobalName = "ID_GoToPage"
-                    .ImageIndex = 26
+                    .ImageIndex = Buttons.ID_GoToPage
                     .Name = "ID_GoToPage"
                     .Text = "Go To Page"
                     .Tooltip = "Go To Page"
@@ -350,7 +350,7 @@ Partial Public Class MainForm
                 With mItem17_5
                     .Category = "Function"
                     .GlobalName = "ID_GetDBLinks"
-                    .ImageIndex = 24
+                    .ImageIndex = Buttons.ID_GetDBLinks
                     ' Get DataBase Links is the only item here with its image placed above the
                     ' caption. Every other item keeps the default image position.
                     .ImagePosition = eImagePosition.Top
@@ -364,7 +364,7 @@ Partial Public Class MainForm
                 With mItem17_1
                     .Category = "Function"
                     .GlobalName = "ID_GetExtData"
-                    .ImageIndex = 25
+                    .ImageIndex = Buttons.ID_GetExtData
                     .Name = "ID_GetExtData"
                     .Text = "Get Extended Data"
                     .Tooltip = "Get Extended Data"
@@ -375,7 +375,7 @@ Partial Public Class MainForm
                 With mItem18
                     .Category = "Function"
                     .GlobalName = "ID_IdentifyEntity"
-                    .ImageIndex = 28
+                    .ImageIndex = Buttons.ID_IdentifyEntity
                     .Name = "ID_IdentifyEntity"
                     .Text = "Identify Entity"
                     ' The tooltip starts with an ampersand while the caption does not. The two
@@ -388,7 +388,7 @@ Partial Public Class MainForm
                 With mItem18_5
                     .Category = "Function"
                     .GlobalName = "ID_GrayScale"
-                    .ImageIndex = 27
+                    .ImageIndex = Buttons.ID_GrayScale
                     .Name = "ID_GrayScale"
                     .Text = "Gray Scale"
                     .Tooltip = "Gray Scale"
@@ -399,7 +399,7 @@ Partial Public Class MainForm
                 With mItem19
                     .Category = "Function"
                     .GlobalName = "ID_InitialView"
-                    .ImageIndex = 29
+                    .ImageIndex = Buttons.ID_InitialView
                     .Name = "ID_InitialView"
                     .Text = "Initial View"
                     .Tooltip = "Initial View"
@@ -410,7 +410,7 @@ Partial Public Class MainForm
                 With mItem19_5
                     .Category = "Function"
                     .GlobalName = "ID_InvertRaster"
-                    .ImageIndex = 30
+                    .ImageIndex = Buttons.ID_InvertRaster
                     .Name = "ID_InvertRaster"
                     ' A single ampersand in a caption marks the next character as a keyboard
                     ' mnemonic. The doubled ampersand shows one literal "&". The tooltip says
@@ -424,7 +424,7 @@ Partial Public Class MainForm
                 With mItem20
                     .Category = "Function"
                     .GlobalName = "ID_Launch"
-                    .ImageIndex = 43
+                    .ImageIndex = Buttons.ID_Launch
                     .Name = "ID_Launch"
                     .Text = "Launch"
                     .Tooltip = "Launch"
@@ -435,7 +435,7 @@ Partial Public Class MainForm
                 With mItem21
                     .Category = "Function"
                     .GlobalName = "ID_Layers"
-                    .ImageIndex = 44
+                    .ImageIndex = Buttons.ID_Layers
                     .Name = "ID_Layers"
                     .Text = "Layers..."
                     .Tooltip = "Layers"
@@ -446,7 +446,7 @@ Partial Public Class MainForm
                 With mItem22
                     .Category = "Function"
                     .GlobalName = "ID_MonoVector"
-                    .ImageIndex = 45
+                    .ImageIndex = Buttons.ID_MonoVector
                     .Name = "ID_MonoVector"
                     .Text = "Monochrome Vector"
                     .Tooltip = "Monochrome Vector"
@@ -457,7 +457,7 @@ Partial Public Class MainForm
                 With mItem23
                     .Category = "Function"
                     .GlobalName = "ID_NewWindow"
-                    .ImageIndex = 46
+                    .ImageIndex = Buttons.ID_NewWindow
                     .Name = "ID_NewWindow"
                     .Text = "Open New Window"
                     .Tooltip = "Open New Window"
@@ -468,7 +468,7 @@ Partial Public Class MainForm
                 With mItem24
                     .Category = "Function"
                     .GlobalName = "ID_OpenFile"
-                    .ImageIndex = 48
+                    .ImageIndex = Buttons.ID_OpenFile
                     .Name = "ID_OpenFile"
                     .Text = "Open File..."
                     .Tooltip = "Open File"
@@ -479,7 +479,7 @@ Partial Public Class MainForm
                 With mItem25
                     .Category = "Function"
                     .GlobalName = "ID_OverLook"
-                    .ImageIndex = 49
+                    .ImageIndex = Buttons.ID_OverLook
                     .Name = "ID_OverLook"
                     .Text = "Open OverLook Window"
                     .Tooltip = "Open OverLook Window"
@@ -490,7 +490,7 @@ Partial Public Class MainForm
                 With mItem26
                     .Category = "Function"
                     .GlobalName = "ID_Pan"
-                    .ImageIndex = 50
+                    .ImageIndex = Buttons.ID_Pan
                     .Name = "ID_Pan"
                     .Text = "Pan"
                     .Tooltip = "Pan"
@@ -501,7 +501,7 @@ Partial Public Class MainForm
                 With mItem27
                     .Category = "Function"
                     .GlobalName = "ID_PaperSpace"
-                    .ImageIndex = 51
+                    .ImageIndex = Buttons.ID_PaperSpace
                     .Name = "ID_PaperSpace"
                     .Text = "Paper Space"
                     .Tooltip = "Paper Space"
@@ -512,7 +512,7 @@ Partial Public Class MainForm
                 With mItem28
                     .Category = "Function"
                     .GlobalName = "ID_Print"
-                    .ImageIndex = 53
+                    .ImageIndex = Buttons.ID_Print
                     .Name = "ID_Print"
                     .Text = "Print"
                     .Tooltip = "Print"
@@ -523,7 +523,7 @@ Partial Public Class MainForm
                 With mItem29
                     .Category = "Function"
                     .GlobalName = "ID_Redraw"
-                    .ImageIndex = 81
+                    .ImageIndex = Buttons.ID_Redraw
                     .Name = "ID_Redraw"
                     .Text = "Redraw"
                     .Tooltip = "Redraw"
@@ -534,7 +534,7 @@ Partial Public Class MainForm
                 With mItem30
                     .Category = "Function"
                     .GlobalName = "ID_Rotate0"
-                    .ImageIndex = 83
+                    .ImageIndex = Buttons.ID_Rotate0
                     .Name = "ID_Rotate0"
                     ' The four fixed-angle rotation items have just the number as caption. The
                     ' tooltip is the only place that says it is an angle in degrees. The items are
@@ -548,7 +548,7 @@ Partial Public Class MainForm
                 With mItem31
                     .Category = "Function"
                     .GlobalName = "ID_Rotate180"
-                    .ImageIndex = 84
+                    .ImageIndex = Buttons.ID_Rotate180
                     .Name = "ID_Rotate180"
                     .Text = "180"
                     .Tooltip = "Rotate to 180 degrees"
@@ -559,7 +559,7 @@ Partial Public Class MainForm
                 With mItem32
                     .Category = "Function"
                     .GlobalName = "ID_Rotate270"
-                    .ImageIndex = 85
+                    .ImageIndex = Buttons.ID_Rotate270
                     .Name = "ID_Rotate270"
                     .Text = "270"
                     .Tooltip = "Rotate to 270 degrees"
@@ -570,7 +570,7 @@ Partial Public Class MainForm
                 With mItem33
                     .Category = "Function"
                     .GlobalName = "ID_Rotate90"
-                    .ImageIndex = 86
+                    .ImageIndex = Buttons.ID_Rotate90
                     .Name = "ID_Rotate90"
                     .Text = "90"
                     .Tooltip = "Rotate to 90 degrees"
@@ -583,7 +583,7 @@ Partial Public Class MainForm
                     ' Rotate Left and Rotate Right turn in steps relative to the current view,
                     ' while the four items above set an absolute angle.
                     .GlobalName = "ID_RotateLeft"
-                    .ImageIndex = 87
+                    .ImageIndex = Buttons.ID_RotateLeft
                     .Name = "ID_RotateLeft"
                     .Text = "Counterclockwise"
                     .Tooltip = "Rotate Counterclockwise"
@@ -594,7 +594,7 @@ Partial Public Class MainForm
                 With mItem35
                     .Category = "Function"
                     .GlobalName = "ID_RotateRight"
-                    .ImageIndex = 88
+                    .ImageIndex = Buttons.ID_RotateRight
                     .Name = "ID_RotateRight"
                     .Text = "Clockwise"
                     .Tooltip = "Rotate Clockwise"
@@ -605,7 +605,7 @@ Partial Public Class MainForm
                 With mItem36
                     .Category = "Function"
                     .GlobalName = "ID_SearchForFile"
-                    .ImageIndex = 89
+                    .ImageIndex = Buttons.ID_SearchForFile
                     .Name = "ID_SearchForFile"
                     .Text = "Search For File..."
                     .Tooltip = "Search For File"
@@ -616,7 +616,7 @@ Partial Public Class MainForm
                 With mItem37
                     .Category = "Function"
                     .GlobalName = "ID_SendMail"
-                    .ImageIndex = 90
+                    .ImageIndex = Buttons.ID_SendMail
                     .Name = "ID_SendMail"
                     .Text = "Mail..."
                     .Tooltip = "Send Mail"
@@ -627,7 +627,7 @@ Partial Public Class MainForm
                 With mItem38
                     .Category = "Function"
                     .GlobalName = "ID_StoredViews"
-                    .ImageIndex = 91
+                    .ImageIndex = Buttons.ID_StoredViews
                     .Name = "ID_StoredViews"
                     .Text = "Stored Views..."
                     .Tooltip = "Stored Views"
@@ -638,7 +638,7 @@ Partial Public Class MainForm
                 With mItem38_5
                     .Category = "Function"
                     .GlobalName = "ID_Theme"
-                    .ImageIndex = 106
+                    .ImageIndex = Buttons.ID_Theme
                     .Name = "ID_Theme"
                     .Text = "Theme"
                     .Tooltip = "Set Color Theme"
@@ -718,7 +718,7 @@ Partial Public Class MainForm
 
                 Dim mItemBackgound As New DevComponents.DotNetBar.ButtonItem
                 With mItemBackgound
-                    .ImageIndex = 3
+                    .ImageIndex = Buttons.ID_BackgroundColor
                     .GlobalName = "ID_BackgroundColor"
                     .Name = "ID_BackgroundColor"
                     .Text = "Background Color"
@@ -739,7 +739,7 @@ Partial Public Class MainForm
                 With mItem40
                     .Category = "Function"
                     .GlobalName = "ID_Tile"
-                    .ImageIndex = 105
+                    .ImageIndex = Buttons.ID_Tile
                     .Name = "ID_Tile"
                     .Text = "Tile"
                     .Tooltip = "Tile View Windows"
@@ -750,7 +750,7 @@ Partial Public Class MainForm
                 With mItem40_5
                     .Category = "Function"
                     .GlobalName = "ID_TileVertical"
-                    .ImageIndex = 116
+                    .ImageIndex = Buttons.ID_TileVertical
                     .Name = "ID_TileVertical"
                     .Text = "Tile Vertical"
                     .Tooltip = "Tile View Windows Vertical"
@@ -761,7 +761,7 @@ Partial Public Class MainForm
                 With mItem41
                     .Category = "Function"
                     .GlobalName = "ID_ViewPoint"
-                    .ImageIndex = 93
+                    .ImageIndex = Buttons.ID_ViewPoint
                     .Name = "ID_ViewPoint"
                     .Text = "View Point"
                     .Tooltip = "View Point"
@@ -772,7 +772,7 @@ Partial Public Class MainForm
                 With mItem42
                     .Category = "Function"
                     .GlobalName = "ID_ZoomExtents"
-                    .ImageIndex = 94
+                    .ImageIndex = Buttons.ID_ZoomExtents
                     .Name = "ID_ZoomExtents"
                     .Text = "Zoom Extents"
                     .Tooltip = "Zoom Extents"
@@ -783,7 +783,7 @@ Partial Public Class MainForm
                 With mItem43
                     .Category = "Function"
                     .GlobalName = "ID_ZoomIn"
-                    .ImageIndex = 95
+                    .ImageIndex = Buttons.ID_ZoomIn
                     .Name = "ID_ZoomIn"
                     .Text = "Zoom In"
                     .Tooltip = "Zoom In"
@@ -794,7 +794,7 @@ Partial Public Class MainForm
                 With mItem44
                     .Category = "Function"
                     .GlobalName = "ID_ZoomLimits"
-                    .ImageIndex = 96
+                    .ImageIndex = Buttons.ID_ZoomLimits
                     .Name = "ID_ZoomLimits"
                     .Text = "Zoom Limits"
                     .Tooltip = "Zoom Limits"
@@ -805,7 +805,7 @@ Partial Public Class MainForm
                 With mItem45
                     .Category = "Function"
                     .GlobalName = "ID_ZoomOut"
-                    .ImageIndex = 97
+                    .ImageIndex = Buttons.ID_ZoomOut
                     .Name = "ID_ZoomOut"
                     .Text = "Zoom Out"
                     .Tooltip = "Zoom Out"
@@ -816,7 +816,7 @@ Partial Public Class MainForm
                 With mItem46
                     .Category = "Function"
                     .GlobalName = "ID_ZoomPrevious"
-                    .ImageIndex = 98
+                    .ImageIndex = Buttons.ID_ZoomPrevious
                     .Name = "ID_ZoomPrevious"
                     .Text = "Zoom Previous"
                     .Tooltip = "Zoom Previous"
@@ -825,7 +825,7 @@ Partial Public Class MainForm
 
                 Dim mItem57 As New DevComponents.DotNetBar.ButtonItem
                 With mItem57
-                    .ImageIndex = 73
+                    .ImageIndex = Buttons.ID_R_On
                     .GlobalName = "ID_R_On"
                     .Name = "ID_R_On"
                     .Text = "View Redlining"
@@ -841,7 +841,7 @@ Partial Public Class MainForm
 
                 Dim mItem58 As New DevComponents.DotNetBar.ButtonItem
                 With mItem58
-                    .ImageIndex = 65
+                    .ImageIndex = Buttons.ID_R_EditMode
                     .GlobalName = "ID_R_EditMode"
                     .Name = "ID_R_EditMode"
                     .Text = "Redline Edit Mode"
@@ -852,7 +852,7 @@ Partial Public Class MainForm
 
                 Dim mItem59 As New DevComponents.DotNetBar.ButtonItem
                 With mItem59
-                    .ImageIndex = 1
+                    .ImageIndex = Buttons.ID_AdditionalRedlineFiles
                     .GlobalName = "ID_AdditionalRedlineFiles"
                     .Name = "ID_AdditionalRedlineFiles"
                     .Text = "Additional Redline Files"
@@ -863,7 +863,7 @@ Partial Public Class MainForm
 
                 Dim mItem60 As New DevComponents.DotNetBar.ButtonItem
                 With mItem60
-                    .ImageIndex = 59
+                    .ImageIndex = Buttons.ID_R_Capture
                     .GlobalName = "ID_R_Capture"
                     .Name = "ID_R_Capture"
                     .Text = "Capture Drawing Entities"
@@ -874,7 +874,7 @@ Partial Public Class MainForm
 
                 Dim mItem61 As New DevComponents.DotNetBar.ButtonItem
                 With mItem61
-                    .ImageIndex = 63
+                    .ImageIndex = Buttons.ID_R_CreateSymbol
                     .GlobalName = "ID_R_CreateSymbol"
                     .Name = "ID_R_CreateSymbol"
                     .Text = "Create Symbol"
@@ -885,7 +885,7 @@ Partial Public Class MainForm
 
                 Dim mItem61a As New DevComponents.DotNetBar.ButtonItem
                 With mItem61a
-                    .ImageIndex = 62
+                    .ImageIndex = Buttons.ID_R_CreateDWG
                     .GlobalName = "ID_R_CreateDWG"
                     .Name = "ID_R_CreateDWG"
                     .Text = "Create Redline DWG"
@@ -896,7 +896,7 @@ Partial Public Class MainForm
 
                 Dim mItem62 As New DevComponents.DotNetBar.ButtonItem
                 With mItem62
-                    .ImageIndex = 64
+                    .ImageIndex = Buttons.ID_R_DeleteFile
                     .GlobalName = "ID_R_DeleteFile"
                     .Name = "ID_R_DeleteFile"
                     .Text = "Delete Redline File"
@@ -907,7 +907,7 @@ Partial Public Class MainForm
 
                 Dim mItem63 As New DevComponents.DotNetBar.ButtonItem
                 With mItem63
-                    .ImageIndex = 67
+                    .ImageIndex = Buttons.ID_R_Fill
                     .GlobalName = "ID_R_Fill"
                     .Name = "ID_R_Fill"
                     .Text = "Fill"
@@ -918,7 +918,7 @@ Partial Public Class MainForm
 
                 Dim mItem64 As New DevComponents.DotNetBar.ButtonItem
                 With mItem64
-                    .ImageIndex = 68
+                    .ImageIndex = Buttons.ID_R_Hatch
                     .GlobalName = "ID_R_Hatch"
                     .Name = "ID_R_Hatch"
                     .Text = "Hatch"
@@ -929,7 +929,7 @@ Partial Public Class MainForm
 
                 Dim mItem65 As New DevComponents.DotNetBar.ButtonItem
                 With mItem65
-                    .ImageIndex = 80
+                    .ImageIndex = Buttons.ID_R_UndoDelete
                     .GlobalName = "ID_R_UndoDelete"
                     .Name = "ID_R_UndoDelete"
                     .Text = "Undo Delete"
@@ -940,7 +940,7 @@ Partial Public Class MainForm
 
                 Dim mItem66 As New DevComponents.DotNetBar.ButtonItem
                 With mItem66
-                    .ImageIndex = 77
+                    .ImageIndex = Buttons.ID_R_SelectEntity
                     .GlobalName = "ID_R_SelectEntity"
                     .Name = "ID_R_SelectEntity"
                     .Text = "Select Redline Entity"
@@ -951,7 +951,7 @@ Partial Public Class MainForm
 
                 Dim mItem67 As New DevComponents.DotNetBar.ButtonItem
                 With mItem67
-                    .ImageIndex = 71
+                    .ImageIndex = Buttons.ID_R_Line
                     .GlobalName = "ID_R_Line"
                     .Name = "ID_R_Line"
                     .Text = "Draw a Line"
@@ -967,7 +967,7 @@ Partial Public Class MainForm
 
                 Dim mItem68 As New DevComponents.DotNetBar.ButtonItem
                 With mItem68
-                    .ImageIndex = 70
+                    .ImageIndex = Buttons.ID_R_Leader
                     .GlobalName = "ID_R_Leader"
                     .Name = "ID_R_Leader"
                     .Text = "Draw a Leader Note"
@@ -979,7 +979,7 @@ Partial Public Class MainForm
 
                 Dim mItem69 As New DevComponents.DotNetBar.ButtonItem
                 With mItem69
-                    .ImageIndex = 58
+                    .ImageIndex = Buttons.ID_R_Box
                     .GlobalName = "ID_R_Box"
                     .Name = "ID_R_Box"
                     .Text = "Draw a Box"
@@ -991,7 +991,7 @@ Partial Public Class MainForm
 
                 Dim mItem70 As New DevComponents.DotNetBar.ButtonItem
                 With mItem70
-                    .ImageIndex = 55
+                    .ImageIndex = Buttons.ID_R_Arc_3P
                     .GlobalName = "ID_R_Arc_3P"
                     .Name = "ID_R_Arc_3P"
                     .Text = "Draw an Arc: 3 Point"
@@ -1003,7 +1003,7 @@ Partial Public Class MainForm
 
                 Dim mItem70_5 As New DevComponents.DotNetBar.ButtonItem
                 With mItem70_5
-                    .ImageIndex = 56
+                    .ImageIndex = Buttons.ID_R_Arc_CP
                     .GlobalName = "ID_R_Arc_CP"
                     .Name = "ID_R_Arc_CP"
                     .Text = "Draw an Arc: Center, Start, End"
@@ -1015,7 +1015,7 @@ Partial Public Class MainForm
 
                 Dim mItem70_6 As New DevComponents.DotNetBar.ButtonItem
                 With mItem70_6
-                    .ImageIndex = 57
+                    .ImageIndex = Buttons.ID_R_Arc_SER
                     .GlobalName = "ID_R_Arc_SER"
                     .Name = "ID_R_Arc_SER"
                     .Text = "Draw an Arc: Start, End, Radius"
@@ -1056,7 +1056,7 @@ Partial Public Class MainForm
 
                 Dim mItem71 As New DevComponents.DotNetBar.ButtonItem
                 With mItem71
-                    .ImageIndex = 60
+                    .ImageIndex = Buttons.ID_R_Circle
                     .GlobalName = "ID_R_Circle"
                     .Name = "ID_R_Circle"
                     .Text = "Draw a Circle"
@@ -1068,7 +1068,7 @@ Partial Public Class MainForm
 
                 Dim mItem72 As New DevComponents.DotNetBar.ButtonItem
                 With mItem72
-                    .ImageIndex = 72
+                    .ImageIndex = Buttons.ID_R_Note
                     .GlobalName = "ID_R_Note"
                     .Name = "ID_R_Note"
                     .Text = "Draw a Note"
@@ -1080,7 +1080,7 @@ Partial Public Class MainForm
 
                 Dim mItem73 As New DevComponents.DotNetBar.ButtonItem
                 With mItem73
-                    .ImageIndex = 76
+                    .ImageIndex = Buttons.ID_R_Pline
                     .GlobalName = "ID_R_Pline"
                     .Name = "ID_R_Pline"
                     .Text = "Draw a Polyline"
@@ -1092,7 +1092,7 @@ Partial Public Class MainForm
 
                 Dim mItem74 As New DevComponents.DotNetBar.ButtonItem
                 With mItem74
-                    .ImageIndex = 61
+                    .ImageIndex = Buttons.ID_R_Cloud
                     .GlobalName = "ID_R_Cloud"
                     .Name = "ID_R_Cloud"
                     .Text = "Draw a Cloud"
@@ -1104,7 +1104,7 @@ Partial Public Class MainForm
 
                 Dim mItem75 As New DevComponents.DotNetBar.ButtonItem
                 With mItem75
-                    .ImageIndex = 78
+                    .ImageIndex = Buttons.ID_R_Sketch
                     .GlobalName = "ID_R_Sketch"
                     .Name = "ID_R_Sketch"
                     .Text = "Draw a Sketch"
@@ -1116,7 +1116,7 @@ Partial Public Class MainForm
 
                 Dim mItem76 As New DevComponents.DotNetBar.ButtonItem
                 With mItem76
-                    .ImageIndex = 79
+                    .ImageIndex = Buttons.ID_R_Sticky
                     .GlobalName = "ID_R_Sticky"
                     .Name = "ID_R_Sticky"
                     .Text = "Place a Sticky Note"
@@ -1128,7 +1128,7 @@ Partial Public Class MainForm
 
                 Dim mItem77 As New DevComponents.DotNetBar.ButtonItem
                 With mItem77
-                    .ImageIndex = 69
+                    .ImageIndex = Buttons.ID_R_InsertSymbol
                     .GlobalName = "ID_R_InsertSymbol"
                     .Name = "ID_R_InsertSymbol"
                     .Text = "Insert a Symbol"
@@ -1140,7 +1140,7 @@ Partial Public Class MainForm
 
                 Dim mItem78 As New DevComponents.DotNetBar.ButtonItem
                 With mItem78
-                    .ImageIndex = 66
+                    .ImageIndex = Buttons.ID_R_FilePref
                     .GlobalName = "ID_R_FilePref"
                     .Name = "ID_R_FilePref"
                     .Text = "File Preferences"
@@ -1151,7 +1151,7 @@ Partial Public Class MainForm
 
                 Dim mItem78a As New DevComponents.DotNetBar.ButtonItem
                 With mItem78a
-                    .ImageIndex = 74
+                    .ImageIndex = Buttons.ID_R_Ortho
                     .GlobalName = "ID_R_Ortho"
                     .Name = "ID_R_Ortho"
                     .Text = "Ortho draw mode"
@@ -1162,7 +1162,7 @@ Partial Public Class MainForm
 
                 Dim mItem78b As New DevComponents.DotNetBar.ButtonItem
                 With mItem78b
-                    .ImageIndex = 75
+                    .ImageIndex = Buttons.ID_R_PlaceViewMark
                     .GlobalName = "ID_R_PlaceViewMark"
                     .Name = "ID_R_PlaceViewMark"
                     .Text = "Place a ViewMark"
@@ -1173,7 +1173,7 @@ Partial Public Class MainForm
 
                 Dim mItem78b1 As New DevComponents.DotNetBar.ButtonItem
                 With mItem78b1
-                    .ImageIndex = 19
+                    .ImageIndex = Buttons.ID_DisplayViewMarks
                     .GlobalName = "ID_DisplayViewMarks"
                     .Name = "ID_DisplayViewMarks"
                     .Text = "Display ViewMarks"
@@ -1184,7 +1184,7 @@ Partial Public Class MainForm
 
                 Dim mItem39 As New DevComponents.DotNetBar.ButtonItem
                 With mItem39
-                    .ImageIndex = 36
+                    .ImageIndex = Buttons.ID_L_On
                     .GlobalName = "ID_L_On"
                     .Name = "ID_L_On"
                     .Text = "View Links"
@@ -1198,7 +1198,7 @@ Partial Public Class MainForm
 
                 Dim mItem40a As New DevComponents.DotNetBar.ButtonItem
                 With mItem40a
-                    .ImageIndex = 35
+                    .ImageIndex = Buttons.ID_L_EditMode
                     .GlobalName = "ID_L_EditMode"
                     .Name = "ID_L_EditMode"
                     .Text = "Link Edit Mode"
@@ -1209,7 +1209,7 @@ Partial Public Class MainForm
 
                 Dim mItem40b As New DevComponents.DotNetBar.ButtonItem
                 With mItem40b
-                    .ImageIndex = 34
+                    .ImageIndex = Buttons.ID_L_DeleteFile
                     .GlobalName = "ID_L_DeleteFile"
                     .Name = "ID_L_DeleteFile"
                     .Text = "Delete Link File"
@@ -1220,7 +1220,7 @@ Partial Public Class MainForm
 
                 Dim mItem40c2 As New DevComponents.DotNetBar.ButtonItem
                 With mItem40c2
-                    .ImageIndex = 101
+                    .ImageIndex = Buttons.ID_L_FirstLink
                     .GlobalName = "ID_L_FirstLink"
                     .Name = "ID_L_FirstLink"
                     .Text = "Go to First Link"
@@ -1231,7 +1231,7 @@ Partial Public Class MainForm
 
                 Dim mItem40c1 As New DevComponents.DotNetBar.ButtonItem
                 With mItem40c1
-                    .ImageIndex = 102
+                    .ImageIndex = Buttons.ID_L_History
                     .GlobalName = "ID_L_History"
                     .Name = "ID_L_History"
                     .Text = "Link History"
@@ -1242,7 +1242,7 @@ Partial Public Class MainForm
 
                 Dim mItem40d As New DevComponents.DotNetBar.ButtonItem
                 With mItem40d
-                    .ImageIndex = 39
+                    .ImageIndex = Buttons.ID_L_SelectEntity
                     .GlobalName = "ID_L_SelectEntity"
                     .Name = "ID_L_SelectEntity"
                     .Text = "Select Entity"
@@ -1253,7 +1253,7 @@ Partial Public Class MainForm
 
                 Dim mItem40e As New DevComponents.DotNetBar.ButtonItem
                 With mItem40e
-                    .ImageIndex = 31
+                    .ImageIndex = Buttons.ID_L_Box
                     .GlobalName = "ID_L_Box"
                     .Name = "ID_L_Box"
                     .Text = "Box"
@@ -1267,7 +1267,7 @@ Partial Public Class MainForm
 
                 Dim mItem40f As New DevComponents.DotNetBar.ButtonItem
                 With mItem40f
-                    .ImageIndex = 37
+                    .ImageIndex = Buttons.ID_L_Polyline
                     .GlobalName = "ID_L_Polyline"
                     .Name = "ID_L_Polyline"
                     .Text = "Polyline"
@@ -1279,7 +1279,7 @@ Partial Public Class MainForm
 
                 Dim mItem40g As New DevComponents.DotNetBar.ButtonItem
                 With mItem40g
-                    .ImageIndex = 32
+                    .ImageIndex = Buttons.ID_L_Circle
                     .GlobalName = "ID_L_Circle"
                     .Name = "ID_L_Circle"
                     .Text = "Circle"
@@ -1291,7 +1291,7 @@ Partial Public Class MainForm
 
                 Dim mItem40h As New DevComponents.DotNetBar.ButtonItem
                 With mItem40h
-                    .ImageIndex = 33
+                    .ImageIndex = Buttons.ID_L_Cloud
                     .GlobalName = "ID_L_Cloud"
                     .Name = "ID_L_Cloud"
                     .Text = "Cloud"
@@ -1303,7 +1303,7 @@ Partial Public Class MainForm
 
                 Dim mItem40i As New DevComponents.DotNetBar.ButtonItem
                 With mItem40i
-                    .ImageIndex = 41
+                    .ImageIndex = Buttons.ID_L_Symbol
                     .GlobalName = "ID_L_Symbol"
                     .Name = "ID_L_Symbol"
                     .Text = "Insert Symbol"
@@ -1315,7 +1315,7 @@ Partial Public Class MainForm
 
                 Dim mItem40j As New DevComponents.DotNetBar.ButtonItem
                 With mItem40j
-                    .ImageIndex = 40
+                    .ImageIndex = Buttons.ID_L_ShowHidden
                     .GlobalName = "ID_L_ShowHidden"
                     .Name = "ID_L_ShowHidden"
                     .Text = "Show Hidden Links"
@@ -1327,7 +1327,7 @@ Partial Public Class MainForm
                 'Previous Link and Previous Link/Link History
                 Dim mItem40jk As New DevComponents.DotNetBar.ButtonItem
                 With mItem40jk
-                    .ImageIndex = 38
+                    .ImageIndex = Buttons.ID_L_Previous
                     .GlobalName = "ID_L_Previous"
                     .Name = "ID_L_Previous"
                     .Text = "Previous Link"
