@@ -6,7 +6,7 @@ Public Class RightClickForm
     Private FirstActivate As Boolean = True
     Private DroppedFrom As ListBox
     Private mRightClickMenu() As Integer
-    Private DraggingFile As Boolean = False
+    Private DraggingItem As Boolean = False
     Private MouseIsDown As Integer
     Private MouseDownPoint As Point
 
@@ -88,7 +88,7 @@ Public Class RightClickForm
                 ' click just selects.
                 If (Math.Abs(MouseDownPoint.X - e.X) > 3) Or (Math.Abs(MouseDownPoint.Y - e.Y) > 3) Then
                     MouseDownPoint.Y = e.Y
-                    DraggingFile = True
+                    DraggingItem = True
                     lstSelected.DoDragDrop(lstSelected.Items(lstSelected.SelectedIndex).ToString, DragDropEffects.Copy Or DragDropEffects.Move)
                 End If
             End If
@@ -99,7 +99,7 @@ Public Class RightClickForm
 
     Private Sub lstSelected_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstSelected.DragEnter
         e.Effect = DragDropEffects.All
-        DraggingFile = True
+        DraggingItem = True
     End Sub
 
     Private Sub lstSelected_DragLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstSelected.DragLeave
@@ -197,7 +197,7 @@ Public Class RightClickForm
     ''' the same command being added twice.
     ''' </summary>
     Private Sub lstSelected_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstSelected.DragDrop
-        DraggingFile = False
+        DraggingItem = False
         Try
             Dim mPoint As Point
             Dim DropToIndex As Integer
@@ -245,9 +245,9 @@ Public Class RightClickForm
         Try
             ' The full list is never changed. A drop here can only remove the selected entry of
             ' the current menu.
-            If DraggingFile And (lstSelected.SelectedIndex >= 0) Then
+            If DraggingItem And (lstSelected.SelectedIndex >= 0) Then
                 lstSelected.Items.Remove(lstSelected.Items(lstSelected.SelectedIndex))
-                DraggingFile = False
+                DraggingItem = False
             End If
         Catch ex As Exception
             HandleError(True, ex, "", "RightClickForm.lstALL_DragDrop")
@@ -286,11 +286,11 @@ Public Class RightClickForm
         Try
             Dim I As Integer
             'Update the right-click menu
-            Dim Items As Integer
+            Dim LastIndex As Integer
             'Set mRightClick()
             ReDim mRightClickMenu(0)
-            Items = lstSelected.Items.Count - 1
-            For I = 0 To Items
+            LastIndex = lstSelected.Items.Count - 1
+            For I = 0 To LastIndex
                 ' Slot 0 is never written and stays 0, so commands start at index 1. Three items
                 ' give {0, a, b, c}, and an empty menu gives {0}. The loader skips values of 0 or
                 ' less, so this layout reads back cleanly.
