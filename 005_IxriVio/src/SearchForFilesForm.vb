@@ -113,32 +113,32 @@ Public Class SearchForFilesForm
         Dim Parts As String()
         Dim sn As Integer, mcl As Integer, flgs As Integer
         Try
-            Dim ibrowse As New DevComponents.Editors.ComboItem
-            ibrowse.Text = "My Computer"
-            ibrowse.Tag = "All"
-            ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.MYCOMPUTER)
-            ThisCombo.Items.Add(ibrowse)
+            Dim LookInItem As New DevComponents.Editors.ComboItem
+            LookInItem.Text = "My Computer"
+            LookInItem.Tag = "All"
+            LookInItem.Image = Folderimages.FolderImage(FolderImageClass.FolderType.MYCOMPUTER)
+            ThisCombo.Items.Add(LookInItem)
 
-            ibrowse = New DevComponents.Editors.ComboItem
-            ibrowse.Text = "My Documents"
-            ibrowse.Tag = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-            ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.MYDOCUMENTS)
-            ThisCombo.Items.Add(ibrowse)
+            LookInItem = New DevComponents.Editors.ComboItem
+            LookInItem.Text = "My Documents"
+            LookInItem.Tag = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            LookInItem.Image = Folderimages.FolderImage(FolderImageClass.FolderType.MYDOCUMENTS)
+            ThisCombo.Items.Add(LookInItem)
 
-            ibrowse = New DevComponents.Editors.ComboItem
-            ibrowse.Text = "Desktop"
-            ibrowse.Tag = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-            ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.DESKTOP)
-            ThisCombo.Items.Add(ibrowse)
+            LookInItem = New DevComponents.Editors.ComboItem
+            LookInItem.Text = "Desktop"
+            LookInItem.Tag = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+            LookInItem.Image = Folderimages.FolderImage(FolderImageClass.FolderType.DESKTOP)
+            ThisCombo.Items.Add(LookInItem)
 
             TheseDrives = Directory.GetLogicalDrives
             For Each ThisDrive In TheseDrives
                 ' GetLogicalDrives returns roots with a trailing backslash, e.g. "C:\", which is
                 ' the form GetDriveType expects.
                 Select Case GetDriveType(ThisDrive)
-                    Case CInt(DRIVE_UNKNOWN), CInt(DRIVE_NO_ROOT_DIR), CInt(DRIVE_RAMDISK)
+                    Case DRIVE_UNKNOWN, DRIVE_NO_ROOT_DIR, DRIVE_RAMDISK
                         Continue For
-                    Case CInt(DRIVE_REMOVABLE)
+                    Case DRIVE_REMOVABLE
                         Path = ThisDrive
                         ' Drive tags are stored without the backslash ("C:\" becomes "C:").
                         ' ItemIsInList and the search start both rely on this form.
@@ -158,13 +158,13 @@ Public Class SearchForFilesForm
                             Title = VolumeLabel
                         End If
                         Title += " (" + Path + ")"
-                        ibrowse = New DevComponents.Editors.ComboItem
-                        ibrowse.Text = Title
-                        ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.HARDDRIVE)
-                        ibrowse.Tag = Path
-                        ThisCombo.Items.Add(ibrowse)
+                        LookInItem = New DevComponents.Editors.ComboItem
+                        LookInItem.Text = Title
+                        LookInItem.Image = Folderimages.FolderImage(FolderImageClass.FolderType.HARDDRIVE)
+                        LookInItem.Tag = Path
+                        ThisCombo.Items.Add(LookInItem)
                         Continue For
-                    Case CInt(DRIVE_FIXED)
+                    Case DRIVE_FIXED
                         Path = ThisDrive
                         If Path.EndsWith("\") Then Path = Strings.Left(Path, Path.Length - 1)
                         GetVolumeInformation(ThisDrive, sb, sb.Capacity, sn, mcl, flgs, sbp, 0)
@@ -175,13 +175,13 @@ Public Class SearchForFilesForm
                             Title = VolumeLabel
                         End If
                         Title += " (" + Path + ")"
-                        ibrowse = New DevComponents.Editors.ComboItem
-                        ibrowse.Text = Title
-                        ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.HARDDRIVE)
-                        ibrowse.Tag = Path
-                        ThisCombo.Items.Add(ibrowse)
+                        LookInItem = New DevComponents.Editors.ComboItem
+                        LookInItem.Text = Title
+                        LookInItem.Image = Folderimages.FolderImage(FolderImageClass.FolderType.HARDDRIVE)
+                        LookInItem.Tag = Path
+                        ThisCombo.Items.Add(LookInItem)
                         Continue For
-                    Case CInt(DRIVE_REMOTE)
+                    Case DRIVE_REMOTE
                         Path = ThisDrive
                         If Path.EndsWith("\") Then Path = Strings.Left(Path, Path.Length - 1)
                         ' WNetGetConnection takes the bare drive name, e.g. "Z:".
@@ -194,16 +194,16 @@ Public Class SearchForFilesForm
                             Parts = Title.Split("\"c)
                             Title = UCase(Parts(1)) + " on " + "'" + UCase(Parts(0)(0)) + Parts(0).Substring(1) + "'" + " (" + Path + ")"
                         End If
-                        ibrowse = New DevComponents.Editors.ComboItem
-                        ibrowse.Text = Title
-                        ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.MAPPEDDRIVE)
-                        ibrowse.Tag = Path
-                        ThisCombo.Items.Add(ibrowse)
+                        LookInItem = New DevComponents.Editors.ComboItem
+                        LookInItem.Text = Title
+                        LookInItem.Image = Folderimages.FolderImage(FolderImageClass.FolderType.MAPPEDDRIVE)
+                        LookInItem.Tag = Path
+                        ThisCombo.Items.Add(LookInItem)
                         Continue For
                     ' The CD/DVD case is deliberately empty. It falls out of the Select to the
                     ' code after it, while every other case uses Continue For. So the lines below
                     ' run only for optical drives.
-                    Case CInt(DRIVE_CDROM)
+                    Case DRIVE_CDROM
                     Case Else
                         Continue For
                 End Select
@@ -217,16 +217,16 @@ Public Class SearchForFilesForm
                     Title = VolumeLabel
                 End If
                 Title += " (" + Path + ")"
-                ibrowse = New DevComponents.Editors.ComboItem
-                ibrowse.Text = Title
-                ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.CDROM)
-                ibrowse.Tag = Path
-                ThisCombo.Items.Add(ibrowse)
+                LookInItem = New DevComponents.Editors.ComboItem
+                LookInItem.Text = Title
+                LookInItem.Image = Folderimages.FolderImage(FolderImageClass.FolderType.CDROM)
+                LookInItem.Tag = Path
+                ThisCombo.Items.Add(LookInItem)
             Next
-            ibrowse = New DevComponents.Editors.ComboItem
-            ibrowse.Text = "Browse..."
-            ibrowse.Tag = "Browse"
-            ThisCombo.Items.Add(ibrowse)
+            LookInItem = New DevComponents.Editors.ComboItem
+            LookInItem.Text = "Browse..."
+            LookInItem.Tag = "Browse"
+            ThisCombo.Items.Add(LookInItem)
 
             Dim CurrentPath As String
 
@@ -239,12 +239,12 @@ Public Class SearchForFilesForm
             End If
             If CurrentPath.EndsWith("\") Then CurrentPath = Strings.Left(CurrentPath, CurrentPath.Length - 1)
             If Not ItemIsInList(CurrentPath) Then
-                ibrowse = New DevComponents.Editors.ComboItem
-                ibrowse.Text = CurrentPath.Substring(CurrentPath.LastIndexOf("\") + 1)
-                ibrowse.Tag = CurrentPath
-                ibrowse.Image = Folderimages.FolderImage(FolderImageClass.FolderType.FOLDERCLOSED)
-                ThisCombo.Items.Add(ibrowse)
-                ThisCombo.SelectedItem = ibrowse
+                LookInItem = New DevComponents.Editors.ComboItem
+                LookInItem.Text = CurrentPath.Substring(CurrentPath.LastIndexOf("\") + 1)
+                LookInItem.Tag = CurrentPath
+                LookInItem.Image = Folderimages.FolderImage(FolderImageClass.FolderType.FOLDERCLOSED)
+                ThisCombo.Items.Add(LookInItem)
+                ThisCombo.SelectedItem = LookInItem
             End If
             Application.DoEvents()
 
@@ -298,7 +298,7 @@ Public Class SearchForFilesForm
 
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
 
-        Dim FName As String
+        Dim SearchFolder As String
         Dim Pattern As String
         Dim tCount As Integer
         Dim FoundIt As Boolean
@@ -341,18 +341,18 @@ Public Class SearchForFilesForm
                 mPaternListBox.Items.Add(Pattern)
             End If
 
-            FName = CType(cboLookIn.SelectedItem, DevComponents.Editors.ComboItem).Tag.ToString
-            If FName = "" Then Exit Sub
+            SearchFolder = CType(cboLookIn.SelectedItem, DevComponents.Editors.ComboItem).Tag.ToString
+            If SearchFolder = "" Then Exit Sub
             ' A bare drive tag such as "C:" becomes "C:\". On Windows, "C:" alone would mean the
             ' current directory on that drive, not its root.
-            If FName.EndsWith(":") Then FName = FName + "\"
+            If SearchFolder.EndsWith(":") Then SearchFolder = SearchFolder + "\"
 
             Application.DoEvents()
 
             ' The worker receives the form handle. Progress, results and completion come back as
             ' window messages handled in MsgFilter_MessageReceived.
-            Dim s1 As New SearchThreadClass(Me.Handle, ListView1, LabelItem1, FName, Pattern)
-            ThisThread = New System.Threading.Thread(AddressOf s1.GetMatchingFiles)
+            Dim Searcher As New SearchThreadClass(Me.Handle, ListView1, LabelItem1, SearchFolder, Pattern)
+            ThisThread = New System.Threading.Thread(AddressOf Searcher.GetMatchingFiles)
             ThisThread.Start()
 
         Catch ex As Exception
