@@ -588,9 +588,9 @@ Public Class Directory_Panel
                 If Not Value = mUseExplorerSort Then
                     mUseExplorerSort = Value
                     If mUseExplorerSort Then
-                        SetFLConfig(gChannel, 76, 1)
+                        SetFLConfig(gChannel, CFGTYPE.SORT_DIR_LISTING, 1)
                     Else
-                        SetFLConfig(gChannel, 76, 0)
+                        SetFLConfig(gChannel, CFGTYPE.SORT_DIR_LISTING, 0)
                     End If
                     RefreshFileList()
                 End If
@@ -802,11 +802,11 @@ Public Class Directory_Panel
 
     Private Function OKtoCopy(ByVal DestinationFile As String) As MsgBoxResult
         'Tests for overwrite of existing file and warns user.
-        Dim fInS As Boolean
+        Dim TargetExists As Boolean
         Try
             ' Check to see if file already exists.
-            fInS = File.Exists(DestinationFile)
-            If fInS = True Then
+            TargetExists = File.Exists(DestinationFile)
+            If TargetExists = True Then
                 ' OkCancel (1) plus AbortRetryIgnore (2) is 3, the Yes/No/Cancel button set, which
                 ' produces the Yes, No and Cancel results the paste loops act on.
                 OKtoCopy = MsgBox("This folder already contains a file named: '" & Path.GetFileName(DestinationFile) & "'." & vbCrLf & _
