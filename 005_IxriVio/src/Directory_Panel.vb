@@ -948,46 +948,46 @@ Public Class Directory_Panel
                     AddHandler .PopupShowing, AddressOf mFileContextMenu_PopupShowing
                 End With
 
-                Dim bEI As New ButtonItem
-                With bEI
+                Dim ThisMenuItem As New ButtonItem
+                With ThisMenuItem
                     .Name = "cmView"
                     .Text = "View"
                     AddHandler .Click, AddressOf ViewMenu_Clicked
                 End With
 
-                mFileContextMenu.SubItems.Add(bEI)
+                mFileContextMenu.SubItems.Add(ThisMenuItem)
 
-                bEI = New ButtonItem
-                With bEI
+                ThisMenuItem = New ButtonItem
+                With ThisMenuItem
                     .Name = "cmCopy"
                     .Text = "Copy"
                     AddHandler .Click, AddressOf CopyMenu_Clicked
                 End With
-                mFileContextMenu.SubItems.Add(bEI)
+                mFileContextMenu.SubItems.Add(ThisMenuItem)
 
-                bEI = New ButtonItem
-                With bEI
+                ThisMenuItem = New ButtonItem
+                With ThisMenuItem
                     .Name = "cmPaste"
                     .Text = "Paste"
                     AddHandler .Click, AddressOf PasteMenu_Clicked
                 End With
-                mFileContextMenu.SubItems.Add(bEI)
+                mFileContextMenu.SubItems.Add(ThisMenuItem)
 
-                bEI = New ButtonItem
-                With bEI
+                ThisMenuItem = New ButtonItem
+                With ThisMenuItem
                     .Name = "cmDelete"
                     .Text = "Delete"
                     AddHandler .Click, AddressOf DeleteMenu_Clicked
                 End With
-                mFileContextMenu.SubItems.Add(bEI)
+                mFileContextMenu.SubItems.Add(ThisMenuItem)
 
-                bEI = New ButtonItem
-                With bEI
+                ThisMenuItem = New ButtonItem
+                With ThisMenuItem
                     .Name = "cmRename"
                     .Text = "Rename"
                     AddHandler .Click, AddressOf RenameMenu_Clicked
                 End With
-                mFileContextMenu.SubItems.Add(bEI)
+                mFileContextMenu.SubItems.Add(ThisMenuItem)
 
                 ' mFileContextMenu_PopupShowing finds these copies by the names ID_SendMail and
                 ' ID_Print.
@@ -995,37 +995,37 @@ Public Class Directory_Panel
 
                 mFileContextMenu.SubItems.Add(manager.Items("ID_Print").Copy())
 
-                bEI = New ButtonItem
-                With bEI
+                ThisMenuItem = New ButtonItem
+                With ThisMenuItem
                     .Name = "cmProperties"
                     .Text = "Properties"
                     AddHandler .Click, AddressOf PropertiesMenu_Clicked
                 End With
-                mFileContextMenu.SubItems.Add(bEI)
+                mFileContextMenu.SubItems.Add(ThisMenuItem)
 
-                bEI = New ButtonItem
-                With bEI
+                ThisMenuItem = New ButtonItem
+                With ThisMenuItem
                     .Name = "cmThumbnailPreview"
                     .Text = "Thumbnail Preview"
                     AddHandler .Click, AddressOf PreviewMenu_Clicked
                 End With
-                mFileContextMenu.SubItems.Add(bEI)
-                bEI = New ButtonItem
-                With bEI
+                mFileContextMenu.SubItems.Add(ThisMenuItem)
+                ThisMenuItem = New ButtonItem
+                With ThisMenuItem
                     .Name = "cmExplorerSort"
                     .Text = "Use Explorer Style Sort"
                     AddHandler .Click, AddressOf ExplorerSortMenu_Clicked
                 End With
-                mFileContextMenu.SubItems.Add(bEI)
+                mFileContextMenu.SubItems.Add(ThisMenuItem)
 
-                bEI = New ButtonItem
-                With bEI
+                ThisMenuItem = New ButtonItem
+                With ThisMenuItem
                     .BeginGroup = True
                     .Name = "cmAddToGroup"
                     .Text = "Add to Group..."
                     AddHandler .Click, AddressOf AddToGroupsMenu_Clicked
                 End With
-                mFileContextMenu.SubItems.Add(bEI)
+                mFileContextMenu.SubItems.Add(ThisMenuItem)
 
                 manager.RegisterPopup(mFileContextMenu)
 
@@ -1165,19 +1165,19 @@ Public Class Directory_Panel
 
     Private Sub PasteMenu_Clicked(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim I As Integer
-        Dim LastFile As String
+        Dim TargetFile As String
         Try
             For I = 1 To UBound(CopiedFiles)
                 ' The target folder is used as a prefix with no separator inserted.
-                LastFile = mSelectedFolder & Path.GetFileName(CopiedFiles(I))
+                TargetFile = mSelectedFolder & Path.GetFileName(CopiedFiles(I))
 
                 ' Cancel stops pasting the remaining files, No skips this one, and Yes copies with
                 ' overwrite. The list is refreshed in every case.
-                Select Case OKtoCopy(LastFile)
+                Select Case OKtoCopy(TargetFile)
                     Case MsgBoxResult.Cancel : Exit For
                     Case MsgBoxResult.No : GoTo LoopBottom1
                     Case MsgBoxResult.Yes
-                        File.Copy(CopiedFiles(I), LastFile, True)
+                        File.Copy(CopiedFiles(I), TargetFile, True)
                 End Select
 LoopBottom1:
             Next
@@ -1249,7 +1249,7 @@ LoopBottom1:
     End Sub
 
     Private Sub RenameMenu_Clicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim frmNewFolder As FileDialog = New FileDialog
+        Dim NameDialog As FileDialog = New FileDialog
         Dim oldname As String
         Dim newName As String
         Dim isDone As Boolean
@@ -1259,25 +1259,25 @@ LoopBottom1:
             If Not UBound(ThisFile) = 1 Then Exit Sub
 
             oldname = ThisFile(1)
-            frmNewFolder.Location = frmMain.PointToScreen(New Point(0, 0))
-            frmNewFolder.Text = "Rename File"
-            frmNewFolder.Label1.Text = "Current Name:"
-            frmNewFolder.Label2.Text = "Enter the new file name:"
-            frmNewFolder.txtCurrent.Text = Path.GetFileName(oldname)
-            frmNewFolder.txtNew.Text = frmNewFolder.txtCurrent.Text
-            frmNewFolder.txtCurrent.Enabled = False
+            NameDialog.Location = frmMain.PointToScreen(New Point(0, 0))
+            NameDialog.Text = "Rename File"
+            NameDialog.Label1.Text = "Current Name:"
+            NameDialog.Label2.Text = "Enter the new file name:"
+            NameDialog.txtCurrent.Text = Path.GetFileName(oldname)
+            NameDialog.txtNew.Text = NameDialog.txtCurrent.Text
+            NameDialog.txtCurrent.Enabled = False
 
             isDone = False
 
             ' The dialog is shown again while the new name is taken. OK with an empty name, or any
             ' other result, ends the loop.
             Do Until isDone
-                frmNewFolder.ShowDialog()
+                NameDialog.ShowDialog()
 
-                If frmNewFolder.DialogResult = Windows.Forms.DialogResult.OK And Not frmNewFolder.txtNew.Text = "" Then
+                If NameDialog.DialogResult = Windows.Forms.DialogResult.OK And Not NameDialog.txtNew.Text = "" Then
 
                     ' The file is renamed within its own folder.
-                    newName = Path.GetDirectoryName(oldname) & "\" & frmNewFolder.txtNew.Text
+                    newName = Path.GetDirectoryName(oldname) & "\" & NameDialog.txtNew.Text
                     If File.Exists(newName) Then
                         MsgboxA("A file already exists with this name!")
                     Else
@@ -1346,32 +1346,32 @@ LoopBottom1:
                 End With
 
 
-                Dim bEI As New ButtonItem
-                With bEI
+                Dim ThisMenuItem As New ButtonItem
+                With ThisMenuItem
                     .BeginGroup = True
                     .Name = "cmNewFolder"
                     .Text = "New Folder"
                     AddHandler .Click, AddressOf NewDirectoryMenu_Clicked
                 End With
-                mFolderContextMenu.SubItems.Add(bEI)
+                mFolderContextMenu.SubItems.Add(ThisMenuItem)
 
-                bEI = New ButtonItem
-                With bEI
+                ThisMenuItem = New ButtonItem
+                With ThisMenuItem
                     .BeginGroup = True
                     .Name = "cmRenameFolder"
                     .Text = "Rename"
                     AddHandler .Click, AddressOf RenameDirectoryMenu_Clicked
                 End With
-                mFolderContextMenu.SubItems.Add(bEI)
+                mFolderContextMenu.SubItems.Add(ThisMenuItem)
 
-                bEI = New ButtonItem
-                With bEI
+                ThisMenuItem = New ButtonItem
+                With ThisMenuItem
                     .BeginGroup = True
                     .Name = "cmPasteInFolder"
                     .Text = "Paste"
                     AddHandler .Click, AddressOf PasteDirectoryMenu_Clicked
                 End With
-                mFolderContextMenu.SubItems.Add(bEI)
+                mFolderContextMenu.SubItems.Add(ThisMenuItem)
 
                 manager.RegisterPopup(mFolderContextMenu)
             End If
@@ -1459,18 +1459,18 @@ LoopBottom1:
     Private Sub PasteDirectoryMenu_Clicked(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim I As Integer
 
-        Dim LastFile As String
+        Dim TargetFile As String
         Try
             For I = 1 To UBound(CopiedFiles)
 
-                LastFile = mSelectedFolder & Path.GetFileName(CopiedFiles(I))
+                TargetFile = mSelectedFolder & Path.GetFileName(CopiedFiles(I))
 
-                Select Case OKtoCopy(LastFile)
+                Select Case OKtoCopy(TargetFile)
                     Case MsgBoxResult.Cancel : Exit For
                     Case MsgBoxResult.No : GoTo LoopBottom1
 
                     Case MsgBoxResult.Yes
-                        File.Copy(CopiedFiles(I), LastFile, True)
+                        File.Copy(CopiedFiles(I), TargetFile, True)
 
                 End Select
 LoopBottom1:
