@@ -568,29 +568,29 @@ Public Class LayersClass
 
                 AddHandler mContextMenu.PopupShowing, AddressOf mContextMenu_PopupShowing
 
-                Dim bI As DevComponents.DotNetBar.ButtonItem
+                Dim ThisMenuItem As DevComponents.DotNetBar.ButtonItem
 
-                bI = New DevComponents.DotNetBar.ButtonItem
+                ThisMenuItem = New DevComponents.DotNetBar.ButtonItem
                 ' These Name values are the keys mContextMenu_PopupShowing uses to look items up.
-                bI.Name = "cmTurnOn"
-                bI.Text = "Turn On Selected Layers"
-                AddHandler bI.Click, AddressOf TurnOnMenu_Clicked
-                mContextMenu.SubItems.Add(bI)
-                bI = New DevComponents.DotNetBar.ButtonItem
-                bI.Name = "cmTurnOff"
-                bI.Text = "Turn Off Selected Layers"
-                AddHandler bI.Click, AddressOf TurnOffMenu_Clicked
-                mContextMenu.SubItems.Add(bI)
-                bI = New DevComponents.DotNetBar.ButtonItem
-                bI.Name = "cmLayerColor"
-                bI.Text = "Change Layer Color"
-                AddHandler bI.Click, AddressOf LayerColorMenu_Clicked
-                mContextMenu.SubItems.Add(bI)
-                bI = New DevComponents.DotNetBar.ButtonItem
-                bI.Name = "cmApply"
-                bI.Text = "Apply Changes"
-                AddHandler bI.Click, AddressOf ApplyChangesMenu_Clicked
-                mContextMenu.SubItems.Add(bI)
+                ThisMenuItem.Name = "cmTurnOn"
+                ThisMenuItem.Text = "Turn On Selected Layers"
+                AddHandler ThisMenuItem.Click, AddressOf TurnOnMenu_Clicked
+                mContextMenu.SubItems.Add(ThisMenuItem)
+                ThisMenuItem = New DevComponents.DotNetBar.ButtonItem
+                ThisMenuItem.Name = "cmTurnOff"
+                ThisMenuItem.Text = "Turn Off Selected Layers"
+                AddHandler ThisMenuItem.Click, AddressOf TurnOffMenu_Clicked
+                mContextMenu.SubItems.Add(ThisMenuItem)
+                ThisMenuItem = New DevComponents.DotNetBar.ButtonItem
+                ThisMenuItem.Name = "cmLayerColor"
+                ThisMenuItem.Text = "Change Layer Color"
+                AddHandler ThisMenuItem.Click, AddressOf LayerColorMenu_Clicked
+                mContextMenu.SubItems.Add(ThisMenuItem)
+                ThisMenuItem = New DevComponents.DotNetBar.ButtonItem
+                ThisMenuItem.Name = "cmApply"
+                ThisMenuItem.Text = "Apply Changes"
+                AddHandler ThisMenuItem.Click, AddressOf ApplyChangesMenu_Clicked
+                mContextMenu.SubItems.Add(ThisMenuItem)
                 mDotNetBarManager.RegisterPopup(mContextMenu)
             End If
             cmLoc = Cursor.Position
