@@ -64,7 +64,7 @@ Public Class FileTypesManagerForm
                             ' Only lines with exactly six fields count, and the sixth must itself
                             ' hold three comma-separated parts, which survives only when quoted:
                             ' a,b,c,d,e,"Name,filter,.ext" gives sToks(5) = Name,filter,.ext.
-                            If mGetArrayOfValues(strTemp, ",", sToks) = 6 Then
+                            If SplitQuotedValues(strTemp, ",", sToks) = 6 Then
                                 fItem = New FilterItem
                                 fItem.Desc = sToks(1)
                                 fItem.DisplayDesc = False
@@ -94,7 +94,7 @@ Public Class FileTypesManagerForm
                             If strTemp.StartsWith("[") Then
                                 Exit Do
                             Else
-                                If mGetArrayOfValues(strTemp, ",", sToks) = 6 Then
+                                If SplitQuotedValues(strTemp, ",", sToks) = 6 Then
                                     fItem = New FilterItem
                                     fItem.Desc = sToks(1)
                                     fItem.DisplayDesc = False
@@ -443,22 +443,22 @@ Public Class FileTypesManagerForm
     ''' outside quotes plus one; an empty line gives 1, and so does any error. For 1, "A,B",C it
     ''' returns 3 with fields 1, A,B and C.
     ''' </summary>
-    Private Function mGetArrayOfValues(ByVal InputString As String, ByVal Delimiter As String, ByRef retArray() As String) As Integer
-        Dim a As Integer, lCnt As Integer, lTestCnt As Integer, sTempVal As String
+    Private Function SplitQuotedValues(ByVal InputString As String, ByVal Delimiter As String, ByRef retArray() As String) As Integer
+        Dim a As Integer, lCnt As Integer, FieldCount As Integer, sTempVal As String
         Dim bInQuotes As Boolean
 
         Try
 
             ReDim retArray(0)
 
-            lTestCnt = 1
+            FieldCount = 1
             For a = 1 To Len(InputString)
                 sTempVal = Mid(InputString, a, 1)
                 If sTempVal = Delimiter Then
                     If bInQuotes Then
                         retArray(UBound(retArray)) = retArray(UBound(retArray)) & sTempVal
                     Else
-                        lTestCnt = lTestCnt + 1
+                        FieldCount = FieldCount + 1
                         ReDim Preserve retArray(UBound(retArray) + 1)
                     End If
                 ElseIf sTempVal = " " Then
@@ -492,12 +492,12 @@ Public Class FileTypesManagerForm
                     End If
                 End If
             Next
-            mGetArrayOfValues = lTestCnt
+            SplitQuotedValues = FieldCount
 
         Catch ex As Exception
             HandleError(True, ex, "", "FileTypesManagerForm.mGetArrayOfValues")
 
-            mGetArrayOfValues = 1
+            SplitQuotedValues = 1
         End Try
     End Function
 
@@ -664,15 +664,15 @@ Public Class FileTypesManagerForm
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
 
-        Dim filterItemList As FilterItem, a As Integer
+        Dim fItem As FilterItem, a As Integer
 
         Try
 
             For a = 0 To ListBox1.Items.Count - 1
-                filterItemList = ListBox1.Items(a)
+                fItem = ListBox1.Items(a)
                 ' Entries are saved as description,filter,extension; a description holding a comma
                 ' gives more than three parts and is skipped on the next load.
-                FLUser.WriteString("import" & (a + 1).ToString, filterItemList.DisplayInINI & "," & filterItemList.FilterName & "," & filterItemList.Ext)
+                FLUser.WriteString("import" & (a + 1).ToString, fItem.DisplayInINI & "," & fItem.FilterName & "," & fItem.Ext)
             Next
 
             ' Writes an empty entry after the last item so FillFileTypesListFromINI stops there;
