@@ -20,8 +20,8 @@ Public Class FilesFilterObject
                 End If
             End If
 
-            mMe = GetControl(14)
-            If mMe = IntPtr.Zero Then
+            mFilterHandle = GetControl(14)
+            If mFilterHandle = IntPtr.Zero Then
                 MsgboxA("Could not get a FilesFilterObject Object!", Nothing, MsgBoxStyle.OkOnly)
             End If
         Catch ex As Exception
@@ -30,7 +30,7 @@ Public Class FilesFilterObject
 
     End Sub
 
-    Private mMe As IntPtr
+    Private mFilterHandle As IntPtr
     Private mFLToolsHandle As IntPtr
 
 #Region "    Direct FTFfunctions"
@@ -57,7 +57,7 @@ Public Class FilesFilterObject
         Get
             Try
                 ' The native flag is on only when it returns 1. Any other value reads as False.
-                If FF_PreserveCase(mMe) = 1 Then
+                If FF_PreserveCase(mFilterHandle) = 1 Then
                     Return True
                 Else
                     Return False
@@ -71,9 +71,9 @@ Public Class FilesFilterObject
             Try
                 Call DebugOutput("in FilesFilterObject:PreserveCase")
                 If Value Then
-                    FF_SetPreserveCase(mMe, 1)
+                    FF_SetPreserveCase(mFilterHandle, 1)
                 Else
-                    FF_SetPreserveCase(mMe, 0)
+                    FF_SetPreserveCase(mFilterHandle, 0)
                 End If
                 Call DebugOutput("FilesFilterObject:PreserveCase after FF_PreserveCase")
                 ' Both lists are refreshed so the case change shows at once. This is skipped when
@@ -231,7 +231,7 @@ Public Class FilesFilterObject
             Try
                 ' The native call writes the mask into this buffer, which offers 256 characters.
                 Dim myString As New StringBuilder(256)
-                FF_GetFileMask(mMe, myString)
+                FF_GetFileMask(mFilterHandle, myString)
                 Return myString.ToString
             Catch ex As Exception
                 HandleError(True, ex, "", "Directory_Panel.FilenameMask.Get")
@@ -240,7 +240,7 @@ Public Class FilesFilterObject
         End Get
         Set(ByVal Value As String)
             Try
-                FF_SetFileMask(mMe, Value)
+                FF_SetFileMask(mFilterHandle, Value)
             Catch ex As Exception
                 HandleError(True, ex, "", "Directory_Panel.FilenameMask.Set")
             End Try
@@ -297,7 +297,7 @@ Public Class FilesFilterObject
 
     Public Sub SaveFileTypes()
         Try
-            FF_SaveFileTypes(mMe)
+            FF_SaveFileTypes(mFilterHandle)
         Catch ex As Exception
             HandleError(True, ex, "", "Directory_Panel.SaveFileTypes")
         End Try
@@ -318,7 +318,7 @@ Public Class FilesFilterObject
             Try
                 Call DebugOutput("in Directory_Panel.ExtensionList")
                 Call DebugOutput("Directory_Panel.ExtensionList before FF_GetExtensionList")
-                FF_GetExtensionList(mMe, myString)
+                FF_GetExtensionList(mFilterHandle, myString)
                 Call DebugOutput("Directory_Panel.ExtensionList after FF_GetExtensionList")
 
                 sExtension = myString.ToString()
@@ -358,7 +358,7 @@ Public Class FilesFilterObject
                     Temp = Temp & Value(x)
                 Next x
                 Call DebugOutput("Set FF_SetExtensionList = " & Temp)
-                FF_SetExtensionList(mMe, Temp)
+                FF_SetExtensionList(mFilterHandle, Temp)
             Catch ex As Exception
                 HandleError(True, ex, "", "Directory_Panel.ExtensionList.Set")
             End Try
@@ -372,7 +372,7 @@ Public Class FilesFilterObject
     Public Function FileTypeBox(ByVal hWnd As Integer, ByVal X As Integer, ByVal Y As Integer) As Integer
         Dim Result As Integer
 
-        Result = FF_FileTypeDlg(mMe, hWnd, X, Y)
+        Result = FF_FileTypeDlg(mFilterHandle, hWnd, X, Y)
 
     End Function
 #End Region
