@@ -38,23 +38,23 @@ Public Class AddBackgroundExceptionForm
         Dim cacheItem As BG_COLOR_ITEM
 
         cacheItem = New BG_COLOR_ITEM
-        cacheItem.ColorIndex = 0
+        cacheItem.ColorIndex = BG_COLOR_ITEM.ColorName.Black
         Me.cboBackgroundColor.Items.Add(cacheItem)
 
         cacheItem = New BG_COLOR_ITEM
-        cacheItem.ColorIndex = 1
+        cacheItem.ColorIndex = BG_COLOR_ITEM.ColorName.White
         Me.cboBackgroundColor.Items.Add(cacheItem)
 
         cacheItem = New BG_COLOR_ITEM
-        cacheItem.ColorIndex = 2
+        cacheItem.ColorIndex = BG_COLOR_ITEM.ColorName.InventorGray
         Me.cboBackgroundColor.Items.Add(cacheItem)
 
         cacheItem = New BG_COLOR_ITEM
-        cacheItem.ColorIndex = 3
+        cacheItem.ColorIndex = BG_COLOR_ITEM.ColorName.SolidWorksGray
         Me.cboBackgroundColor.Items.Add(cacheItem)
 
         cacheItem = New BG_COLOR_ITEM
-        cacheItem.ColorIndex = 4
+        cacheItem.ColorIndex = BG_COLOR_ITEM.ColorName.AutoCadDarkGray
         Me.cboBackgroundColor.Items.Add(cacheItem)
 
 
@@ -79,14 +79,14 @@ Public Class AddBackgroundExceptionForm
             If colorDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 ' Only R, G and B are copied, so the stored color is always fully opaque.
                 mCurColor = System.Drawing.Color.FromArgb(CInt(colorDialog1.Color.R), CInt(colorDialog1.Color.G), CInt(colorDialog1.Color.B))
-                mCurColorIndex = 99
+                mCurColorIndex = BG_COLOR_ITEM.ColorName.Custom
 
                 Dim found As Boolean = False
                 ' Only one custom entry (99) is kept. A later pick overwrites its color instead of
                 ' adding another row.
                 For index = 0 To cboBackgroundColor.Items.Count - 1
                     cacheItem = cboBackgroundColor.Items.Item(index)
-                    If cacheItem.ColorIndex = 99 Then
+                    If cacheItem.ColorIndex = BG_COLOR_ITEM.ColorName.Custom Then
                         found = True
                         Exit For
                     End If
@@ -98,7 +98,7 @@ Public Class AddBackgroundExceptionForm
                     ' add a new item
                     cacheItem = New BG_COLOR_ITEM
                     cacheItem.Color = mCurColor
-                    cacheItem.ColorIndex = 99
+                    cacheItem.ColorIndex = BG_COLOR_ITEM.ColorName.Custom
                     Me.cboBackgroundColor.Items.Add(cacheItem)
                 End If
 
@@ -140,12 +140,12 @@ Public Class AddBackgroundExceptionForm
             ' set the combo value
             If mCurColorIndex < 5 And mCurColorIndex > -1 Then
                 Me.cboBackgroundColor.SelectedIndex = mCurColorIndex
-            ElseIf mCurColorIndex = 99 Then
+            ElseIf mCurColorIndex = BG_COLOR_ITEM.ColorName.Custom Then
                 ' add the new color to the list (once) and select it.
-                cacheItem = Me.cboBackgroundColor.Items.Cast(Of BG_COLOR_ITEM).FirstOrDefault(Function(i) i.ColorIndex = 99)
+                cacheItem = Me.cboBackgroundColor.Items.Cast(Of BG_COLOR_ITEM).FirstOrDefault(Function(i) i.ColorIndex = BG_COLOR_ITEM.ColorName.Custom)
                 If cacheItem Is Nothing Then
                     cacheItem = New BG_COLOR_ITEM
-                    cacheItem.ColorIndex = 99
+                    cacheItem.ColorIndex = BG_COLOR_ITEM.ColorName.Custom
                     Me.cboBackgroundColor.Items.Add(cacheItem)
                 End If
                 cacheItem.Color = mCurColor

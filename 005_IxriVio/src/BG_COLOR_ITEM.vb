@@ -63,7 +63,7 @@ Public Class BG_COLOR_ITEM
             mColorIndex = value
             ' Indexes of 99 or more leave mColor unchanged, so a custom colour set through Color
             ' is kept.
-            If mColorIndex < 99 Then mColor = ColorFromName(value)
+            If mColorIndex < ColorName.Custom Then mColor = ColorFromName(value)
         End Set
     End Property
 
@@ -109,7 +109,7 @@ Public Class BG_COLOR_ITEM
                 Return "Dark-Visual Studio"
 
             ' Custom shows its own values, e.g. 10,20,30 gives "Custom RGB(10,20,30)".
-            Case 99
+            Case ColorName.Custom
                 Return "Custom RGB(" & mColor.R.ToString & "," & mColor.G.ToString & "," & mColor.B.ToString & ")"
             ' 100 is not a ColorName value; any other unlisted index returns an empty string.
             Case 100

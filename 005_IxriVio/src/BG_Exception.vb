@@ -30,19 +30,19 @@ Public Class BG_Exception
                 ' or RGB values if custom.
 
                 If mColor.Equals(ColorFromName(ColorName.Black)) Then
-                    mColorIndex = 0
+                    mColorIndex = ColorName.Black
                 ElseIf mColor.Equals(ColorFromName(ColorName.White)) Then
-                    mColorIndex = 1
+                    mColorIndex = ColorName.White
                 ElseIf mColor.Equals(ColorFromName(ColorName.InventorGray)) Then
-                    mColorIndex = 2
+                    mColorIndex = ColorName.InventorGray
                 ElseIf mColor.Equals(ColorFromName(ColorName.SolidWorksGray)) Then
-                    mColorIndex = 3
+                    mColorIndex = ColorName.SolidWorksGray
                 ElseIf mColor.Equals(ColorFromName(ColorName.AutoCadDarkGray)) Then
-                    mColorIndex = 4
+                    mColorIndex = ColorName.AutoCadDarkGray
                 ElseIf mColor.Equals(ColorFromName(ColorName.Dark_VisualStudio)) Then
-                    mColorIndex = 5
+                    mColorIndex = ColorName.Dark_VisualStudio
                 Else
-                    mColorIndex = 99
+                    mColorIndex = ColorName.Custom
                 End If
 
             Else
