@@ -279,9 +279,9 @@ Public Class AppSettings
             Try
                 Dim WinBuff As New System.Text.StringBuilder(256)
                 GetWindowsDirectory(WinBuff, WinBuff.Capacity)
-                Dim mWinPath As String = WinBuff.ToString
-                If Right(mWinPath, 1) <> "\" Then mWinPath &= "\"
-                Return mWinPath
+                Dim WinDir As String = WinBuff.ToString
+                If Right(WinDir, 1) <> "\" Then WinDir &= "\"
+                Return WinDir
             Catch ex As Exception
                 Return ""
             End Try
