@@ -29,8 +29,8 @@ Partial Module Tools
             End If
 
             Dim bar As DevComponents.DotNetBar.Bar
-            Dim xx As DevComponents.DotNetBar.BaseItem
-            Dim YY As DevComponents.DotNetBar.DotNetBarManager = frmMain.DotNetBarManager1
+            Dim BarItem As DevComponents.DotNetBar.BaseItem
+            Dim BarManager As DevComponents.DotNetBar.DotNetBarManager = frmMain.DotNetBarManager1
             Dim sFilePath As String
 
             DebugOutput("ToolClicked: " & e.GlobalName)
@@ -38,13 +38,13 @@ Partial Module Tools
                 Case "mTest"
                     Dim StrTest As String = "    "
                     Dim OutStr As String = ""
-                    For Each bar In YY.Bars
+                    For Each bar In BarManager.Bars
                         ' Lists only dock-container bars that are not docked to the document area,
                         ' with each item indented under its bar.
                         If bar.LayoutType = eLayoutType.DockContainer And Not bar.DockSide = eDockSide.Document Then
                             OutStr = OutStr & bar.Name & ", visible = " & bar.Visible.ToString & vbCrLf
-                            For Each xx In bar.Items
-                                OutStr = OutStr & StrTest & xx.Name & ", visible = " & xx.Visible.ToString & vbCrLf
+                            For Each BarItem In bar.Items
+                                OutStr = OutStr & StrTest & BarItem.Name & ", visible = " & BarItem.Visible.ToString & vbCrLf
                             Next
                         End If
                     Next
@@ -56,7 +56,7 @@ Partial Module Tools
                     Dim LayoutPath As String = InputBox("Please enter a name to use for the file:", "Interface Style", "Layout1.fis")
                     ' Cancel or an empty name skips saving. The name is appended directly to the
                     ' settings folder path.
-                    If Not LayoutPath = "" Then YY.SaveLayout(gVars.AppSettingsFolder & LayoutPath)
+                    If Not LayoutPath = "" Then BarManager.SaveLayout(gVars.AppSettingsFolder & LayoutPath)
 
                 Case "mTest_GetINIPath"
                     Dim count As Integer = FLUser.GetTotalIniEntriesInSection("GALRINEX14").Length
@@ -167,13 +167,13 @@ Partial Module Tools
                     SetOverLookButtonStatus()
 
                 Case "ID_Theme"
-                    Dim IBC As ComboBoxItem = frmMain.DotNetBarManager1.GetItem("cboThemes")
+                    Dim ThemeCombo As ComboBoxItem = frmMain.DotNetBarManager1.GetItem("cboThemes")
                     ' Cycles the theme combo and wraps from the last item to the first. With 5
                     ' items, index 4 goes to 0. An empty combo sets index 0.
-                    If IBC.SelectedIndex < (IBC.Items.Count - 1) Then
-                        IBC.SelectedIndex += 1
+                    If ThemeCombo.SelectedIndex < (ThemeCombo.Items.Count - 1) Then
+                        ThemeCombo.SelectedIndex += 1
                     Else
-                        IBC.SelectedIndex = 0
+                        ThemeCombo.SelectedIndex = 0
                     End If
                 Case "NoThemeTint"
                     ' The tint is cleared both on the style manager and in settings, so the
@@ -667,10 +667,8 @@ Partial Module Tools
                         ' The engine fills this 256-character buffer with the current drawing
                         ' name. An empty result means no drawing, and then nothing is launched.
                         Dim NameBuffer As New System.Text.StringBuilder(256)
-                        Dim CurrDwgName As String
                         GetDwgName(gChannel, NameBuffer)
-                        CurrDwgName = NameBuffer.ToString
-                        sFilePath = CurrDwgName
+                        sFilePath = NameBuffer.ToString
                     End If
 
                     If Not sFilePath = "" Then
@@ -846,10 +844,9 @@ Partial Module Tools
                     Else
                         e.Checked = True
                     End If
-                    Dim X As String = LastArcUsed
 
                     If e.Checked = True Then 'Select Last Arc Used
-                        Select Case X
+                        Select Case LastArcUsed
                             Case "ID_R_Arc_3P"
                                 SendFLCommand(gChannel, eFL_Cmd.RL_ARC_3P, 0)
                             Case "ID_R_Arc_CP"
