@@ -74,9 +74,9 @@ Partial Module Tools
         e.Graphics.DrawString(bgItem.ToString, e.Font,
             New SolidBrush(e.ForeColor), e.Bounds.X + 20, e.Bounds.Y + 2)
         ' Centres the 12 pixel swatch vertically: a 20 pixel row gives (20 - 12) / 2 = 4.
-        Dim mYpos As Integer = CInt((e.Bounds.Height - 12) / 2)
-        e.Graphics.FillRectangle(New SolidBrush(bgItem.Color), e.Bounds.X, e.Bounds.Y + mYpos, 12, 12)
-        e.Graphics.DrawRectangle(New Pen(System.Drawing.Color.Black), e.Bounds.X, e.Bounds.Y + mYpos, 12, 12)
+        Dim SwatchTop As Integer = CInt((e.Bounds.Height - 12) / 2)
+        e.Graphics.FillRectangle(New SolidBrush(bgItem.Color), e.Bounds.X, e.Bounds.Y + SwatchTop, 12, 12)
+        e.Graphics.DrawRectangle(New Pen(System.Drawing.Color.Black), e.Bounds.X, e.Bounds.Y + SwatchTop, 12, 12)
         e.DrawFocusRectangle()
     End Sub
 
@@ -133,7 +133,7 @@ Partial Module Tools
     End Sub
 #End Region
 
-    Private Enum DM
+    Private Enum DrawingMode
         'R 3-99 = FL Commands(REDLINE)
         'R 100-999 = FL Functions(REDLINE)
         'R 1000-1999 = FL Commands(LINEWORK)
@@ -188,7 +188,7 @@ Partial Module Tools
         Dim btnBGColor As ButtonItem = CType(frmMain.DotNetBarManager1.GetItem("ID_BackgroundColor"), ButtonItem)
         Dim cboBackground As DevComponents.DotNetBar.Controls.ComboBoxEx
         cboBackground = CType(sender, DevComponents.DotNetBar.Controls.ComboBoxEx)
-        Dim bgItem As BG_COLOR_ITEM = CType(CType(cboBackground, ComboBox).SelectedItem, BG_COLOR_ITEM)
+        Dim bgItem As BG_COLOR_ITEM = CType(cboBackground.SelectedItem, BG_COLOR_ITEM)
 
         Select Case bgItem.ColorIndex
             ' An item with index -1 does nothing: the background is not redrawn and the menu stays
