@@ -394,34 +394,34 @@ Partial Module Tools
 
     Public Sub CreateRedlineToolbar()
         Try
-            Dim frmMain_Renamed As DevComponents.DotNetBar.Bar
+            Dim RedlineBar As DevComponents.DotNetBar.Bar
             Dim DotNetBarManager1 As DevComponents.DotNetBar.DotNetBarManager
 
-            frmMain_Renamed = frmMain.RedlineBar
+            RedlineBar = frmMain.RedlineBar
             DotNetBarManager1 = frmMain.DotNetBarManager1
             ' Like the function bar, buttons are appended without clearing, so each call adds
             ' another full set.
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_SelectEntity").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_Line").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_Leader").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_Box").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_Arcs").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_Circle").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_Note").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_Pline").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_Cloud").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_Sketch").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_Sticky").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_InsertSymbol").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_FilePref").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_R_PlaceViewMark").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_DisplayViewMarks").Copy)
-            frmMain_Renamed.RecalcLayout()
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_SelectEntity").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_Line").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_Leader").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_Box").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_Arcs").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_Circle").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_Note").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_Pline").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_Cloud").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_Sketch").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_Sticky").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_InsertSymbol").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_FilePref").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_R_PlaceViewMark").Copy)
+            RedlineBar.Items.Add(DotNetBarManager1.Items("ID_DisplayViewMarks").Copy)
+            RedlineBar.RecalcLayout()
 
             ' The bar's initial visibility follows redline edit mode at the time it is created.
-            frmMain_Renamed.Visible = gVars.RedlineEditIsOn
+            RedlineBar.Visible = gVars.RedlineEditIsOn
 
-            frmMain_Renamed.HideFloatingInactive = False
+            RedlineBar.HideFloatingInactive = False
 
         Catch ex As Exception
             HandleError(True, ex, , "CreateRedlineToolbar")
@@ -430,26 +430,26 @@ Partial Module Tools
 
     Public Sub CreateLinkToolbar()
         Try
-            Dim frmMain_Renamed As DevComponents.DotNetBar.Bar
+            Dim LinkBar As DevComponents.DotNetBar.Bar
             Dim DotNetBarManager1 As DevComponents.DotNetBar.DotNetBarManager
 
-            frmMain_Renamed = frmMain.LinkBar
+            LinkBar = frmMain.LinkBar
             DotNetBarManager1 = frmMain.DotNetBarManager1
 
 
             ' Buttons are appended without clearing, so each call adds another full set.
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_L_SelectEntity").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_L_Box").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_L_Polyline").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_L_Circle").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_L_Cloud").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_L_Symbol").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_L_ShowHidden").Copy)
-            frmMain_Renamed.Items.Add(DotNetBarManager1.Items("ID_L_Prev_History").Copy)
+            LinkBar.Items.Add(DotNetBarManager1.Items("ID_L_SelectEntity").Copy)
+            LinkBar.Items.Add(DotNetBarManager1.Items("ID_L_Box").Copy)
+            LinkBar.Items.Add(DotNetBarManager1.Items("ID_L_Polyline").Copy)
+            LinkBar.Items.Add(DotNetBarManager1.Items("ID_L_Circle").Copy)
+            LinkBar.Items.Add(DotNetBarManager1.Items("ID_L_Cloud").Copy)
+            LinkBar.Items.Add(DotNetBarManager1.Items("ID_L_Symbol").Copy)
+            LinkBar.Items.Add(DotNetBarManager1.Items("ID_L_ShowHidden").Copy)
+            LinkBar.Items.Add(DotNetBarManager1.Items("ID_L_Prev_History").Copy)
 
-            frmMain_Renamed.RecalcLayout()
+            LinkBar.RecalcLayout()
 
-            frmMain_Renamed.HideFloatingInactive = False
+            LinkBar.HideFloatingInactive = False
 
         Catch ex As Exception
             HandleError(True, ex, , "CreateLinkToolbar")
@@ -568,24 +568,24 @@ Partial Module Tools
         ' circle is 7 and 1007, and polyline is 9 and 1009. The returned strings must equal the
         ' buttons' GlobalName, or no button is checked.
         Select Case Declare_APIs.GetFLStatus(gChannel, 90)
-            Case 1006 : Return "ID_L_Box"
-            Case 1007 : Return "ID_L_Circle"
-            Case 1011 : Return "ID_L_Cloud"
-            Case 1030 : Return "ID_L_Symbol"
-            Case 1009 : Return "ID_L_Polyline"
-            Case 31 : Return "ID_R_Arc_3P"
-            Case 8 : Return "ID_R_Arc_CP"
-            Case 32 : Return "ID_R_Arc_SER"
-            Case 6 : Return "ID_R_Box"
-            Case 7 : Return "ID_R_Circle"
-            Case 11 : Return "ID_R_Cloud"
-            Case 30 : Return "ID_R_InsertSymbol"
-            Case 3 : Return "ID_R_Leader"
-            Case 5 : Return "ID_R_Line"
-            Case 9 : Return "ID_R_Pline"
-            Case 13 : Return "ID_R_Note"
-            Case 25 : Return "ID_R_Sketch"
-            Case 27 : Return "ID_R_Sticky"
+            Case DrawingMode.L_Box : Return "ID_L_Box"
+            Case DrawingMode.L_Circle : Return "ID_L_Circle"
+            Case DrawingMode.L_Cloud : Return "ID_L_Cloud"
+            Case DrawingMode.L_InsertSymbol : Return "ID_L_Symbol"
+            Case DrawingMode.L_Pline : Return "ID_L_Polyline"
+            Case DrawingMode.R_Arc_3P : Return "ID_R_Arc_3P"
+            Case DrawingMode.R_Arc_CSE : Return "ID_R_Arc_CP"
+            Case DrawingMode.R_Arc_SER : Return "ID_R_Arc_SER"
+            Case DrawingMode.R_Box : Return "ID_R_Box"
+            Case DrawingMode.R_Circle : Return "ID_R_Circle"
+            Case DrawingMode.R_Cloud : Return "ID_R_Cloud"
+            Case DrawingMode.R_InsertSymbol : Return "ID_R_InsertSymbol"
+            Case DrawingMode.R_Leader : Return "ID_R_Leader"
+            Case DrawingMode.R_Line : Return "ID_R_Line"
+            Case DrawingMode.R_Pline : Return "ID_R_Pline"
+            Case DrawingMode.R_Note : Return "ID_R_Note"
+            Case DrawingMode.R_Sketch : Return "ID_R_Sketch"
+            Case DrawingMode.R_Sticky : Return "ID_R_Sticky"
             ' Any tool not listed here gives "", which leaves every button in the option set
             ' unchecked.
             Case Else : Return ""
