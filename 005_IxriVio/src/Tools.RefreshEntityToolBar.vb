@@ -10,7 +10,7 @@ Partial Module Tools
       Dim theBar As DevComponents.DotNetBar.Bar = .Bars("RedEntity")
       Dim NumSelected As Integer
       Dim DataString As System.Text.StringBuilder = New System.Text.StringBuilder(256)
-      Dim nstr As String
+      Dim EntitySelector As String
       Dim nval As String = Nothing
       Dim nitem As DevComponents.DotNetBar.TextBoxItem
       Dim ncmb As DevComponents.DotNetBar.ComboBoxItem
@@ -34,9 +34,9 @@ Partial Module Tools
         ' Use "-1" when at least one entity is selected and an empty string otherwise. The same
         ' selector goes to every property query below, so all fields describe the same target.
         If NumSelected > 0 Then
-          nstr = "-1"
+          EntitySelector = "-1"
         Else
-          nstr = ""
+          EntitySelector = ""
         End If
 
         ' The tool state is read once and used for every visibility decision below.
@@ -44,9 +44,9 @@ Partial Module Tools
 
         ncmb = theBar.Items("ID_RE_Layer")
         ncmb.Enabled = True
-        Dim objAdded As DevComponents.Editors.ComboItem = ncmb.SelectedItem
+        Dim ThisItem As DevComponents.Editors.ComboItem = ncmb.SelectedItem
         DataString.Length = 0
-        retval = GetRedEntityProperties(gChannel, nstr, 9, DataString)
+        retval = GetRedEntityProperties(gChannel, EntitySelector, 9, DataString)
         ' -5 hides or clears the field. -6 also marks that nothing could be read. 0 clears the
         ' field. Only 1 supplies a value. Any other code is reported.
         Select Case retval
@@ -62,11 +62,11 @@ Partial Module Tools
                 nval = DataString.ToString
                 If nval <> "" Then
                   For i = 0 To ncmb.Items.Count - 1
-                    objAdded = ncmb.Items(i)
-                    If objAdded.Text = nval Then
+                    ThisItem = ncmb.Items(i)
+                    If ThisItem.Text = nval Then
                       ' If the matching item is already selected, SelectedIndex is not set again,
                       ' so no selection-changed event fires.
-                      If objAdded Is ncmb.SelectedItem Then Exit For
+                      If ThisItem Is ncmb.SelectedItem Then Exit For
                       ncmb.SelectedIndex = i
                       Exit For
                     End If
@@ -94,7 +94,7 @@ Partial Module Tools
         ' match.
         SetByLayerColor(ncmb, nval)
 
-        retval = GetRedEntityProperties(gChannel, nstr, 2, DataString)
+        retval = GetRedEntityProperties(gChannel, EntitySelector, 2, DataString)
         Select Case retval
           Case -5
             ncmb.Visible = False
@@ -114,9 +114,9 @@ Partial Module Tools
                   ncmb.SelectedIndex = -1
                 Else
                   For i = 0 To ncmb.Items.Count - 1
-                    objAdded = ncmb.Items(i)
-                    If CInt(objAdded.Tag) = num Then
-                      If objAdded Is ncmb.SelectedItem Then 'don't fire selectionchanged if the item is the same
+                    ThisItem = ncmb.Items(i)
+                    If CInt(ThisItem.Tag) = num Then
+                      If ThisItem Is ncmb.SelectedItem Then 'don't fire selectionchanged if the item is the same
                       Else
                         ncmb.SelectedIndex = i
                       End If
@@ -142,7 +142,7 @@ Partial Module Tools
 
         nitem = theBar.Items("ID_RE_TextHeight")
         nitem.Enabled = True
-        retval = GetRedEntityProperties(gChannel, nstr, 4, DataString)
+        retval = GetRedEntityProperties(gChannel, EntitySelector, 4, DataString)
         Select Case retval
           Case -5
             nitem.Visible = False
@@ -163,7 +163,7 @@ Partial Module Tools
                 End If
 
                 Select Case FLCurToolState
-                  Case 3, 13  'drawtext2, drawnote
+                  Case DrawingMode.R_Leader, DrawingMode.R_Note
                     nitem.Visible = True
                   Case Else
                     nitem.Visible = False
@@ -179,7 +179,7 @@ Partial Module Tools
         ncmb = theBar.Items("ID_RE_FontStyle")
         DataString.Length = 0
         ncmb.Enabled = True
-        retval = GetRedEntityProperties(gChannel, nstr, 5, DataString)
+        retval = GetRedEntityProperties(gChannel, EntitySelector, 5, DataString)
         Select Case retval
           Case -5
             ncmb.SelectedIndex = -1
@@ -194,9 +194,9 @@ Partial Module Tools
                 ' This parses as (nval = "") = False, so it is true only for a non-empty value.
                 If nval = "" = False Then
                   For i = 0 To ncmb.Items.Count - 1
-                    objAdded = ncmb.Items(i)
-                    If objAdded.Text = nval Then
-                      If objAdded Is ncmb.SelectedItem Then 'don't fire selectionchanged if the item is the same
+                    ThisItem = ncmb.Items(i)
+                    If ThisItem.Text = nval Then
+                      If ThisItem Is ncmb.SelectedItem Then 'don't fire selectionchanged if the item is the same
                       Else
                         ncmb.SelectedIndex = i
                       End If
@@ -211,7 +211,7 @@ Partial Module Tools
                   Exit Select
                 End If
                 Select Case FLCurToolState
-                  Case 3, 13  'drawtext2, drawnote
+                  Case DrawingMode.R_Leader, DrawingMode.R_Note
                     ncmb.Visible = True
                   Case Else
                     ncmb.Visible = False
@@ -233,7 +233,7 @@ Partial Module Tools
         ncmb.Enabled = True
         nitem.Enabled = True
 
-        retval = GetRedEntityProperties(gChannel, nstr, 6, DataString)
+        retval = GetRedEntityProperties(gChannel, EntitySelector, 6, DataString)
         Select Case retval
           Case -5
             ncmb.Visible = False
@@ -248,9 +248,9 @@ Partial Module Tools
                 nval = DataString.ToString
                 If nval <> "" Then
                   For i = 0 To ncmb.Items.Count - 1
-                    objAdded = ncmb.Items(i)
-                    If objAdded.Text = nval Then
-                      If objAdded Is ncmb.SelectedItem Then 'don't fire selectionchanged if the item is the same
+                    ThisItem = ncmb.Items(i)
+                    If ThisItem.Text = nval Then
+                      If ThisItem Is ncmb.SelectedItem Then 'don't fire selectionchanged if the item is the same
                       Else
                         ncmb.SelectedIndex = i
                       End If
@@ -269,7 +269,7 @@ Partial Module Tools
                   Select Case FLCurToolState
                     ' Tool states that show line style and scale. The same list decides line width
                     ' visibility below.
-                    Case 0, 5, 6, 7, 8, 9, 11, 25, 31, 32
+                    Case 0, DrawingMode.R_Line, DrawingMode.R_Box, DrawingMode.R_Circle, DrawingMode.R_Arc_CSE, DrawingMode.R_Pline, DrawingMode.R_Cloud, DrawingMode.R_Sketch, DrawingMode.R_Arc_3P, DrawingMode.R_Arc_SER
                       ncmb.Visible = True
                       nitem.Visible = True
                     Case Else
@@ -281,7 +281,7 @@ Partial Module Tools
                 DataString.Length = 0
                 ' Scale (property 8) is read only after line style returned 1. If it fails, the
                 ' scale text is left unchanged.
-                If GetRedEntityProperties(gChannel, nstr, 8, DataString) > 0 Then
+                If GetRedEntityProperties(gChannel, EntitySelector, 8, DataString) > 0 Then
                   nval = DataString.ToString
                   nitem.Text = nval
                 End If
@@ -297,7 +297,7 @@ Partial Module Tools
 
         ncmb = theBar.Items("ID_RE_LineWidth")
         DataString.Length = 0
-        retval = GetRedEntityProperties(gChannel, nstr, 7, DataString)
+        retval = GetRedEntityProperties(gChannel, EntitySelector, 7, DataString)
         Select Case retval
           Case -5
             ncmb.Visible = False
@@ -318,7 +318,7 @@ Partial Module Tools
                   Exit Select
                 End If
                 Select Case FLCurToolState
-                  Case 0, 5, 6, 7, 8, 9, 11, 25, 31, 32
+                  Case 0, DrawingMode.R_Line, DrawingMode.R_Box, DrawingMode.R_Circle, DrawingMode.R_Arc_CSE, DrawingMode.R_Pline, DrawingMode.R_Cloud, DrawingMode.R_Sketch, DrawingMode.R_Arc_3P, DrawingMode.R_Arc_SER
                     ncmb.Visible = True
                   Case Else
                     ncmb.Visible = False
@@ -335,7 +335,7 @@ Partial Module Tools
 
         If NumSelected > 0 Then
           DataString.Length = 0
-          retval = GetRedEntityProperties(gChannel, nstr, 11, DataString)
+          retval = GetRedEntityProperties(gChannel, EntitySelector, 11, DataString)
           Select Case retval
             Case -5
               ncmb.Enabled = False
@@ -391,7 +391,7 @@ Partial Module Tools
           End If
 
           Select Case FLCurToolState
-            Case 0, 6, 7, 9, 11 'none, reexcolor, reexpaint, reexchgclr, edit tools
+            Case 0, DrawingMode.R_Box, DrawingMode.R_Circle, DrawingMode.R_Pline, DrawingMode.R_Cloud '0 = no tool
               ncmb.Enabled = True
             Case Else
               ncmb.Enabled = False
@@ -401,7 +401,7 @@ Partial Module Tools
         ncmb = theBar.Items("ID_RE_Rotation")
         DataString.Length = 0
 
-        retval = GetRedEntityProperties(gChannel, nstr, 14, DataString)
+        retval = GetRedEntityProperties(gChannel, EntitySelector, 14, DataString)
         Select Case retval
           Case -5
             ncmb.Visible = False
@@ -427,7 +427,7 @@ Partial Module Tools
                 End If
 
                 Select Case FLCurToolState
-                  Case 3, 13  'drawtext2, drawnote
+                  Case DrawingMode.R_Leader, DrawingMode.R_Note
                     ' With text tools the rotation can be typed. With tool state 30 it is limited
                     ' to the list.
                     ncmb.DropDownStyle = ComboBoxStyle.DropDown
@@ -521,9 +521,9 @@ Partial Module Tools
 
     If gVars.RedlineEditIsOn = False Then Exit Sub
     DebugOutput("in FillLineWidthCombo")
-    Dim index As Integer
+    Dim PropResult As Integer
     Dim value As Single
-    Dim cPixels As Single
+    Dim UnitsPerPixel As Single
     Dim uppLeftX As Double
     Dim uppLeftY As Double
     Dim lowRightX As Double
@@ -540,12 +540,12 @@ Partial Module Tools
 
       GetWindowCoords(gChannel, uppLeftX, uppLeftY, lowRightX, lowRightY)
 
-      cPixels = Math.Abs(lowRightX - uppLeftX)
-      DebugOutput("UnitsPerPixel: " & cPixels)
+      UnitsPerPixel = Math.Abs(lowRightX - uppLeftX)
+      DebugOutput("UnitsPerPixel: " & UnitsPerPixel)
       ' For a zero-width view, return before Clear, so the existing list is kept.
-      If cPixels = 0 Then Exit Sub
+      If UnitsPerPixel = 0 Then Exit Sub
       maxWidth = FL_Wind_Collection.WindowWidth(gChannel)
-      cPixels = cPixels / maxWidth
+      UnitsPerPixel = UnitsPerPixel / maxWidth
 
 
       cmb.Items.Clear()
@@ -562,7 +562,7 @@ Partial Module Tools
       numTicks = 2
       While Not (numTicks > 10)
 
-        value = cPixels * (numTicks * 1.15)
+        value = UnitsPerPixel * (numTicks * 1.15)
 
         value = Math.Round(value, 4)
         dstr = Trim(CStr(value))
@@ -584,8 +584,8 @@ Partial Module Tools
       End While
 
       If RefreshNow Then
-        index = GetRedEntityProperties(gChannel, "", 7, DataString)
-        If index > 0 Then
+        PropResult = GetRedEntityProperties(gChannel, "", 7, DataString)
+        If PropResult > 0 Then
           ' The current width is cut to 5 characters. If the query does not return a positive
           ' value, "0.000" is shown instead.
           cmb.ComboBoxEx.Text = Left(DataString.ToString, 5)
