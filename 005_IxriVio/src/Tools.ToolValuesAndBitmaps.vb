@@ -9,7 +9,6 @@ Partial Module Tools
 
     Public Sub ComboToolValueChanged(ByVal Tool As DevComponents.DotNetBar.ComboBoxItem)
 
-        Dim Thickness As Integer
         Dim j As Integer
         Dim StrValue As String
         Dim NumSelEntities As Integer
@@ -282,16 +281,15 @@ Partial Module Tools
                         StrValue = Tool.SelectedIndex.ToString
                         SetRedEntityProperties(gChannel, "-1", 11, StrValue, 2)
                     Else
-                        Thickness = Tool.SelectedIndex
-                        Select Case Thickness
+                        Select Case Tool.SelectedIndex
                             Case 0
-                                SendFLCommand(gChannel, 393, 0)
+                                SendFLCommand(gChannel, eFL_Cmd.AUTO_FILL_OFF, 0)
                             Case 1
-                                SendFLCommand(gChannel, 392, 0)
-                                SendFLCommand(gChannel, 205, 0)
+                                SendFLCommand(gChannel, eFL_Cmd.AUTO_FILL, 0)
+                                SendFLCommand(gChannel, eFL_Cmd.SOLID_FILL_ON, 0)
                             Case 2
-                                SendFLCommand(gChannel, 392, 0)
-                                SendFLCommand(gChannel, 207, 0)
+                                SendFLCommand(gChannel, eFL_Cmd.AUTO_FILL, 0)
+                                SendFLCommand(gChannel, eFL_Cmd.TOGGLE_FILL_ON, 0)
                         End Select
                     End If
 
