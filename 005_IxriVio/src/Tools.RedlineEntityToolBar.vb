@@ -120,7 +120,7 @@ Partial Module Tools
         Dim item As List_Item
         Dim csi As ControlContainerItem
         Dim cboBG As ComboBoxEx
-        Dim x As Integer
+        Dim MaxTextWidth As Integer
         Dim history As String
         Dim sz As Size
         Dim textWid As Integer
@@ -187,13 +187,13 @@ Partial Module Tools
                             name = Path.GetFileName(filename.ToString)
                             sz = TextMeasurer.MeasureString(name, LinkHistoryLB.Font)
                             textWid = CInt(sz.Width)
-                            ' x starts at 0 and keeps the widest name in pixels.
-                            If textWid > x Then x = textWid
+                            ' MaxTextWidth starts at 0 and keeps the widest name in pixels.
+                            If textWid > MaxTextWidth Then MaxTextWidth = textWid
                         End If
 
                         ' The buffer is reused, so it is emptied before each call fills it.
                         filename.Length = 0
-                        channel = LinkHistoryGetNext(gChannel, filename, 256)
+                        channel = LinkHistoryGetNext(gChannel, filename, MAX_COUNT)
 
                     Loop
 
@@ -202,7 +202,7 @@ Partial Module Tools
                     If LinkHistoryLB.Items.Count > 0 Then
                         LinkHistoryLB.IntegralHeight = True
                         LinkHistoryLB.Height = 10 + (LinkHistoryLB.Items.Count * LinkHistoryLB.ItemHeight)
-                        LinkHistoryLB.Width = x + 5
+                        LinkHistoryLB.Width = MaxTextWidth + 5
                     End If
 
                 Case "ID_BackgroundColor"
@@ -305,32 +305,32 @@ Partial Module Tools
     End Sub
 
     Public Sub FillFontStyleWithBaseFonts(ByVal Ctool As ComboBoxItem)
-        Dim CommandFontList As ListBox
-        Dim commandnamesstring As String
+        Dim SortedFontNames As ListBox
+        Dim FontName As String
         Dim fnt As FontFamily
-        Dim Font As DevComponents.Editors.ComboItem
+        Dim FontItem As DevComponents.Editors.ComboItem
         Dim x As Integer
 
         Try
             ' The list box is used only to sort the family names alphabetically before they are
             ' copied into the combo.
-            CommandFontList = New ListBox
-            CommandFontList.Sorted = True
+            SortedFontNames = New ListBox
+            SortedFontNames.Sorted = True
 
             'Fill list
             For Each fnt In FontFamily.Families
-                CommandFontList.Items.Add(fnt.Name)
+                SortedFontNames.Items.Add(fnt.Name)
             Next
 
             'Fill combo
             Ctool.Items.Clear()
-            For x = 0 To CommandFontList.Items.Count - 1
-                Font = New DevComponents.Editors.ComboItem
-                commandnamesstring = CommandFontList.Items.Item(x).ToString()
-                Font.Text = commandnamesstring
+            For x = 0 To SortedFontNames.Items.Count - 1
+                FontItem = New DevComponents.Editors.ComboItem
+                FontName = SortedFontNames.Items.Item(x).ToString()
+                FontItem.Text = FontName
                 ' Each font gets a Tag of 1, which marks it as a basic Windows font.
-                Font.Tag = 1 '(flag for basic windows font)
-                Ctool.Items.Add(Font)
+                FontItem.Tag = 1 '(flag for basic windows font)
+                Ctool.Items.Add(FontItem)
             Next
 
         Catch ex As Exception
@@ -385,13 +385,13 @@ Partial Module Tools
 
                     ElseIf intColor > 8 And intColor < 256 Then
                         'get the basic colors
-                        Dim colorname2 As StringBuilder = New StringBuilder(20)
+                        Dim RGBStr As StringBuilder = New StringBuilder(20)
                         ' colorname is cleared before it is reused as an output buffer.
                         colorname.Length = 0
-                        GetColorInfo2(intColor, colorname2, colorname)
+                        GetColorInfo2(intColor, RGBStr, colorname)
 
                         'Add the image to the combo
-                        thisItem.Image = GetColorBitmap(intColor, colorname2.ToString)
+                        thisItem.Image = GetColorBitmap(intColor, RGBStr.ToString)
 
                     End If
                     Exit For
