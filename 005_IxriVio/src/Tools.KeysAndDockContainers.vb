@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.IO
 Imports DevComponents.DotNetBar
 Imports DevComponents.DotNetBar.Rendering
-Imports PictureDBLib
+Imports PictureDBLibrary
 
 Partial Friend Module Tools
 
