@@ -224,7 +224,7 @@ Partial Module Tools
             For i = 1 To rv
                 FontStyleName = d.ToString
                 cbItem = New DevComponents.Editors.ComboItem
-                cbItem.Text = FontStyleName.ToString
+                cbItem.Text = FontStyleName
                 cbItem.Tag = 0
                 ' Names go in order after "<default>". With rv = 3 they land at indexes 1 to 3.
                 cbFontStyle.Items.Insert(i, cbItem)
