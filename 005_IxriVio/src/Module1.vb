@@ -162,7 +162,7 @@ Partial Module Module1
                 End If
             Case Keys.T
                 If e.Control Then
-                    Declare_APIs.SendFLCommand(gChannel, 53, 0)
+                    Declare_APIs.SendFLCommand(gChannel, eFL_Cmd.VIRTALL, 0)
                 End If
             Case Keys.V
                 If e.Control Then
@@ -170,9 +170,9 @@ Partial Module Module1
                 End If
             Case Keys.F
                 If e.Control Then
-                    Dim status As Integer = Declare_APIs.GetFLStatus(gChannel, 98)
+                    Dim status As Integer = Declare_APIs.GetFLStatus(gChannel, eFL_Stat.DB_CONNECTED)
                     If status = 1 Or status = 2 Then
-                        Declare_APIs.SendFLCommand(gChannel, 725, 0)
+                        Declare_APIs.SendFLCommand(gChannel, eFL_Cmd.FI_INTRP_PICK_MODE, 0)
                     End If
                 End If
             Case Keys.P
