@@ -536,7 +536,7 @@ Partial Module Module1
             ' Command 211 is sent only when both tests pass, so clicking with nothing selected
             ' does nothing.
             If GetNumSelectedEntities(gChannel) > 0 AndAlso GetFLStatus(gChannel, 89) = 1 Then 'An entity is selected and it is a block
-                SendFLCommand(gChannel, 211, 0)
+                SendFLCommand(gChannel, eFL_Cmd.RL_CREATE_SYMBOL, 0)
             End If
         Catch ex As Exception
             ' The error is reported and swallowed, so a failed click never reaches the menu's
