@@ -27,14 +27,14 @@ Partial Module Module1
 
     Public Sub PrintListOfDrawings(Optional ByVal ThisChannel As Integer = 0, Optional ByVal ListOfFiles() As String = Nothing)
 
-        Dim du As Integer
+        Dim ErrorStep As Integer
 
         Dim i As Integer
         Try
             DebugOutput("in PrintListOfDrawings")
-            ' du records how far the routine got, so the error report in the Catch block can
+            ' ErrorStep records how far the routine got, so the error report in the Catch block can
             ' show the failing step.
-            du = 1
+            ErrorStep = 1
 
             If DemoHasPrinted = True Then
                 MsgBox("This demo will only print once per session!", vbOKOnly + vbExclamation, "Demo Limitation")
@@ -47,7 +47,7 @@ Partial Module Module1
             ' requests can fill gListOfFiles while this list prints.
             If ListOfFiles Is Nothing Then ListOfFiles = gListOfFiles
             ReDim gListOfFiles(0)
-            du = 2
+            ErrorStep = 2
 
             DebugOutput("PrintListOfDrawings: ThisChannel = " & ThisChannel)
 
@@ -58,14 +58,14 @@ Partial Module Module1
 
             DebugOutput("PrintListOfDrawings: Print window not yet open.")
 
-            du = 3
+            ErrorStep = 3
             ' Zero means no print window exists yet, so one is opened here and the event
             ' callback is attached to it.
             If ThisChannel = 0 Then
                 If FL_Wind_Collection.OpenPrintWindow = True Then
                     ThisChannel = FL_Wind_Collection.PrintChannel
                     SetEventCallBackEx(ThisChannel, FLEVENT_Delegate)
-                    du = 4
+                    ErrorStep = 4
                     DebugOutput("PrintListOfDrawings: after open window - ThisChannel=" & ThisChannel)
 
                     If ThisChannel = 0 Then
@@ -77,7 +77,7 @@ Partial Module Module1
                     End If
                 Else
                     Dim ErrMessage As String
-                    du = 5
+                    ErrorStep = 5
                     ErrMessage = "Cannot open a channel for printing!"
                     ' Code 10 is the user-count error, which OpenGalriNexWindow also reports
                     ' as an exhausted user count.
@@ -88,7 +88,7 @@ Partial Module Module1
                     End If
                     HandleError(True, Nothing, ErrMessage, "PrintListOfDrawings")
                     If gVars.ShutDownAfterPrinting = True Then
-                        du = 6
+                        ErrorStep = 6
                         FL_Wind_Collection = Nothing
                         CloseApplication()
                     Else
@@ -101,8 +101,8 @@ Partial Module Module1
             'OK, it's open.  Set the event callback
             DebugOutput("before SetEventCallBackEx")
 
-            du = 7
-            du = 8
+            ErrorStep = 7
+            ErrorStep = 8
             ' Group files (.flg, compared case-insensitively) are printed through GroupsObj,
             ' which receives the channel and the file itself; every other file goes straight
             ' to PrintFile.
@@ -118,7 +118,7 @@ Partial Module Module1
                 PrintFile(ThisChannel, ListOfFiles(1), UsePrintDialog)
             End If
 
-            du = 9
+            ErrorStep = 9
 
             For i = 2 To UBound(ListOfFiles)
                 If LCase(IO.Path.GetExtension(ListOfFiles(i))) = ".flg" Then
@@ -130,12 +130,12 @@ Partial Module Module1
                 End If
             Next
 
-            du = 10
+            ErrorStep = 10
         Catch ex As Exception
             ' Clears the queue flag set at the start of this routine so a failure does not
             ' leave incoming print jobs queued.
             gVars.QueueIncomingPrintJobs = False
-            HandleError(True, ex, "", "PrintListOfDrawings: errorLocation=" & du & ", UBound(ListOfFiles)=" & UBound(ListOfFiles) & ", i=" & i)
+            HandleError(True, ex, "", "PrintListOfDrawings: errorLocation=" & ErrorStep & ", UBound(ListOfFiles)=" & UBound(ListOfFiles) & ", i=" & i)
             If gVars.ShutDownAfterPrinting = True Then
                 CloseApplication()
             End If
@@ -548,7 +548,7 @@ Partial Module Module1
     Public Function OpenGalriNexWindow(Optional ByVal IsCompare As Boolean = False) As Integer
         Dim ErrorCode As Integer
         Dim Result As Integer
-        Dim PrintDistance As Integer
+        Dim ConfigFlag As Integer
 
         Try
 
@@ -623,7 +623,7 @@ Partial Module Module1
             ' windows reuse the color of the first one.
             If gVars.BGColor.IsEmpty = True Then
                 Dim sb As System.Text.StringBuilder = New System.Text.StringBuilder(40)
-                GetFLConfig(gChannel, 64, PrintDistance, sb)
+                GetFLConfig(gChannel, 64, ConfigFlag, sb)
                 gVars.BGColor = ColorFromRGBString(sb.ToString)
             End If
 
@@ -631,7 +631,7 @@ Partial Module Module1
             SetCursors(Result)
 
 
-            If gVars.UseScrollBars = -1 Then gVars.UseScrollBars = GetFLStatus(gChannel, 3)
+            If gVars.UseScrollBars = -1 Then gVars.UseScrollBars = GetFLStatus(gChannel, STATUSTYPE.SCROLLBARS_ON)
             SetFLUseScrollBars(gVars.UseScrollBars)
 
 
@@ -647,15 +647,15 @@ Partial Module Module1
             SetFLConfig(gChannel, 38, 1, "")            'You have to call this as a separate call
 
             If gVars.LinkViewIsOn = True Then
-                SendFLCommand(gChannel, 110, 0)
+                SendFLCommand(gChannel, eFL_Cmd.LL_REVIEW, 0)
             Else
-                SendFLCommand(gChannel, 162, 0)
+                SendFLCommand(gChannel, eFL_Cmd.LL_QUIT, 0)
             End If
 
             If gVars.RedlineViewIsOn = True Then
-                SendFLCommand(gChannel, 92, 0)
+                SendFLCommand(gChannel, eFL_Cmd.RL_REVIEW, 0)
             Else
-                SendFLCommand(gChannel, 161, 0)
+                SendFLCommand(gChannel, eFL_Cmd.RL_QUIT, 0)
             End If
 
 
