@@ -296,7 +296,7 @@ Partial Module Module1
         Dim NewBGColor As Color
         Dim CurrentBGColor As Color
         Dim strExt As String
-        Dim returnBufferSize As Integer
+        Dim ConfigFlag As Integer
 
 
         Try
@@ -308,7 +308,7 @@ Partial Module Module1
             End If
 
             'get the current bgcolor
-            GetFLConfig(ThisChannel, 64, returnBufferSize, strBuffer)
+            GetFLConfig(ThisChannel, 64, ConfigFlag, strBuffer)
             CurrentBGColor = ColorFromRGBString(strBuffer.ToString)
 
             'set the default bgcolor from options
@@ -334,7 +334,7 @@ Partial Module Module1
                 ' Written as "R,G,B", for example "255,128,0", which is the form
                 ' ColorFromRGBString reads back.
                 SetFLConfig(ThisChannel, 64, 0, NewBGColor.R.ToString & "," & NewBGColor.G.ToString & "," & NewBGColor.B.ToString)
-                If DoRepaint Then SendFLCommand(ThisChannel, 103, 0)
+                If DoRepaint Then SendFLCommand(ThisChannel, eFL_Cmd.VIRTREGEN, 0)
             End If
 
         Catch ex As Exception
