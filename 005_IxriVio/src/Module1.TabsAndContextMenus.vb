@@ -69,98 +69,98 @@ Partial Module Module1
             ' default to True
             FTypeInfo.CanView = True
             FTypeInfo.CanConvert = True
-            Dim Ucode As Integer = 0
+            Dim FileKind As Integer = 0
             Select Case TypeIndex
                 Case 1
                     FTypeInfo.DisplayString = "AutoCAD Drawing File"
-                    Ucode = 1
+                    FileKind = 1
                 Case 2
                     FTypeInfo.DisplayString = "Microstation Drawing File"
-                    Ucode = 1
+                    FileKind = 1
                 Case 3
                     FTypeInfo.DisplayString = "Cadkey Drawing File"
-                    Ucode = 1
+                    FileKind = 1
                 Case 4
                     FTypeInfo.DisplayString = "ME10/30 Drawing File"
-                    Ucode = 1
+                    FileKind = 1
                 Case 5
                     FTypeInfo.DisplayString = "Autodesk DXF File"
-                    Ucode = 1
+                    FileKind = 1
                 Case 6
                     FTypeInfo.DisplayString = "AutoCAD Slide File"
-                    Ucode = 1
+                    FileKind = 1
                 Case 7
                     FTypeInfo.DisplayString = "AutoCAD Drawing Web Format"
-                    Ucode = 1
+                    FileKind = 1
                 Case 8
                     FTypeInfo.DisplayString = "HPGL Plot File"
-                    Ucode = 1
+                    FileKind = 1
                 Case 9
                     FTypeInfo.DisplayString = "Computer Graphics Metafile"
-                    Ucode = 1
+                    FileKind = 1
                 Case 10
                     FTypeInfo.DisplayString = "MTF File"
-                    Ucode = 1
+                    FileKind = 1
                 Case 11
                     FTypeInfo.DisplayString = "TIFF Black & White Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case 12
                     FTypeInfo.DisplayString = "CALS-Group4 Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case 13
                     FTypeInfo.DisplayString = "Intergraph Raster File"
-                    Ucode = 2
+                    FileKind = 2
                 Case 14
                     FTypeInfo.DisplayString = "GTX Raster Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case 15
                     FTypeInfo.DisplayString = "Windows Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case 16
                     FTypeInfo.DisplayString = "Compuserve GIF File"
-                    Ucode = 2
+                    FileKind = 2
                 Case 17
                     FTypeInfo.DisplayString = "PCX Color Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case 18
                     FTypeInfo.DisplayString = "JPEG Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case 19
                     FTypeInfo.DisplayString = "GalriNex Redline File"
-                    Ucode = 0
+                    FileKind = 0
                 Case 20
                     FTypeInfo.DisplayString = "GalriNex LINK File"
-                    Ucode = 0
+                    FileKind = 0
                 Case 21
                     FTypeInfo.DisplayString = "DXF Binary File"
-                    Ucode = 0
+                    FileKind = 0
                 Case 22
                     FTypeInfo.DisplayString = "Image Systems RLC Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case 23
                     FTypeInfo.DisplayString = "PCX Black & White Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case 24
                     FTypeInfo.DisplayString = "TIFF Color Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case 25
                     FTypeInfo.DisplayString = "Targa Image file"
-                    Ucode = 2
+                    FileKind = 2
                 Case 26
                     FTypeInfo.DisplayString = "Windows Metafile"
-                    Ucode = 1
+                    FileKind = 1
                 Case 27
                     FTypeInfo.DisplayString = "PNG Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case 28
                     FTypeInfo.DisplayString = "Inventor Drawing File"
-                    Ucode = 1
+                    FileKind = 1
                 Case 29
                     FTypeInfo.DisplayString = "SolidWorks Drawing File"
-                    Ucode = 1
+                    FileKind = 1
                 Case 30
                     FTypeInfo.DisplayString = "Jedmics C4 Bitmap"
-                    Ucode = 2
+                    FileKind = 2
                 Case Else
 
                     ' Unknown index: the label comes from the extension, e.g. "plan.abc" gives
@@ -171,14 +171,14 @@ Partial Module Module1
                         strExt = Right(strExt, Len(strExt) - 1)
                     End If
 
-                    Ucode = 0
+                    FileKind = 0
                     FTypeInfo.DisplayString = UCase(strExt) & " File"
             End Select
 
-            ' Ucode 1 marks vector and 2 marks raster. Any other value leaves both flags False and
+            ' FileKind 1 marks vector and 2 marks raster. Any other value leaves both flags False and
             ' also clears the CanView and CanConvert defaults set above, so types 19, 20, 21 and
             ' unknown types are neither viewable nor convertible.
-            Select Case Ucode
+            Select Case FileKind
                 Case 1
                     FTypeInfo.IsRaster = False
                     FTypeInfo.IsVector = True
@@ -839,8 +839,8 @@ Partial Module Module1
                 Next
 
 
-                ' delete the selected entities
-                Result = SendFLCommand(gChannel, 103, 0)
+                ' Redraw the view once, after all the entities above are deleted.
+                Result = SendFLCommand(gChannel, eFL_Cmd.VIRTREGEN, 0)
 
 
             End If
