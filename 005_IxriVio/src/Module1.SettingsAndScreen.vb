@@ -97,14 +97,14 @@ Partial Module Module1
 
                 ' Status 3 is compared directly with UseScrollBars (1 or 0). A command is sent
                 ' only on a mismatch, so windows already in the wanted state are left alone.
-                thisFLStatus = GetFLStatus(thisChannel, 3)
+                thisFLStatus = GetFLStatus(thisChannel, STATUSTYPE.SCROLLBARS_ON)
 
                 If UseScrollBars <> thisFLStatus Then
                     'There is a mismatch so send the appropriate command to change it
                     If UseScrollBars = 1 Then 'wants scrollbars
-                        Call SendFLCommand(thisChannel, 125, 0)
+                        Call SendFLCommand(thisChannel, CMND.SCROLLBARS_ON, 0)
                     Else
-                        Call SendFLCommand(thisChannel, 169, 0)
+                        Call SendFLCommand(thisChannel, CMND.SCROLLBARS_OFF, 0)
                     End If
                 End If
 
@@ -374,7 +374,7 @@ Partial Module Module1
             ' Default LinkEditOn is OFF
             If FLUser.ReadInt("LinkEditOn", 0) = 1 Then
                 If Not gVars.LinkViewIsOn Then
-                    Call SendFLCommand(gChannel, 110, 0) 'Make sure link button is checked in GalriNex
+                    Call SendFLCommand(gChannel, eFL_Cmd.LL_REVIEW, 0) 'Make sure link button is checked in GalriNex
                 End If
                 gVars.LinkViewIsOn = True
                 gVars.LinkEditIsOn = True
@@ -409,7 +409,7 @@ Partial Module Module1
             ' Default RedlineEditOn is OFF
             If FLUser.ReadInt("RedlineEditOn", 0) = 1 Then
                 If Not gVars.RedlineViewIsOn Then
-                    Call SendFLCommand(gChannel, 92, 0) 'Make sure redline button is checked in GalriNex
+                    Call SendFLCommand(gChannel, eFL_Cmd.RL_REVIEW, 0) 'Make sure redline button is checked in GalriNex
                 End If
                 gVars.RedlineViewIsOn = True
                 gVars.RedlineEditIsOn = True
@@ -505,12 +505,12 @@ Partial Module Module1
             End If
 
             gVars.DefaultThemeTint = Color.FromArgb(0, 72, 137)
-            Dim ThemeTintStr As String
+            Dim ColorStr As String
             ' The default string gives the same colour as DefaultThemeTint. An explicitly empty
             ' value leaves ThemeTint as it was.
-            ThemeTintStr = FLUser.ReadString("ThemeTint", "0,72,137")
-            If ThemeTintStr <> "" Then
-                gVars.ThemeTint = ColorFromRGBString(ThemeTintStr)
+            ColorStr = FLUser.ReadString("ThemeTint", "0,72,137")
+            If ColorStr <> "" Then
+                gVars.ThemeTint = ColorFromRGBString(ColorStr)
             End If
 
 
@@ -521,14 +521,14 @@ Partial Module Module1
             gVars.OverLookReticleStyle = FLUser.ReadInt("OverLookReticleStyle", 1)
 
             ' The OverLook colours change only when a non-empty value is stored.
-            ThemeTintStr = FLUser.ReadString("OverLookHighlightColor", "")
-            If ThemeTintStr <> "" Then
-                gVars.OverLookHighlightColor = ColorFromRGBString(ThemeTintStr)
+            ColorStr = FLUser.ReadString("OverLookHighlightColor", "")
+            If ColorStr <> "" Then
+                gVars.OverLookHighlightColor = ColorFromRGBString(ColorStr)
             End If
 
-            ThemeTintStr = FLUser.ReadString("OverLookBorderColor", "")
-            If ThemeTintStr <> "" Then
-                gVars.OverLookBorderColor = ColorFromRGBString(ThemeTintStr)
+            ColorStr = FLUser.ReadString("OverLookBorderColor", "")
+            If ColorStr <> "" Then
+                gVars.OverLookBorderColor = ColorFromRGBString(ColorStr)
             End If
 
             gVars.ActiveTabName = FLUser.ReadString("LastActiveTab", "")
@@ -632,7 +632,7 @@ Partial Module Module1
 
         Try
             'check to see if the file has a spatial layout.
-            FLStatus = GetFLStatus(gChannel, 98)
+            FLStatus = GetFLStatus(gChannel, eFL_Stat.DB_DWG_FILE_TYPE)
 
             Select Case FLStatus
                 ' Only status values 1, 28 and 29 are treated as having named layouts.
@@ -641,8 +641,8 @@ Partial Module Module1
                     LayoutName = FLCurrentSheet.ToString()
                 Case Else
                     'check to see if the file is multi-page
-                    If GetFLStatus(gChannel, 86) > 1 Then
-                        CurrentRasterPage = GetFLStatus(gChannel, 58)
+                    If GetFLStatus(gChannel, eFL_Stat.DB_FILE_PAGE_COUNT) > 1 Then
+                        CurrentRasterPage = GetFLStatus(gChannel, eFL_Stat.DB_FILE_PNUM)
                         LayoutName = CurrentRasterPage.ToString()
                     Else
                         'no layouts or pages, report nothing
