@@ -384,15 +384,15 @@ Partial Module Module1
             'Arevision merge redline edit, redline view and image tabs in to one redline entities
             'if neither the edit or view ribbon bar for redline entities is visible/never, then don't display it...
             'note that overrides condition of redline on.
-            Dim ribbonBar As DevComponents.DotNetBar.DockContainerItem = CType(frmMain.DotNetBarManager1.GetItem("tbRedlineEntities"), DevComponents.DotNetBar.DockContainerItem)
+            Dim RedlineEntitiesItem As DevComponents.DotNetBar.DockContainerItem = CType(frmMain.DotNetBarManager1.GetItem("tbRedlineEntities"), DevComponents.DotNetBar.DockContainerItem)
             ' The stored mode follows the dock item's visibility. If the item is visible, a Never
             ' setting is raised to RedlineEditOnly when redline edit is on, or to RedlineOn when
             ' only view is on. Other settings are left alone. If the item is hidden, edit on
             ' forces Never, and view on turns RedlineOn into Never but keeps RedlineEditOnly. Edit
             ' is checked before view. With neither on, or with no item found, the setting is saved
             ' unchanged.
-            If ribbonBar IsNot Nothing Then
-                If ribbonBar.Visible Then
+            If RedlineEntitiesItem IsNot Nothing Then
+                If RedlineEntitiesItem.Visible Then
                     If gVars.RedlineEditIsOn Then
                         If gVars.UseRedlineEntitiesTab = Module1.USE_TAB.Never Then
                             gVars.UseRedlineEntitiesTab = Module1.USE_TAB.RedlineEditOnly
