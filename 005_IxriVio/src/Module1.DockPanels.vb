@@ -696,10 +696,10 @@ Partial Module Module1
                 If MyDockContainerItem Is Nothing Then
                     Return False
                 Else
-                    Dim MysThisBar As Bar = frmMain.DotNetBarManager1.GetItemBar(MyDockContainerItem)
-                    If MysThisBar Is Nothing = False Then
-                        If MysThisBar.Visible = True Then
-                            If MysThisBar.Name = TabName Then
+                    Dim ThisBar As Bar = frmMain.DotNetBarManager1.GetItemBar(MyDockContainerItem)
+                    If ThisBar Is Nothing = False Then
+                        If ThisBar.Visible = True Then
+                            If ThisBar.Name = TabName Then
                                 Return True
                             End If
                         End If
