@@ -31,7 +31,7 @@ Partial Module Module1
         Try
             Dim FileName As New StringBuilder(512)
             Dim FLStatus As Integer
-            Dim KW() As String
+            Dim DroppedFiles() As String
             Dim x As Integer
             Dim NumFiles As Integer
 
@@ -90,19 +90,19 @@ Partial Module Module1
                         If NumFiles = 1 Then
                             ViewFile(FileName.ToString, VT.VT_LoadFileorLink, NEW_WINDOW.NW_Decide, "")
                         Else
-                            ' ReDim KW(NumFiles) gives indexes 0 to NumFiles; slot 0 stays empty
-                            ' and the names go in 1 to NumFiles, matching the 1-based arrays used
-                            ' elsewhere in this module. Example: three dropped files fill KW(1) to
-                            ' KW(3).
-                            ReDim KW(NumFiles)
+                            ' ReDim DroppedFiles(NumFiles) gives indexes 0 to NumFiles; slot 0
+                            ' stays empty and the names go in 1 to NumFiles, matching the 1-based
+                            ' arrays used elsewhere in this module. Example: three dropped files
+                            ' fill DroppedFiles(1) to DroppedFiles(3).
+                            ReDim DroppedFiles(NumFiles)
                             For x = 1 To NumFiles
-                                KW(x) = FileName.ToString
+                                DroppedFiles(x) = FileName.ToString
                                 ' Cleared so the buffer holds only what GetNextDroppedFile writes
                                 ' next.
                                 FileName.Length = 0
                                 GetNextDroppedFile(ChannelNo, FileName)
                             Next
-                            ViewFile(KW, VT.VT_LoadFileorLink)
+                            ViewFile(DroppedFiles, VT.VT_LoadFileorLink)
                         End If
                     End If
                 Case 14 'LinkClick with NewFLFormatDlg value
@@ -362,7 +362,7 @@ Partial Module Module1
             If MsgWindow IsNot Nothing Then
                 ' This message id must match the one ProcessNextEvent posts. Without MsgWindow the
                 ' event stays queued until a later post drains it.
-                PostMessage(MsgWindow.Handle, 15564, IntPtr.Zero, IntPtr.Zero)
+                PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.FL_ProcessNextEventQueue, IntPtr.Zero, IntPtr.Zero)
             Else
                 DebugOutput("FL_EventCallBack: msgwindow is nothing")
             End If
@@ -385,7 +385,7 @@ Partial Module Module1
                 If FLE IsNot Nothing Then
                     FL_Event_Handler(FLE.Channel, FLE.EventNo, FLE.DataPtr)
                     If MsgWindow IsNot Nothing Then
-                        PostMessage(MsgWindow.Handle, 15564, IntPtr.Zero, IntPtr.Zero)
+                        PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.FL_ProcessNextEventQueue, IntPtr.Zero, IntPtr.Zero)
                     End If
                 End If
             End If
