@@ -518,7 +518,7 @@ Partial Module Module1
             If (PrevInstHandle <> IntPtr.Zero) Then
                 ' SendMessage blocks until the other window answers. A reply of 1 marks this
                 ' process as in standby, before the caller decides what to do.
-                If (SendMessage(PrevInstHandle, 15563, IntPtr.Zero, IntPtr.Zero) = 1) Then
+                If (SendMessage(PrevInstHandle, MessageWindowClass.MSG_TYPE.IsFLInStandbyMode, IntPtr.Zero, IntPtr.Zero) = 1) Then
                     gVars.InStandbyMode = True
                 End If
             End If
@@ -635,9 +635,9 @@ Partial Module Module1
             If CmdLine <> "" Then
                 ATOM = GlobalAddAtom(CmdLine)
                 DebugOutput("PostMessage to " & PrevInstHandle.ToString)
-                PostMessage(PrevInstHandle, 55555, New System.IntPtr(ATOM), IntPtr.Zero)
+                PostMessage(PrevInstHandle, MessageWindowClass.MSG_TYPE.NEW_COMMANDLINE, New System.IntPtr(ATOM), IntPtr.Zero)
             Else
-                PostMessage(PrevInstHandle, 55555, IntPtr.Zero, IntPtr.Zero)
+                PostMessage(PrevInstHandle, MessageWindowClass.MSG_TYPE.NEW_COMMANDLINE, IntPtr.Zero, IntPtr.Zero)
             End If
 
             CloseApplication()
