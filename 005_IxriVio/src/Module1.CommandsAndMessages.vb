@@ -440,7 +440,7 @@ Partial Module Module1
 
                 Case MessageWindowClass.MSG_TYPE.FL_BitMap_Task_Completed
                     Dim i As Integer
-                    i = CType(wParam, IntPtr).ToInt32
+                    i = wParam.ToInt32
                     DebugOutput("Bitmap_Task_Completed, Indx: " & i)
                     ' wParam is the catalog task index. The preview is rebuilt only when that
                     ' task's folder is the one being shown. Otherwise the user is told and the
@@ -458,7 +458,7 @@ Partial Module Module1
                     End If
                 Case MessageWindowClass.MSG_TYPE.FL_BitMap_Task_Aborted
                     Dim i As Integer
-                    i = CType(wParam, IntPtr).ToInt32
+                    i = wParam.ToInt32
                     DebugOutput("**** Bitmap_Task_Aborted, Indx: " & i)
                     If PreviewObj.CurrentFolder = PreviewObj.CatalogTaskFolder(i) Then
                         Dim AllfilesInFolder As String()
@@ -473,7 +473,7 @@ Partial Module Module1
                     End If
                 Case MessageWindowClass.MSG_TYPE.FL_BitMap_Task_Update
                     Dim i As Integer
-                    i = CType(wParam, IntPtr).ToInt32
+                    i = wParam.ToInt32
                     DebugOutput("Bitmap_Task_Update, Indx: " & i)
                     If PreviewObj.CurrentFolder = PreviewObj.CatalogTaskFolder(i) Then
                         ' lParam carries the progress value for task i.
@@ -493,7 +493,7 @@ Partial Module Module1
                     End If
                 Case MessageWindowClass.MSG_TYPE.FL_Send_Catalog_Task_Window
                     Dim i As Integer
-                    i = CType(wParam, IntPtr).ToInt32
+                    i = wParam.ToInt32
                     DebugOutput("Bitmap_Task_Handle, Indx:" & i)
                     ' This handle is stored so that later progress messages for task i can post
                     ' back to the task's window.
@@ -504,7 +504,7 @@ Partial Module Module1
                         SplashFrm = Nothing
                         If Not frmMain Is Nothing Then BringWindowToFront()
                     Catch
-                        'SCR 11723, if there is an exception, then don't do anything
+                        ' Ignore any exception here.
                     End Try
 
                 Case MessageWindowClass.MSG_TYPE.FL_ProcessNextEventQueue
