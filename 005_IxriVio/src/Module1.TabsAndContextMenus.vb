@@ -175,9 +175,9 @@ Partial Module Module1
                     FTypeInfo.DisplayString = UCase(strExt) & " File"
             End Select
 
-            ' FileKind 1 marks vector and 2 marks raster. Any other value leaves both flags False and
-            ' also clears the CanView and CanConvert defaults set above, so types 19, 20, 21 and
-            ' unknown types are neither viewable nor convertible.
+            ' FileKind 1 marks vector and 2 marks raster. Any other value leaves both flags False
+            ' and also clears the CanView and CanConvert defaults set above, so types 19, 20, 21
+            ' and unknown types are neither viewable nor convertible.
             Select Case FileKind
                 Case 1
                     FTypeInfo.IsRaster = False
