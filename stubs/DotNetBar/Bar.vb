@@ -89,7 +89,7 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As eBarType)
                 mBarType = value
-                Invalidated()
+                ScheduleRebuild()
             End Set
         End Property
 
@@ -99,7 +99,7 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As Boolean)
                 mMenuBar = value
-                Invalidated()
+                ScheduleRebuild()
             End Set
         End Property
 
@@ -109,7 +109,7 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As eLayoutType)
                 mLayoutType = value
-                Invalidated()
+                ScheduleRebuild()
             End Set
         End Property
 
@@ -215,7 +215,7 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Friend Sub ItemsChanged()
-            Invalidated()
+            ScheduleRebuild()
         End Sub
 
         Friend Sub ItemVisibilityChanged(item As BaseItem)
@@ -233,7 +233,7 @@ Namespace DevComponents.DotNetBar
             End If
         End Sub
 
-        Private Sub Invalidated()
+        Private Sub ScheduleRebuild()
             mDirty = True
             If mInit > 0 Then Return
             If IsHandleCreated AndAlso Not mPending Then
