@@ -397,12 +397,11 @@ EXPORT intptr_t OpenDwgWindow(intptr_t hParent, int Channel, int Xpos, int Ypos,
     Chan *c = ch_get(Channel);
     if (!c || Channel < 1) return 0;
     if (c->open) return 2;
-    evcb_t keep = NULL;
     for (int i = 0; i < NPROP; i++) free(c->defprop[i]);
     memset(c->st, 0, sizeof c->st);
     c->open = 1; c->hparent = hParent; c->x = Xpos; c->y = Ypos; c->w = Width; c->h = Height;
     c->file[0] = 0; c->ftype = 0; c->page = 1; c->nzs = 0; strcpy(c->layout, "Model");
-    c->evcb = keep; c->coordcb = NULL; c->tool = 0; c->find_link_mode = 0;
+    c->evcb = NULL; c->coordcb = NULL; c->tool = 0; c->find_link_mode = 0;
     cfg_defaults(c);
     memset(c->defprop, 0, sizeof c->defprop);
     red_reset(c);
@@ -608,7 +607,6 @@ static const int CMDST[][3] = {
     {217,89,1},{218,89,0},{719,10,1},{720,10,0},{148,-1,0},{0,0,0}};
 /* commands that switch a config value: command, config, value */
 static const int CMDCFG[][3] = {{125,37,1},{169,37,0},{200,39,1},{201,39,0},{717,53,1},{718,53,0},{721,52,1},{722,52,0},{0,0,0}};
-/* redline drawing commands and the entity type each adds */
 /* redline drawing commands, the entity type each adds and the drawing tool state (status 90) it leaves */
 static const struct { int cmd; const char *type; int tool; } DRAW[] = {
     {94,"LINE",5},{95,"BOX",8},{96,"CIRCLE",25},{99,"NOTE",13},{98,"SKETCH",5},{118,"ARC",31},{213,"ARC",31},{214,"ARC",31},
