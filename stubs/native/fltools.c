@@ -36,9 +36,9 @@ typedef struct { Hdr h; char *path; char *section; } Store;
 typedef struct { Hdr h; char *exts; char *mask; int preserve; } Filter;
 typedef void (*TreeCB)(void *itree, intptr_t wparam, intptr_t lparam);
 typedef int (*PanelCB)(void *ipan, intptr_t wparam, intptr_t lparam);
-typedef struct { Hdr h; void *parent; int x, y, w, h2; char *dir; TreeCB cb; intptr_t lparam; } DirTree;
+typedef struct { Hdr h; void *parent; int x, y, w, height; char *dir; TreeCB cb; intptr_t lparam; } DirTree;
 typedef struct {
-    Hdr h; void *parent; int x, y, w, h2, visible, focus;
+    Hdr h; void *parent; int x, y, w, height, visible, focus;
     char *dir; WCHAR16 *wdir; char **files; unsigned char *sel; int n, cur;
     char *linktext; PanelCB cb; intptr_t lparam;
 } Panel;
@@ -678,14 +678,14 @@ EXPORT void DirTreeCreateWnd(void *p, int x, int y, int w, int h, void *parent)
 {
     DirTree *t = obj(p, K_DIRTREE);
     if (!t) return;
-    t->parent = parent; t->x = x; t->y = y; t->w = w; t->h2 = h;
+    t->parent = parent; t->x = x; t->y = y; t->w = w; t->height = h;
 }
 
 EXPORT void DirTreeSetPos(void *p, int x, int y, int w, int h)
 {
     DirTree *t = obj(p, K_DIRTREE);
     if (!t) return;
-    t->x = x; t->y = y; t->w = w; t->h2 = h;
+    t->x = x; t->y = y; t->w = w; t->height = h;
 }
 
 EXPORT void DirTreeSetTreeCallBack(void *p, TreeCB cb, int lparam)
@@ -803,14 +803,14 @@ EXPORT void FilesPanelCreate(void *p, void *parent, int x, int y, int w, int h)
 {
     Panel *pn = obj(p, K_PANEL);
     if (!pn) return;
-    pn->parent = parent; pn->x = x; pn->y = y; pn->w = w; pn->h2 = h;
+    pn->parent = parent; pn->x = x; pn->y = y; pn->w = w; pn->height = h;
 }
 
 EXPORT void FilesPanelSetPos(void *p, int x, int y, int w, int h)
 {
     Panel *pn = obj(p, K_PANEL);
     if (!pn) return;
-    pn->x = x; pn->y = y; pn->w = w; pn->h2 = h;
+    pn->x = x; pn->y = y; pn->w = w; pn->height = h;
 }
 
 EXPORT void FilesPanelShow(void *p)
