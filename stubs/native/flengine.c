@@ -18,7 +18,7 @@
 
 Shared *G;
 Chan *C;
-__thread int g_w;                       /* 1 while called through a ...W entry: StringBuilders are UTF-16 */
+__thread int g_wide;                       /* 1 while called through a ...W entry: StringBuilders are UTF-16 */
 
 /* Mono loads each file name as its own copy of this library; every copy in a process finds the same state
    through an environment entry naming the process and the state's address. */
@@ -44,7 +44,7 @@ int put(void *buf, const char *s)
     s = S(s);
     int n = 0;
     if (!buf) return (int)strlen(s);
-    if (!g_w) {
+    if (!g_wide) {
         size_t l = strlen(s); if (l > 1023) l = 1023;
         memcpy(buf, s, l); ((char *)buf)[l] = 0; return (int)l;
     }
@@ -136,7 +136,7 @@ void now_str(char *buf, size_t n) { time_t t = time(NULL); strftime(buf, n, "%Y-
 void raise_ev(int ch, int ev, intptr_t data)
 {
     Chan *c = ch_get(ch);
-    if (c && c->evcb) { int o = g_w; g_w = 0; c->evcb(ch, ev, data); g_w = o; }   /* the handler may call plain entries */
+    if (c && c->evcb) { int o = g_wide; g_wide = 0; c->evcb(ch, ev, data); g_wide = o; }   /* the handler may call plain entries */
 }
 
 uint32_t pal_argb(int i)
@@ -627,7 +627,7 @@ EXPORT int SendFLCommand(int Channel, int Param1, int Param2)
         c->tool = DRAW[i].tool;
         if (!c->st[1]) { c->st[1] = 1; raise_ev(Channel, 22, 0); }           /* drawing turns redlining on */
         red_add_entity(c, DRAW[i].type, NULL, NULL);
-        if (c->coordcb) { int o = g_w; g_w = 0; c->coordcb(Channel, c->re[c->nre - 1].x1, c->re[c->nre - 1].y1); g_w = o; }
+        if (c->coordcb) { int o = g_wide; g_wide = 0; c->coordcb(Channel, c->re[c->nre - 1].x1, c->re[c->nre - 1].y1); g_wide = o; }
         raise_ev(Channel, 38, 0); raise_ev(Channel, 27, 0);
         return 1;
     }
@@ -988,7 +988,7 @@ EXPORT int WriteProblemReport(int Channel, const char *FileName, const char *Sub
     snprintf(txt, sizeof txt, "Problem report\r\nSubject: %s\r\nDescription: %s\r\nDrawing: %s\r\nEngine: drawing engine stand-in, single-user build\r\n",
              S(Subject), S(Description), c ? c->file : "");
     fputc(0xFF, f); fputc(0xFE, f);
-    uint16_t w[8192]; int g = g_w; g_w = 1; int n = put(w, txt); g_w = g;
+    uint16_t w[8192]; int g = g_wide; g_wide = 1; int n = put(w, txt); g_wide = g;
     fwrite(w, 2, n, f); fclose(f); return 1;
 }
 

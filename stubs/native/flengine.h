@@ -71,7 +71,7 @@ typedef struct {
 typedef struct { Chan ch[MAXCH]; int debug_mode, ov_open, ov_channel, ov_style; int dlg_colors[64][5]; pthread_mutex_t lock; } Shared;
 extern Shared *G;
 extern Chan *C;
-extern __thread int g_w;
+extern __thread int g_wide;
 Chan *ch_get(int ch);
 int put(void *buf, const char *s);
 char *xstrdup(const char *s);
