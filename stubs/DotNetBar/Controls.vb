@@ -131,7 +131,7 @@ Namespace DevComponents.DotNetBar.Controls
                 Return If(Checked, CheckValueChecked, CheckValueUnchecked)
             End Get
             Set(value As Object)
-                Checked = Object.Equals(value, CheckValueChecked) OrElse (value IsNot Nothing AndAlso CheckValueChecked IsNot Nothing AndAlso String.Equals(value.ToString(), CheckValueChecked.ToString(), StringComparison.OrdinalIgnoreCase))
+                Checked = Object.Equals(value, CheckValueChecked) OrElse (value IsNot Nothing AndAlso String.Equals(value.ToString(), CheckValueChecked, StringComparison.OrdinalIgnoreCase))
             End Set
         End Property
 
