@@ -445,7 +445,7 @@ static int sym_rewrite(Chan *c, int link, const char *name, const char *newname)
     if (!f) return 0;
     snprintf(tmp, sizeof tmp, "%s.tmp", p);
     FILE *o = fopen(tmp, "w"); if (!o) { fclose(f); return 0; }
-    int in_blocks = 0, in_target = 0, done = 0, pending_block = 0; char sect_next = 0;
+    int in_blocks = 0, in_target = 0, done = 0; char sect_next = 0;
     while (fgets(a, sizeof a, f) && fgets(b, sizeof b, f)) {
         char ca[4096], cb[4096]; snprintf(ca, sizeof ca, "%s", a); snprintf(cb, sizeof cb, "%s", b);
         char *ta = ca, *tb = cb; while (*ta == ' ') ta++; ta[strcspn(ta, "\r\n")] = 0; while (*tb == ' ') tb++; tb[strcspn(tb, "\r\n")] = 0;
@@ -457,7 +457,7 @@ static int sym_rewrite(Chan *c, int link, const char *name, const char *newname)
             in_blocks = 0;
         }
         if (in_blocks && name) {
-            if (code == 0 && !strcmp(tb, "BLOCK")) { pending_block = 1; /* hold until the name is known */
+            if (code == 0 && !strcmp(tb, "BLOCK")) {
                 long pos = ftell(f); char n1[4096], n2[4096]; int target = 0;
                 while (fgets(n1, sizeof n1, f) && fgets(n2, sizeof n2, f)) {
                     char *x = n1; while (*x == ' ') x++; char *y = n2; while (*y == ' ') y++; y[strcspn(y, "\r\n")] = 0;
@@ -476,7 +476,6 @@ static int sym_rewrite(Chan *c, int link, const char *name, const char *newname)
                 if (code == 0 && !strcmp(tb, "ENDBLK")) in_target = 0;
             }
         }
-        (void)pending_block;
         fputs(a, o); fputs(b, o);
     }
     fclose(f); fclose(o);
