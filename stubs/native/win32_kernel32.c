@@ -343,7 +343,7 @@ EXPORT int GetPrivateProfileStringW(const WCHAR16 *sec, const WCHAR16 *key, cons
     char *s = w2u(sec), *k = w2u(key), *d = w2u(def), *f = w2u(file);
     int cap = size > 0 ? size * 4 + 4 : 4;
     char *buf = calloc(cap, 1);
-    int n = profile_get(s, k, d, buf, cap, f);
+    profile_get(s, k, d, buf, cap, f);
     int r = 0;
     if (out && size > 0) {
         if (!s || !k) {              /* NUL-separated list */
@@ -355,7 +355,6 @@ EXPORT int GetPrivateProfileStringW(const WCHAR16 *sec, const WCHAR16 *key, cons
             r = o;
         } else r = u2w(buf, out, size);
     }
-    (void)n;
     free(s); free(k); free(d); free(f); free(buf);
     return r;
 }
