@@ -24,16 +24,16 @@ Friend Module Engine
 
     ''' <summary>For each redline entity of the channel: the properties asked, joined by spaces.</summary>
     Function Entities(ch As Integer, ParamArray props As Integer()) As List(Of String)
-        Dim l As New List(Of String), t As New StringBuilder(100), y As New StringBuilder(100), n As New StringBuilder(100)
-        Dim r = FindFirstTagTypeAndName(ch, t, y, n)
+        Dim l As New List(Of String), tagBuf As New StringBuilder(100), typeBuf As New StringBuilder(100), nameBuf As New StringBuilder(100)
+        Dim r = FindFirstTagTypeAndName(ch, tagBuf, typeBuf, nameBuf)
         While r >= 1
-            Dim tag = t.ToString
+            Dim tag = tagBuf.ToString
             l.Add(String.Join(" ", props.Select(Function(p)
                                                     Dim v As New StringBuilder(256)
                                                     GetRedEntityProperties(ch, tag, p, v)
                                                     Return v.ToString
                                                 End Function)))
-            r = FindNextTagTypeAndName(ch, t, y, n)
+            r = FindNextTagTypeAndName(ch, tagBuf, typeBuf, nameBuf)
         End While
         Return l
     End Function

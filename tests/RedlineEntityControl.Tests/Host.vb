@@ -45,11 +45,11 @@ Friend Module Engine
 
     ''' <summary>The tags of every redline entity of the channel, in the engine's order.</summary>
     Function Tags(ch As Integer) As List(Of String)
-        Dim l As New List(Of String), t As New StringBuilder(100), y As New StringBuilder(100), n As New StringBuilder(100)
-        Dim r = FindFirstTagTypeAndName(ch, t, y, n)
+        Dim l As New List(Of String), tagBuf As New StringBuilder(100), typeBuf As New StringBuilder(100), nameBuf As New StringBuilder(100)
+        Dim r = FindFirstTagTypeAndName(ch, tagBuf, typeBuf, nameBuf)
         While r >= 1
-            l.Add(t.ToString)
-            r = FindNextTagTypeAndName(ch, t, y, n)
+            l.Add(tagBuf.ToString)
+            r = FindNextTagTypeAndName(ch, tagBuf, typeBuf, nameBuf)
         End While
         Return l
     End Function
