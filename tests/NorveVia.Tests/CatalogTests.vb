@@ -256,7 +256,7 @@ Public Class CatalogTests
         End Using
 
         Assert.Empty(Shown.Where(Function(m) m <> "Catalog Completed."))
-        Dim listed = CType(GetF("gFileList"), String()).Skip(1).OrderBy(Function(f) f).ToArray()
+        Dim listed = CType(GetField("gFileList"), String()).Skip(1).OrderBy(Function(f) f).ToArray()
         Assert.Equal({folder & "/a.dxf", folder & "/sub/b.dxf"}, listed)
         Dim records = FolderRecords()
         Assert.Equal(7, records(folder).Settings)

@@ -18,13 +18,13 @@ Public Class Ground
     Public Shared ItemAnswers As New Queue(Of Tuple(Of String, Boolean))
     Public Shared AppThread As Thread
 
-    Public Shared Sub SetF(ByVal Name As String, ByVal Value As Object)
+    Public Shared Sub SetField(ByVal Name As String, ByVal Value As Object)
         GetType(Module1).GetField(Name, All).SetValue(Nothing, Value)
     End Sub
-    Public Shared Function GetF(ByVal Name As String) As Object
+    Public Shared Function GetField(ByVal Name As String) As Object
         Return GetType(Module1).GetField(Name, All).GetValue(Nothing)
     End Function
-    Public Shared Function CallP(ByVal Name As String, ByVal ParamArray Args() As Object) As Object
+    Public Shared Function CallPrivate(ByVal Name As String, ByVal ParamArray Args() As Object) As Object
         Return GetType(Module1).GetMethod(Name, All).Invoke(Nothing, Args)
     End Function
 
@@ -34,17 +34,17 @@ Public Class Ground
     End Sub
 
     ''' <summary>What Main sets up before its licence check, for a new process.</summary>
-    Private Shared Sub Behind(ByVal CmdLine As String)
+    Private Shared Sub SetUpAsMain(ByVal CmdLine As String)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Root & "config")
         Module1.IsDebug = True
         Module1.FolderItems = New Module1.LIST_ITEM(0) {}
-        SetF("TaskItems", Array.CreateInstance(GetType(Module1).GetNestedType("TASK_ITEM", All), 1))
-        SetF("TaskIndex", 0)
-        SetF("DeadChannels", New Integer(0) {})
+        SetField("TaskItems", Array.CreateInstance(GetType(Module1).GetNestedType("TASK_ITEM", All), 1))
+        SetField("TaskIndex", 0)
+        SetField("DeadChannels", New Integer(0) {})
         Module1.bThread = New Thread(0) {}
         StartGalriNex.Channel = 0
-        SetF("BackupHasBeenPerformed", False)
-        SetF("CatalogIndex", 0)
+        SetField("BackupHasBeenPerformed", False)
+        SetField("CatalogIndex", 0)
         Module1.InSilentMode = False
         Module1.NeedToClose = False
         Module1.CatalogInProgress = False
@@ -52,16 +52,16 @@ Public Class Ground
         Module1.DefaultFolder = "C:\"
         Module1.FLUser = New AppSettings(True)
         Module1.FLUser.IsGalriNex = True
-        CallP("GetUserSettings")
+        CallPrivate("GetUserSettings")
         Module1.PictureBackgroundColor = 0
         Directory.CreateDirectory(Root & "logs")
         Module1.LogObj = New LoggingClass With {.ErrorLogFile = Root & "logs/NorveVia_Error.log", .ProgressLogFile = Root & "logs/NorveVia_Progress.log", .IsDebug = True}
-        SetF("LogFolder", Root & "logs/")
-        SetF("ThreadLogFile", Root & "logs/BM_Thread_Progress.log")
-        SetF("CBObj", New PictureClass)
-        SetF("gCurDBFolder", DBFolder)
-        SetF("gCurDBName", "NorveVia")
-        CallP("ParseCommandLine", CmdLine)
+        SetField("LogFolder", Root & "logs/")
+        SetField("ThreadLogFile", Root & "logs/BM_Thread_Progress.log")
+        SetField("CBObj", New PictureClass)
+        SetField("gCurDBFolder", DBFolder)
+        SetField("gCurDBName", "NorveVia")
+        CallPrivate("ParseCommandLine", CmdLine)
         Module1.LogObj.InSilentMode = Module1.InSilentMode
         Module1.frmMain = New CreateBitmapsForm()
         Dim mw As New MessageWindowClass
@@ -79,7 +79,7 @@ Public Class Ground
         Shown.Clear()
         Dim ready As New ManualResetEvent(False)
         AppThread = New Thread(Sub()
-                                   Behind(CmdLine)
+                                   SetUpAsMain(CmdLine)
                                    AddHandler Module1.frmMain.Activated, Sub() ready.Set()
                                    Application.Run(Module1.frmMain)
                                    ready.Set()
