@@ -180,8 +180,8 @@ Public Class SetupTests
     <Fact>
     Public Sub CancelEndsSetupInstallingNothing()
         Using p As New Pkg()
-            Dim me_ = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Setup.Tests.exe")
-            Using c = Process.Start(New ProcessStartInfo("mono", """" & me_ & """ cancel """ & p.Src & """") With {.UseShellExecute = False})
+            Dim testExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Setup.Tests.exe")
+            Using c = Process.Start(New ProcessStartInfo("mono", """" & testExe & """ cancel """ & p.Src & """") With {.UseShellExecute = False})
                 Assert.True(c.WaitForExit(30000))
                 Assert.Equal(0, c.ExitCode)
             End Using

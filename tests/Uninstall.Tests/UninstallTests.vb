@@ -13,8 +13,8 @@ Public Class UninstallTests
 
     ''' <summary>Runs this test assembly as the child program on the install; answers its exit code.</summary>
     Private Shared Function RunChild(what As String, i As Inst) As Integer
-        Dim me_ = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Uninstall.Tests.exe")
-        Using p = Process.Start(New ProcessStartInfo("mono", """" & me_ & """ " & what & " """ & i.Exe & """") With {.UseShellExecute = False})
+        Dim testExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Uninstall.Tests.exe")
+        Using p = Process.Start(New ProcessStartInfo("mono", """" & testExe & """ " & what & " """ & i.Exe & """") With {.UseShellExecute = False})
             Assert.True(p.WaitForExit(30000))
             Return p.ExitCode
         End Using
@@ -79,9 +79,9 @@ Public Class UninstallTests
     <Fact>
     Public Sub RegistryRecordUnderCurrentUserIsRemovedFromThere()
         Dim key = "UninstallTest" & Guid.NewGuid().ToString("N")
-        Dim path_ = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & key
+        Dim entry = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & key
         Using i As New Inst(record:=False)
-            Using k = Registry.CurrentUser.CreateSubKey(path_)
+            Using k = Registry.CurrentUser.CreateSubKey(entry)
                 For Each v In i.Values()
                     k.SetValue(v.Split("="c)(0), v.Substring(v.IndexOf("="c) + 1))
                 Next
@@ -90,10 +90,10 @@ Public Class UninstallTests
                 Dim f = i.Start(key)
                 Assert.Equal("Test Viewer", f.lblProduct.Text)
                 Inst.Click(f, f.lblNextButton)
-                Assert.Null(Registry.CurrentUser.OpenSubKey(path_))
+                Assert.Null(Registry.CurrentUser.OpenSubKey(entry))
                 Assert.False(File.Exists(Path.Combine(i.Dir, "viewer.exe")))
             Finally
-                If Registry.CurrentUser.OpenSubKey(path_) IsNot Nothing Then Registry.CurrentUser.DeleteSubKey(path_)
+                If Registry.CurrentUser.OpenSubKey(entry) IsNot Nothing Then Registry.CurrentUser.DeleteSubKey(entry)
             End Try
         End Using
     End Sub
