@@ -68,7 +68,7 @@ Public Class Form1Tests
         End Using
         ' The suite's bin/ holds fleng32.dll, so DemoTool there starts the tool under its 32-bit name.
         Dim args = Environment.GetCommandLineArgs()
-        ExePath.Set_(Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "bin", "DemoTool.exe")))
+        ExePath.PointAt(Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "bin", "DemoTool.exe")))
         Try
             Using f As New DemoTool.Form1(), d As New Dialogs(DialogResult.OK)
                 f.Show()

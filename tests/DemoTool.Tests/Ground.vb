@@ -16,7 +16,7 @@ Friend NotInheritable Class Ground
     Public Sub New(ParamArray files As String())
         Directory.CreateDirectory(Dest)
         For Each f In files : Add(f) : Next
-        ExePath.Set_(Path.Combine(Dir, "DemoTool.exe"))
+        ExePath.PointAt(Path.Combine(Dir, "DemoTool.exe"))
     End Sub
 
     ''' <summary>Writes a file under the install folder ("sub/name"; its text is its name).</summary>

@@ -342,7 +342,7 @@ Public Class MaintTests
         Directory.CreateDirectory(exeDir)
         Directory.CreateDirectory(folder)
         File.WriteAllText(Path.Combine(exeDir, "galrinex.ini"), "[GALRINEX]" & vbCrLf & "UseRegistry=0" & vbCrLf)
-        ExePath.Set_(Path.Combine(exeDir, "fl_maint.exe"))
+        ExePath.PointAt(Path.Combine(exeDir, "fl_maint.exe"))
         Try
             Dim user As New FLUserClass(15)
             user.WriteIntValue("FLMaint_ReplaceFiles", 1)

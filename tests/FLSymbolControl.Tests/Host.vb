@@ -84,7 +84,7 @@ Friend NotInheritable Class Host
     Public Sub New(Optional mode As Symbol_Type = Symbol_Type.Redline)
         Directory.CreateDirectory(Dir)
         ' The program's folder does not exist: nothing the palette does may need to write beside the program.
-        ExePath.Set_(Path.Combine(Dir, "install", "bin", "fl15.exe"))
+        ExePath.PointAt(Path.Combine(Dir, "install", "bin", "fl15.exe"))
         Library = Path.Combine(Dir, "Symbols.dxf")
         Links = Path.Combine(Dir, "Links.dxf")
         WriteLibrary(Library, "Valve", "Arrow", "Pump")

@@ -412,7 +412,7 @@ Public Class PanelTests
 
             ' Catalog This Folder: a task for the folder, and the catalogue program started for it from
             ' beside the viewer; with no licence record here it stops at its check.
-            ExePath.Set_(Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "bin", "fl15.exe")))
+            ExePath.PointAt(Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "bin", "fl15.exe")))
             Try
                 Field(Of ButtonX)(PreviewObj, "mbtnCatalogFolder").PerformClick()
             Finally

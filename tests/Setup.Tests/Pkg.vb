@@ -44,7 +44,7 @@ Friend NotInheritable Class Pkg
         Program("viewer.exe") : Program("vcredist.exe") : Program("net/ndp.exe")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "fltools.dll"), Path.Combine(Src, "fltools.dll"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"))
-        ExePath.Set_(Path.Combine(Src, "Setup.exe"))
+        ExePath.PointAt(Path.Combine(Src, "Setup.exe"))
         Module1.INF = New AppInfClass : Module1.FLData = New FLDataClass
         Module1.ProgramGroup = "" : Module1.ExeToRun = "" : Module1.NeedToReboot = False : Module1.ExistingSettingsLoc = ""
     End Sub
@@ -102,7 +102,7 @@ End Class
 ''' moves to the licence page and presses Cancel.</summary>
 Public Module Child
     Public Function Main(args As String()) As Integer
-        ExePath.Set_(Path.Combine(args(1), "Setup.exe"))
+        ExePath.PointAt(Path.Combine(args(1), "Setup.exe"))
         Module1.StartSetup()
         Dim f As frmSetup = Global.Setup.My.MyProject.Forms.frmSetup
         f.Show()

@@ -10,7 +10,7 @@ Friend Module ExePath
     Private Function mono_runtime_set_main_args(argc As Integer, argv As String()) As Integer
     End Function
 
-    Public Sub Set_(exe As String)
+    Public Sub PointAt(exe As String)
         mono_runtime_set_main_args(1, {exe})
     End Sub
 

@@ -39,7 +39,7 @@ Friend NotInheritable Class Inst
 
     ''' <summary>Starts Uninstall as its start does (argv: the exe in the install folder, then args) and shows the wizard.</summary>
     Public Function Start(ParamArray args As String()) As frmUninstall
-        ExePath.Set_(Exe)
+        ExePath.PointAt(Exe)
         If args.Length > 0 Then SetArgs(args)
         Module1.StartUninstall()
         Dim f As frmUninstall = Global.Uninstall.My.MyProject.Forms.frmUninstall
@@ -70,7 +70,7 @@ End Class
 ''' </summary>
 Public Module Child
     Public Function Main(args As String()) As Integer
-        ExePath.Set_(args(1))
+        ExePath.PointAt(args(1))
         Module1.StartUninstall()
         Dim f As frmUninstall = Global.Uninstall.My.MyProject.Forms.frmUninstall
         f.Show()
