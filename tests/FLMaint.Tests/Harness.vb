@@ -10,7 +10,7 @@ Imports System.Threading
 ''' answer given; InformationForm closed. Their texts are kept in Shown ("msgbox: ", "info: ", "MsgBox: ").
 ''' </summary>
 Friend NotInheritable Class Ui
-    Private Const Any As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+    Private Const PrivateInstance As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
     Public ReadOnly Shown As New List(Of String)
     Private ReadOnly Answers As New Queue(Of DialogResult)
     Private WithEvents Tick As Windows.Forms.Timer
@@ -49,7 +49,7 @@ Friend NotInheritable Class Ui
                 Shown.Add("info: " & CType(f, InformationForm).lblInfo.Text)
                 f.Close()
             ElseIf f.GetType().Name = "MessageBoxForm" Then
-                Shown.Add("MsgBox: " & CStr(f.GetType().GetField("msgbox_text", Any).GetValue(f)))
+                Shown.Add("MsgBox: " & CStr(f.GetType().GetField("msgbox_text", PrivateInstance).GetValue(f)))
                 f.DialogResult = DialogResult.OK
             End If
             Return

@@ -28,7 +28,7 @@ End Module
 Friend NotInheritable Class Dialogs
     Implements IDisposable
 
-    Private Const Any As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+    Private Const PrivateInstance As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
     Private ReadOnly Answers As New Queue(Of Object)
     Private WithEvents Tick As New Timer With {.Interval = 50}
     Public ReadOnly Shown As New List(Of String)
@@ -49,12 +49,12 @@ Friend NotInheritable Class Dialogs
             If TypeOf answer Is Action(Of Form) Then
                 CType(answer, Action(Of Form))(f)
             ElseIf f.GetType().Name = "MessageBoxForm" Then
-                Shown.Add(CStr(f.GetType().GetField("msgbox_text", Any).GetValue(f)))
+                Shown.Add(CStr(f.GetType().GetField("msgbox_text", PrivateInstance).GetValue(f)))
                 f.DialogResult = If(TypeOf answer Is DialogResult, CType(answer, DialogResult), DialogResult.Cancel)
             ElseIf TypeOf answer Is String AndAlso f.GetType().Name = "DialogForm" Then
-                Dim dlg = CType(f.GetType().GetField("owner", Any).GetValue(f), FolderBrowserDialog)
+                Dim dlg = CType(f.GetType().GetField("owner", PrivateInstance).GetValue(f), FolderBrowserDialog)
                 dlg.SelectedPath = CStr(answer)
-                CType(GetType(FolderBrowserDialog).GetField("okButton", Any).GetValue(dlg), Button).PerformClick()
+                CType(GetType(FolderBrowserDialog).GetField("okButton", PrivateInstance).GetValue(dlg), Button).PerformClick()
             Else
                 f.DialogResult = DialogResult.Cancel
             End If
