@@ -53,7 +53,7 @@ Public Class PanelTests
     End Function
 
     ''' <summary>The window manager's activation, which a display without one never gives a dialog.</summary>
-    Private Shared Function Activated(f As Form) As Boolean
+    Private Shared Function RaiseActivated(f As Form) As Boolean
         Run(f, "OnActivated", EventArgs.Empty)
         Return True
     End Function
@@ -175,7 +175,7 @@ Public Class PanelTests
                                                        size = f.lblSize.Text
                                                        readOnlyShown = f.chkReadOnly.Checked
                                                        f.ButtonX2.PerformClick()
-                                                   End Sub, AddressOf Activated)
+                                                   End Sub, AddressOf RaiseActivated)
                 Click(menu.SubItems("cmProperties"))
             End Using
             Assert.Equal(New FileInfo(dir & "a.dxf").Length.ToString, size)
@@ -233,7 +233,7 @@ Public Class PanelTests
                                                      f.lstFileTypes.SetSelected(Array.IndexOf(listed, ".dxf"), True)
                                                      f.txtFileMask.Text = "a*"
                                                      f.btnOK.PerformClick()
-                                                 End Sub, AddressOf Activated)
+                                                 End Sub, AddressOf RaiseActivated)
                     Assert.Equal(1, PanelEvent(FL_PANEL_EVENTS.FILE_TAB_EVENT_NEED_FILETYPES))
                 End Using
                 Assert.Equal(New String() {".*", ".dxf", ".dwg"}, listed)
