@@ -310,7 +310,7 @@ Public Class CommandTests
         ' In selection mode with an entity selected, the choice goes to that entity.
         Click("ID_R_Box")
         SelectRedlineEntitiesByTag(gChannel, "", 1)
-        SendFLCommand(gChannel, 215, 0)
+        SendFLCommand(gChannel, eFL_Cmd.RL_EDIT_PIC, 0)
         Assert.Equal("Review", RedProperty("-1", 9))
         pick(layer, Function(i) i.Text = "Default")
         Assert.Equal("Default", RedProperty("-1", 9))
@@ -473,7 +473,7 @@ Public Class CommandTests
         Program("opt.dxf")
         SetFLConfig(gChannel, FTI_USEFONTPATH, 0, "")
         SetFLConfig(gChannel, CFGTYPE.CIRCLE_QUALITY, 20, "")
-        Dim scrollBars As Boolean = GetFLStatus(gChannel, 3) = 1
+        Dim scrollBars As Boolean = GetFLStatus(gChannel, FTS_USESCROLLBAR) = 1
         Dim shown As Boolean, fontLibraryEnabled As Boolean = True
         Dim font As String = ""
         Assert.True(Answering(Sub() Click("mOptionsDlg"),
@@ -489,7 +489,7 @@ Public Class CommandTests
         Assert.Equal("", String.Join("|", Running.Messages))
         Assert.Equal(scrollBars, shown)
         Assert.False(fontLibraryEnabled)
-        Assert.Equal(If(scrollBars, 0, 1), GetFLStatus(gChannel, 3))
+        Assert.Equal(If(scrollBars, 0, 1), GetFLStatus(gChannel, FTS_USESCROLLBAR))
         Assert.Equal("plans@example.test", FLUser.ReadString("MailTo", ""))
         Dim flag As Integer
         Assert.Equal(font, Config(CFGTYPE.USE_DGN_DEFAULT_FONT, flag))

@@ -425,12 +425,12 @@ Public Class PanelTests
             Assert.Equal(key, PreviewObj.CurrentFolder)
 
             ' What the catalogue program posts to the message window: its window, progress, done.
-            PostMessage(MsgWindow.Handle, 15561, New IntPtr(1), New IntPtr(&H4321))
-            PostMessage(MsgWindow.Handle, 15559, New IntPtr(1), New IntPtr(40))
+            PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.Bitmap_Task_Handle, New IntPtr(1), New IntPtr(&H4321))
+            PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.Bitmap_Task_Update, New IntPtr(1), New IntPtr(40))
             Assert.True(Running.WaitFor(Function() Field(Of Controls.ProgressBarX)(PreviewObj, "mProgressBar").Value = 40))
             Assert.Equal(New IntPtr(&H4321), PreviewObj.CatalogTaskWindowHandle(1))
             Catalog(key, "a.dxf", "b.dxf")
-            PostMessage(MsgWindow.Handle, 15557, New IntPtr(1), IntPtr.Zero)
+            PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.Bitmap_Task_Completed, New IntPtr(1), IntPtr.Zero)
             Dim pictures As PictureItem() = Nothing
             Assert.True(Running.WaitFor(Function()
                                             pictures = Field(Of PictureItem())(PreviewObj, "mPictureArray").Where(Function(p) p.Visible).ToArray()
@@ -582,8 +582,8 @@ Public Class PanelTests
             File.WriteAllText(symbols, String.Join(vbLf, "0", "SECTION", "2", "BLOCKS", "0", "BLOCK", "2", "Valve", "70", "0", "0", "ENDBLK",
                 "0", "BLOCK", "2", "Pump", "70", "0", "0", "ENDBLK", "0", "ENDSEC", "0", "EOF") & vbLf)
             Assert.True(Running.OpenDrawing(Running.WriteDxf("a.dxf")))
-            SetFLConfig(gChannel, 27, 1, symbols)
-            SendFLCommand(gChannel, 94, 0)   ' a redline line, as drawn
+            SetFLConfig(gChannel, CFGTYPE.DEFAULT_REDLINE_SYMBOL, 1, symbols)
+            SendFLCommand(gChannel, eFL_Cmd.RL_LINE, 0)   ' a redline line, as drawn
             ShowTab("tbRedlineEntities")
             Assert.NotNull(RedlineEntitiesObj)
             ' The list shows the entities under their layer's row; the control's table holds one row an entity.
@@ -606,7 +606,7 @@ Public Class PanelTests
             Assert.Equal("Valve", entities.Rows(1)("SymbolName"))
             Dim tag As String = CStr(entities.Rows(1)("Handle")), symbol As New System.Text.StringBuilder(256)
             SelectRedlineEntitiesByTag(gChannel, tag, 1)
-            SendFLCommand(gChannel, 215, 0)
+            SendFLCommand(gChannel, eFL_Cmd.RL_EDIT_PIC, 0)
             mouse("OnMouseClick", "Pump")
             GetRedEntityProperties(gChannel, tag, 22, symbol)
             Assert.Equal("Pump", symbol.ToString)
@@ -672,7 +672,7 @@ Public Class PanelTests
             Catalog(key, "b.dxf")
             Assert.True(Running.OpenDrawing(Running.WriteDxf("a.dxf")))
             ' A link drawn on the drawing, pointing at the catalogued one.
-            Assert.Equal(1, SendFLCommand(gChannel, 105))
+            Assert.Equal(1, SendFLCommand(gChannel, eFL_Cmd.LL_BOX))
             Assert.Equal(1, SetLinkData(gChannel, GetLinkHandle(gChannel), 6, key & "b.dxf"))
 
             ' What the engine reports when the cursor rolls over the link, then off it.

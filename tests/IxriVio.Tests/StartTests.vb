@@ -201,7 +201,7 @@ Public Class StartTests
             Dim first As IntPtr = CheckForAnotherFLInstance("FL15_MSGWINDOW")
             Assert.Equal(MsgWindow.Handle, first)
             ' What SwitchToPrevInstance posts from the second start.
-            PostMessage(first, 55555, New IntPtr(GlobalAddAtom("""" & a & """")), IntPtr.Zero)
+            PostMessage(first, MessageWindowClass.MSG_TYPE.FL_Another_App, New IntPtr(GlobalAddAtom("""" & a & """")), IntPtr.Zero)
             Assert.True(Running.WaitForDrawing(a))
         Finally
             Running.Finish()
