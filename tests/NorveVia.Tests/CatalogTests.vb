@@ -9,9 +9,6 @@ Imports NorveVia.Tests.Ground
 ''' </summary>
 <Collection("NorveVia")>
 Public Class CatalogTests
-    ' Messages NorveVia posts to its caller, and the ones it takes.
-    Const TASK_OUT_COMPLETED = &H3CC5, TASK_OUT_UPDATE = &H3CC7, TASK_OUT_WINDOW_HANDLE = &H3CC9
-    Const TASK_IN_NEWTASK = &H3CC2, TASK_IN_KILL = &H3CC8
     ''' <summary>FLBitmapThreadClass logs under this interned string; holding it slows each render by seconds.</summary>
     Private Shared ReadOnly RenderLog As Object = "Try Lock"
 
@@ -211,10 +208,10 @@ Public Class CatalogTests
         WaitForExit()
 
         Assert.Empty(Shown)
-        Dim handle = Assert.Single(Receiver.Got(TASK_OUT_WINDOW_HANDLE))
+        Dim handle = Assert.Single(Receiver.Got(Module1.MSG_TYPE.Task_OUT_Window_Handle))
         Assert.Equal(4, handle.Item2)
-        Assert.Equal({50L, 100L}, Receiver.Got(TASK_OUT_UPDATE).Select(Function(m) m.Item3).ToArray())
-        Assert.Equal(4, Assert.Single(Receiver.Got(TASK_OUT_COMPLETED)).Item2)
+        Assert.Equal({50L, 100L}, Receiver.Got(Module1.MSG_TYPE.TASK_OUT_UPDATE).Select(Function(m) m.Item3).ToArray())
+        Assert.Equal(4, Assert.Single(Receiver.Got(Module1.MSG_TYPE.TASK_OUT_COMPETED)).Item2)
         Dim text As String = Nothing
         Assert.NotNull(Thumbnail(dir & "/a.dxf", text))
         Assert.NotNull(Thumbnail(dir & "/sub/b.dxf", text))
@@ -295,18 +292,18 @@ Public Class CatalogTests
         Monitor.Enter(RenderLog)
         Try
             Start("/S|/F=" & dirA & "|/ISF=0|/CI=1|/H=" & caller.ToInt64.ToString)
-            WaitFor(Function() Receiver.Got(TASK_OUT_WINDOW_HANDLE).Count = 1, "the message window")
-            Dim msgWindow As New IntPtr(Receiver.Got(TASK_OUT_WINDOW_HANDLE)(0).Item3)
+            WaitFor(Function() Receiver.Got(Module1.MSG_TYPE.Task_OUT_Window_Handle).Count = 1, "the message window")
+            Dim msgWindow As New IntPtr(Receiver.Got(Module1.MSG_TYPE.Task_OUT_Window_Handle)(0).Item3)
             atom = Receiver.GlobalAddAtom("/F=" & dirB & "|/ISF=0")
-            Receiver.PostMessage(msgWindow, TASK_IN_NEWTASK, New IntPtr(atom), New IntPtr(2))
-            Receiver.PostMessage(msgWindow, TASK_IN_KILL, New IntPtr(1), IntPtr.Zero)
+            Receiver.PostMessage(msgWindow, Module1.MSG_TYPE.Task_IN_NewTask, New IntPtr(atom), New IntPtr(2))
+            Receiver.PostMessage(msgWindow, Module1.MSG_TYPE.Task_IN_Kill, New IntPtr(1), IntPtr.Zero)
             WaitFor(Function() Module1.NeedToClose, "the stop")
         Finally
             Monitor.Exit(RenderLog)
         End Try
         WaitForExit()
 
-        Assert.Equal({2L}, Receiver.Got(TASK_OUT_COMPLETED).Select(Function(m) m.Item2).ToArray())
+        Assert.Equal({2L}, Receiver.Got(Module1.MSG_TYPE.TASK_OUT_COMPETED).Select(Function(m) m.Item2).ToArray())
         Dim text As String = Nothing
         Assert.NotNull(Thumbnail(dirB & "/b1.dxf", text))
         Assert.Equal(1, {"a1", "a2", "a3"}.Where(Function(n) Thumbnail(dirA & "/" & n & ".dxf", text) IsNot Nothing).Count)
