@@ -2,7 +2,7 @@ Public Class AssociationTests
 
     Private Const Cls As String = "Software\Classes\"
 
-    ' Job 1: "/" alone shows the usage box and ends, touching no registry.
+    ' "/" alone shows the usage box and ends, touching no registry.
     <Fact>
     Public Sub UsageBoxThenEnds()
         Dim home As String = NewFolder()
@@ -18,7 +18,7 @@ Public Class AssociationTests
         Assert.False(Directory.Exists(Path.Combine(home, ".mono", "registry")))
     End Sub
 
-    ' Job 2: the window lists the import types, pre-checks the associated ones, keeps the extra ones
+    ' The window lists the import types, pre-checks the associated ones, keeps the extra ones
     ' in the text box; OK writes what is checked and takes back what was unchecked.
     <Fact>
     Public Sub WindowAssociatesCheckedTypes()
@@ -118,7 +118,7 @@ Public Class AssociationTests
         End If
     End Sub
 
-    ' Job 3: SI with EXT associates each extension, creates the class, writes its list, makes it current.
+    ' SI with EXT associates each extension, creates the class, writes its list, makes it current.
     <Fact>
     Public Sub SilentInstallAssociatesExtensions()
         Dim home As String = NewFolder()
@@ -135,7 +135,7 @@ Public Class AssociationTests
         Assert.Equal("GalriNex.Application.15", RegValue(home, Cls & "GalriNex.Application", "CurVer"))
     End Sub
 
-    ' Job 4: SU of a demo installed over version 14 gives 14 its associations back and makes it current.
+    ' SU of a demo installed over version 14 gives 14 its associations back and makes it current.
     <Fact>
     Public Sub SilentUninstallBringsBackOlderVersion()
         Dim home As String = NewFolder()

@@ -10,7 +10,7 @@ Public Class MaintTests
             "note: lists shorter than 300 characters are ignored by the program" & New String("."c, 300) & vbCrLf
     End Function
 
-    ' Job 1: started without FLPATH, it copies itself and its libraries to the temp folder, writes the
+    ' Started without FLPATH, it copies itself and its libraries to the temp folder, writes the
     ' removal batch, starts the copy with DEBUG|ADMIN|FLPATH=<install> and ends. The copy runs until it stops
     ' at the missing licence record, and is then ended here.
     <Fact>
@@ -68,7 +68,7 @@ Public Class MaintTests
         End Using
     End Sub
 
-    ' Job 2 (and the Exit button of job 7): started with FLPATH, it logs, reads the product type, shows the
+    ' Started with FLPATH, it logs, reads the product type, shows the
     ' main window with the theme and the "replace files" choice from the user settings, and Exit puts the
     ' choice back and ends the program.
     <Fact>
@@ -104,7 +104,7 @@ Public Class MaintTests
         End Using
     End Sub
 
-    ' Job 3: the update site's membership check answers a non-member; the program says so, takes the
+    ' The update site's membership check answers a non-member; the program says so, takes the
     ' site's INFO and GOTO, and gets no file list.
     <Fact>
     Public Sub CheckForUpdates_NonMemberHearsSoAndGetsNoList()
@@ -126,7 +126,7 @@ Public Class MaintTests
         End Using
     End Sub
 
-    ' Job 4: files missing or older than the list are chosen (not OIE files that are absent, not dgnin.dll
+    ' Files missing or older than the list are chosen (not OIE files that are absent, not dgnin.dll
     ' without DGN, not current ones), downloaded as zips from the list's site and unzipped into updates\,
     ' each logged in Maint_update.log; with "leave files" the installed files stay as they are.
     <Fact>
@@ -178,7 +178,7 @@ Public Class MaintTests
         End Using
     End Sub
 
-    ' Job 5: with "replace files", the installed files are zipped into backup\Replaced_<date>.zip and the
+    ' With "replace files", the installed files are zipped into backup\Replaced_<date>.zip and the
     ' updates copied over them.
     <Fact>
     Public Sub Replace_BacksUpInstalledFilesThenCopiesUpdatesOver()
@@ -231,7 +231,7 @@ Public Class MaintTests
         End Using
     End Sub
 
-    ' Job 6: the site's INFO text shows in InformationForm and its GOTO is opened with the shell (here a
+    ' The site's INFO text shows in InformationForm and its GOTO is opened with the shell (here a
     ' program, which the shell starts, that leaves a mark).
     <Fact>
     Public Sub InfoAndGoto_InformationShownAndGotoOpened()
@@ -256,7 +256,7 @@ Public Class MaintTests
         End Using
     End Sub
 
-    ' Job 7: Exit saves the settings and ends the program, also when the removal batch (a Windows command
+    ' Exit saves the settings and ends the program, also when the removal batch (a Windows command
     ' script) cannot be started.
     <Fact>
     Public Sub Exit_SavesSettingsAndEndsEvenWhenBatchCannotStart()

@@ -48,7 +48,7 @@ Public Class CatalogTests
         Return File.ReadAllText(Root & "logs/NorveVia_Progress.log")
     End Function
 
-    ' Job 3
+    ' Catalog Now stores each drawing's thumbnail and search text; empty, redline and excluded files get none.
     <Fact>
     Public Sub CatalogNowStoresAThumbnailOfEachDrawing()
         NoCatalog()
@@ -97,7 +97,7 @@ Public Class CatalogTests
         Assert.NotNull(Thumbnail(dir & "/b.dxf", text))
     End Sub
 
-    ' Job 1
+    ' The folder list as added, edited, removed and unchecked in the window is kept in the catalogue.
     <Fact>
     Public Sub TheFolderListIsKeptInTheCatalog()
         NoCatalog()
@@ -134,7 +134,7 @@ Public Class CatalogTests
         Assert.Equal({"True", "True", Date.Today.ToShortDateString}, rows(r))
     End Sub
 
-    ' Job 2
+    ' The thumbnail size, background colour and timeout chosen are used and remembered.
     <Fact>
     Public Sub SizeBackgroundAndTimeoutAreRemembered()
         NoCatalog()
@@ -161,7 +161,7 @@ Public Class CatalogTests
         Assert.Equal({"Pixels: 200 x 150", "Inventor Gray", "3"}, chosen)
     End Sub
 
-    ' Job 4
+    ' A drawing not done within the timeout is logged as timed out and gets no thumbnail; the next folder is still catalogued.
     <Fact>
     Public Sub ADrawingNotDoneInTimeIsMarkedBadAndTheNextFolderCatalogued()
         NoCatalog()
@@ -196,7 +196,7 @@ Public Class CatalogTests
         File.Delete(slow & "/big.dxf")
     End Sub
 
-    ' Job 5
+    ' The silent command line catalogues the folder and its sub-folders and reports its window, progress and end to the caller.
     <Fact>
     Public Sub TheSilentCommandLineCataloguesAndReportsToTheCaller()
         NoCatalog()
@@ -237,7 +237,7 @@ Public Class CatalogTests
         Assert.Equal(6, FolderRecords()(dir).Settings)
     End Sub
 
-    ' Job 6
+    ' An FTP folder is listed and catalogued over FTP with the login its address carries.
     <Fact>
     Public Sub AnFtpFolderIsListedAndCataloguedOverFtpWithTheLoginItCarries()
         NoCatalog()
@@ -278,7 +278,7 @@ Public Class CatalogTests
         Assert.StartsWith("Error 530: 530 ", Assert.Single(Shown))
     End Sub
 
-    ' Job 7
+    ' A task handed over by atom while one runs: the running one is stopped, the new one runs after it, the atom is deleted.
     <Fact>
     Public Sub ATaskHandedOverByAtomRunsAfterTheStoppedOne()
         NoCatalog()
