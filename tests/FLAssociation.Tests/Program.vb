@@ -88,7 +88,7 @@ Friend Module Program
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Both hives' classes emptied, and the import list ended, before a window test.</summary>
+    ''' <summary>Both hives' Software\Classes keys deleted, before a window test.</summary>
     Friend Sub ClearRegistry()
         Registry.CurrentUser.DeleteSubKeyTree("Software\Classes", False)
         Registry.LocalMachine.DeleteSubKeyTree("Software\Classes", False)
