@@ -23,8 +23,7 @@ Public Class SetupTests
             Pkg.Click(f, f.lblBackButton)
             Assert.Equal("pnlWelcome", Pkg.Shown(f))
             Dim left = f.Left
-            Dim raise = GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            raise.Invoke(f, {New MouseEventArgs(MouseButtons.Left, 1, 50, 10, 0)})
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {New MouseEventArgs(MouseButtons.Left, 1, 50, 10, 0)})
             GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {New MouseEventArgs(MouseButtons.Left, 0, 80, 12, 0)})
             Assert.Equal(left + 30, f.Left)
             Assert.Empty(d.Shown)
@@ -83,8 +82,7 @@ Public Class SetupTests
             Assert.Equal(2, f.pbFramework.Value)
             Pkg.Pump(Function() Pkg.Shown(f) = "pnlFinish")
             Assert.Equal("pnlFinish", Pkg.Shown(f))
-            Dim ran = p.Ran()
-            Assert.Matches("net.ndp\.exe /q /norestart\n.*vcredist\.exe /install /quiet /norestart\n", ran)
+            Assert.Matches("net.ndp\.exe /q /norestart\n.*vcredist\.exe /install /quiet /norestart\n", p.Ran())
         End Using
     End Sub
 
