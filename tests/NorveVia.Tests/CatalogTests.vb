@@ -9,9 +9,6 @@ Imports NorveVia.Tests.Ground
 ''' </summary>
 <Collection("NorveVia")>
 Public Class CatalogTests
-    ' Messages NorveVia posts to its caller, and the ones it takes.
-    Const TASK_OUT_COMPLETED = &H3CC5, TASK_OUT_UPDATE = &H3CC7, TASK_OUT_WINDOW_HANDLE = &H3CC9
-    Const TASK_IN_NEWTASK = &H3CC2, TASK_IN_KILL = &H3CC8
     ''' <summary>FLBitmapThreadClass logs under this interned string; holding it slows each render by seconds.</summary>
     Private Shared ReadOnly RenderLog As Object = "Try Lock"
 
@@ -51,7 +48,7 @@ Public Class CatalogTests
         Return File.ReadAllText(Root & "logs/NorveVia_Progress.log")
     End Function
 
-    ' Job 3
+    ' Catalog Now stores each drawing's thumbnail and search text; empty, redline and excluded files get none.
     <Fact>
     Public Sub CatalogNowStoresAThumbnailOfEachDrawing()
         NoCatalog()
@@ -100,7 +97,7 @@ Public Class CatalogTests
         Assert.NotNull(Thumbnail(dir & "/b.dxf", text))
     End Sub
 
-    ' Job 1
+    ' The folder list as added, edited, removed and unchecked in the window is kept in the catalogue.
     <Fact>
     Public Sub TheFolderListIsKeptInTheCatalog()
         NoCatalog()
@@ -137,7 +134,7 @@ Public Class CatalogTests
         Assert.Equal({"True", "True", Date.Today.ToShortDateString}, rows(r))
     End Sub
 
-    ' Job 2
+    ' The thumbnail size, background colour and timeout chosen are used and remembered.
     <Fact>
     Public Sub SizeBackgroundAndTimeoutAreRemembered()
         NoCatalog()
@@ -164,7 +161,7 @@ Public Class CatalogTests
         Assert.Equal({"Pixels: 200 x 150", "Inventor Gray", "3"}, chosen)
     End Sub
 
-    ' Job 4
+    ' A drawing not done within the timeout is logged as timed out and gets no thumbnail; the next folder is still catalogued.
     <Fact>
     Public Sub ADrawingNotDoneInTimeIsMarkedBadAndTheNextFolderCatalogued()
         NoCatalog()
@@ -199,7 +196,7 @@ Public Class CatalogTests
         File.Delete(slow & "/big.dxf")
     End Sub
 
-    ' Job 5
+    ' The silent command line catalogues the folder and its sub-folders and reports its window, progress and end to the caller.
     <Fact>
     Public Sub TheSilentCommandLineCataloguesAndReportsToTheCaller()
         NoCatalog()
@@ -211,10 +208,10 @@ Public Class CatalogTests
         WaitForExit()
 
         Assert.Empty(Shown)
-        Dim handle = Assert.Single(Receiver.Got(TASK_OUT_WINDOW_HANDLE))
+        Dim handle = Assert.Single(Receiver.Got(Module1.MSG_TYPE.Task_OUT_Window_Handle))
         Assert.Equal(4, handle.Item2)
-        Assert.Equal({50L, 100L}, Receiver.Got(TASK_OUT_UPDATE).Select(Function(m) m.Item3).ToArray())
-        Assert.Equal(4, Assert.Single(Receiver.Got(TASK_OUT_COMPLETED)).Item2)
+        Assert.Equal({50L, 100L}, Receiver.Got(Module1.MSG_TYPE.TASK_OUT_UPDATE).Select(Function(m) m.Item3).ToArray())
+        Assert.Equal(4, Assert.Single(Receiver.Got(Module1.MSG_TYPE.TASK_OUT_COMPETED)).Item2)
         Dim text As String = Nothing
         Assert.NotNull(Thumbnail(dir & "/a.dxf", text))
         Assert.NotNull(Thumbnail(dir & "/sub/b.dxf", text))
@@ -240,7 +237,7 @@ Public Class CatalogTests
         Assert.Equal(6, FolderRecords()(dir).Settings)
     End Sub
 
-    ' Job 6
+    ' An FTP folder is listed and catalogued over FTP with the login its address carries.
     <Fact>
     Public Sub AnFtpFolderIsListedAndCataloguedOverFtpWithTheLoginItCarries()
         NoCatalog()
@@ -256,7 +253,7 @@ Public Class CatalogTests
         End Using
 
         Assert.Empty(Shown.Where(Function(m) m <> "Catalog Completed."))
-        Dim listed = CType(GetF("gFileList"), String()).Skip(1).OrderBy(Function(f) f).ToArray()
+        Dim listed = CType(GetField("gFileList"), String()).Skip(1).OrderBy(Function(f) f).ToArray()
         Assert.Equal({folder & "/a.dxf", folder & "/sub/b.dxf"}, listed)
         Dim records = FolderRecords()
         Assert.Equal(7, records(folder).Settings)
@@ -281,7 +278,7 @@ Public Class CatalogTests
         Assert.StartsWith("Error 530: 530 ", Assert.Single(Shown))
     End Sub
 
-    ' Job 7
+    ' A task handed over by atom while one runs: the running one is stopped, the new one runs after it, the atom is deleted.
     <Fact>
     Public Sub ATaskHandedOverByAtomRunsAfterTheStoppedOne()
         NoCatalog()
@@ -295,18 +292,18 @@ Public Class CatalogTests
         Monitor.Enter(RenderLog)
         Try
             Start("/S|/F=" & dirA & "|/ISF=0|/CI=1|/H=" & caller.ToInt64.ToString)
-            WaitFor(Function() Receiver.Got(TASK_OUT_WINDOW_HANDLE).Count = 1, "the message window")
-            Dim msgWindow As New IntPtr(Receiver.Got(TASK_OUT_WINDOW_HANDLE)(0).Item3)
+            WaitFor(Function() Receiver.Got(Module1.MSG_TYPE.Task_OUT_Window_Handle).Count = 1, "the message window")
+            Dim msgWindow As New IntPtr(Receiver.Got(Module1.MSG_TYPE.Task_OUT_Window_Handle)(0).Item3)
             atom = Receiver.GlobalAddAtom("/F=" & dirB & "|/ISF=0")
-            Receiver.PostMessage(msgWindow, TASK_IN_NEWTASK, New IntPtr(atom), New IntPtr(2))
-            Receiver.PostMessage(msgWindow, TASK_IN_KILL, New IntPtr(1), IntPtr.Zero)
+            Receiver.PostMessage(msgWindow, Module1.MSG_TYPE.Task_IN_NewTask, New IntPtr(atom), New IntPtr(2))
+            Receiver.PostMessage(msgWindow, Module1.MSG_TYPE.Task_IN_Kill, New IntPtr(1), IntPtr.Zero)
             WaitFor(Function() Module1.NeedToClose, "the stop")
         Finally
             Monitor.Exit(RenderLog)
         End Try
         WaitForExit()
 
-        Assert.Equal({2L}, Receiver.Got(TASK_OUT_COMPLETED).Select(Function(m) m.Item2).ToArray())
+        Assert.Equal({2L}, Receiver.Got(Module1.MSG_TYPE.TASK_OUT_COMPETED).Select(Function(m) m.Item2).ToArray())
         Dim text As String = Nothing
         Assert.NotNull(Thumbnail(dirB & "/b1.dxf", text))
         Assert.Equal(1, {"a1", "a2", "a3"}.Where(Function(n) Thumbnail(dirA & "/" & n & ".dxf", text) IsNot Nothing).Count)
