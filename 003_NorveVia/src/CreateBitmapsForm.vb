@@ -275,6 +275,7 @@ Public Class CreateBitmapsForm
                 Else
                     Me.Close()
                 End If
+                Exit Sub
             End If
 
             'Set up the preview ListView
