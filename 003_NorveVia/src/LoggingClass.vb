@@ -154,7 +154,7 @@ Public Class LoggingClass
             If Procedure <> "" Then
                 LogStr = LogStr & " Procedure: " & Procedure & vbCrLf
             End If
-            If (IsDebug = True) Then
+            If (IsDebug = False) Then
                 LogStr = LogStr & " Error: " & ex.Message
             Else
                 LogStr = LogStr & vbCrLf & " Debug: " & ex.ToString()
