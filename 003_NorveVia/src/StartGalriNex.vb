@@ -44,7 +44,7 @@ Module StartGalriNex
             Loop
         End If
 
-        If ReturnCode.ToInt64 < 32 Then
+        If ReturnCode.ToInt64 <= 32 Then
             LogObj.HandleError(True, "Could not open a GalriNex window, error code: " & ReturnCode.ToString, "OpenGalriNexWindow")
             Return 0
         End If
