@@ -95,11 +95,11 @@ Public Class AppSettings
             ' This is a two-pass call. The first call, with size 0, is used only for its
             ' returned length. The buffer is then grown to that length and the call is
             ' repeated.
-            TotalChars = FLUserGetTotalIniEntries(mThisObj, bufferstr, 0)
+            TotalChars = FLUserGetTotalIniEntriesInSection(mThisObj, Section, bufferstr, 0)
 
             If TotalChars > 0 Then
                 bufferstr.EnsureCapacity(TotalChars)
-                TotalChars = FLUserGetTotalIniEntries(mThisObj, bufferstr, TotalChars)
+                TotalChars = FLUserGetTotalIniEntriesInSection(mThisObj, Section, bufferstr, TotalChars)
 
                 ' A result of two characters or fewer is treated as empty, and no XML parse is
                 ' attempted.
