@@ -53,6 +53,7 @@ Public Class GalriNexSettingsClass
                     End If
                 End If
             End If
+            regKey.Close()
         End If
 
         ' The fallback to a version-specific key exists only for versions 14 and 15. Any other
@@ -64,6 +65,7 @@ Public Class GalriNexSettingsClass
                     regKey = currentUser.OpenSubKey("SOFTWARE\Dordevel Software\GalriNex" & WhichVersion.ToString)
                     If Not (regKey Is Nothing) Then
                         galrinexpath = regKey.GetValue("Path")
+                        regKey.Close()
                     End If
                 Case Else
                     Return False
@@ -91,7 +93,7 @@ Public Class GalriNexSettingsClass
 
         If IniLoc = "CSIDL_APPDATA" Then
             If mUseRegistry Then
-                mRegKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Dordevel Software\GalriNex" & WhichVersion.ToString)
+                mRegKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Dordevel Software\GalriNex" & WhichVersion.ToString, True)
             Else
                 mIniFile = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Dordevel Software\GalriNex V" & WhichVersion.ToString & "\FLUser.ini"
             End If
@@ -106,7 +108,7 @@ Public Class GalriNexSettingsClass
             ' In registry mode, local app data uses the same current-user key as
             ' CSIDL_APPDATA.
             If mUseRegistry Then
-                mRegKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Dordevel Software\GalriNex" & WhichVersion.ToString)
+                mRegKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Dordevel Software\GalriNex" & WhichVersion.ToString, True)
             Else
                 mIniFile = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Dordevel Software\GalriNex V" & WhichVersion.ToString & "\FLUser.ini"
             End If
