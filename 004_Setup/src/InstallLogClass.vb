@@ -12,6 +12,10 @@ Public Class InstallLogClass
         Set(ByVal Value As String)
             mUninstallKey = Value
             If mUninstallKey <> "" Then
+                If mRegObj IsNot Nothing Then
+                    mRegObj.Close()
+                    mRegObj = Nothing
+                End If
                 mRegistryPath = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & mUninstallKey
                 mRootKey = Registry.LocalMachine
                 Try
