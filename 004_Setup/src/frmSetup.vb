@@ -385,6 +385,7 @@ Public Class frmSetup
                     If VCRuntimeInstalled_Pro = False Then
                         ' CurrentProgressBar must be set before the timer starts, since
                         ' Timer1_Tick writes to it. 1500 ms replaces the designer's 1000.
+                        InstallBeginTickCount = 0
                         CurrentProgressBar = ProgressBarVCR_Pro
                         CurrentProgressBar.Value = 2
                         Timer1.Interval = 1500
@@ -433,6 +434,7 @@ Public Class frmSetup
                     lblBackButton.Enabled = False
 
                     If VCRuntimeInstalled_INSO = False Then
+                        InstallBeginTickCount = 0
                         CurrentProgressBar = ProgressBarVCR_INSO
                         CurrentProgressBar.Value = 2
                         Timer1.Interval = 1500
@@ -529,6 +531,7 @@ Public Class frmSetup
                         lblFrameworkButton.Visible = False
 
                         lblNextButton.Enabled = False
+                        InstallBeginTickCount = 0
                         CurrentProgressBar = pbFramework
                         CurrentProgressBar.Value = 2
                         Timer1.Interval = 1500
