@@ -50,7 +50,7 @@ Public Class BG_COLOR_ITEM
         End Get
         Set(value As Integer)
             mColorIndex = value
-            mColor = ColorFromName(mColorIndex)
+            If mColorIndex < 99 Then mColor = ColorFromName(mColorIndex)
         End Set
     End Property
 
