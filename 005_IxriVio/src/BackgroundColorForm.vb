@@ -22,7 +22,7 @@ Public Class BackgroundColorForm
                 ' A blank extension is dropped even when OK was pressed.
                 If frm.txtExtension.Text <> "" Then AddToListFromForm(frm)
             End If
-            frm.Close()
+            frm.Dispose()
         Catch ex As Exception
             HandleError(True, ex, "", "BackgroundColorForm.btnAdd_Click")
         End Try
@@ -71,13 +71,15 @@ Public Class BackgroundColorForm
 
             e.DrawBackground()
             fnt = e.Font
-            e.Graphics.DrawString(bg.Extension, fnt, New SolidBrush(e.ForeColor), e.Bounds.X + 1, e.Bounds.Y + 2)
-            e.Graphics.DrawString(bg.ToString, fnt, New SolidBrush(e.ForeColor), e.Bounds.X + 100, e.Bounds.Y + 2)
+            Using br As New SolidBrush(e.ForeColor), sw As New SolidBrush(bg.Color), pn As New System.Drawing.Pen(Color.Black)
+            e.Graphics.DrawString(bg.Extension, fnt, br, e.Bounds.X + 1, e.Bounds.Y + 2)
+            e.Graphics.DrawString(bg.ToString, fnt, br, e.Bounds.X + 100, e.Bounds.Y + 2)
             ' Centres the 12 pixel swatch vertically, e.g. a 16 pixel item gives y = 2.
             Dim y As Integer = ((e.Bounds.Height - 12) / 2)
             ' The swatch x is fixed at 80 to sit under the Color label, not offset by e.Bounds.X.
-            e.Graphics.FillRectangle(New SolidBrush(bg.Color), 80, e.Bounds.Y + y, 12, 12)
-            e.Graphics.DrawRectangle(New System.Drawing.Pen(Color.Black), 80, e.Bounds.Y + y, 12, 12)
+            e.Graphics.FillRectangle(sw, 80, e.Bounds.Y + y, 12, 12)
+            e.Graphics.DrawRectangle(pn, 80, e.Bounds.Y + y, 12, 12)
+            End Using
 
             e.DrawFocusRectangle()
 
@@ -134,12 +136,11 @@ Public Class BackgroundColorForm
 
                 If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
                     'Check for anything that needs to be updated
-                    objBG.ColorIndex = frm.CurrentColorIndex
-                    objBG.Color = frm.CurrentColor
+                    ListBox1.Items(ListBox1.SelectedIndex) = New BG_Exception(objBG.Extension, frm.CurrentColorIndex, frm.CurrentColor)
                     ListBox1.Refresh()
                 End If
 
-                frm.Close()
+                frm.Dispose()
             End If
 
         Catch ex As Exception
