@@ -246,15 +246,15 @@ Public Class DDEServerClass
         If HasClosed Then Exit Sub
         Try
             HasClosed = True
+            If (bRunning) Then
+                DdeNameService(lInstID, hszDDEServer, 0, DNS_UNREGISTER)
+            End If
             ' Handles still at 0 were never created and are not freed.
             If (hszDDEServer > 0) Then
                 DdeFreeStringHandle(lInstID, hszDDEServer)
             End If
             If (hszDDETopic > 0) Then
                 DdeFreeStringHandle(lInstID, hszDDETopic)
-            End If
-            If (bRunning) Then
-                DdeNameService(lInstID, hszDDEServer, 0, DNS_UNREGISTER)
             End If
             ' Always runs once Close gets past the guard, even when DdeInitialize failed or no
             ' name was registered.
