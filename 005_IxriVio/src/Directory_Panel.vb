@@ -107,6 +107,7 @@ Public Class Directory_Panel
     ''' </summary>
     Private mPathWaitingToBeSet As String
     Private ThreadIsRunning As Boolean
+    Private ReadOnly mPathLock As New Object
     Private mPreserveCase As Boolean = False
     ''' <summary>
     ''' The target folder for Paste and the folder menu, set from the right-clicked folder or, after
@@ -191,7 +192,12 @@ Public Class Directory_Panel
     Public Sub Close()
 
         Try
+            Dim pan As IntPtr = mFilesPanelInstance
             mFilesPanelInstance = IntPtr.Zero
+            If Not pan = IntPtr.Zero Then
+                FilesPanelHide(pan)
+                FilesPanelFree(pan)
+            End If
             If Not mFLToolsHandle = IntPtr.Zero Then
                 FreeLibrary(mFLToolsHandle)
             End If
@@ -288,13 +294,15 @@ Public Class Directory_Panel
                 ' Enabled starts False, so assignments made before it is turned on have no effect.
                 If mIsSmartList And mEnabled Then
                     If File.Exists(Value) Then
-                        If ThreadIsRunning Then
-                            DebugOutput("in FullPath.Set: thread is running.")
-                            mPathWaitingToBeSet = Value
-                        Else
-                            DebugOutput("in FullPath.Set: calling FilesPanelSetFullPath, mFilesPanelInstance = " & mFilesPanelInstance.ToString)
-                            FilesPanelSetFullPath(mFilesPanelInstance, Value)
-                        End If
+                        SyncLock mPathLock
+                            If ThreadIsRunning Then
+                                DebugOutput("in FullPath.Set: thread is running.")
+                                mPathWaitingToBeSet = Value
+                            Else
+                                DebugOutput("in FullPath.Set: calling FilesPanelSetFullPath, mFilesPanelInstance = " & mFilesPanelInstance.ToString)
+                                FilesPanelSetFullPath(mFilesPanelInstance, Value)
+                            End If
+                        End SyncLock
                     End If
                 End If
             Catch ex As Exception
@@ -858,13 +866,21 @@ Public Class Directory_Panel
         Try
             FilesPanelSetCurDir(mFilesPanelInstance, mInitialPath)
 
-            If Not mPathWaitingToBeSet = "" Then
-                FilesPanelSetFullPath(mFilesPanelInstance, mPathWaitingToBeSet)
-                mPathWaitingToBeSet = ""
-            End If
-            ThreadIsRunning = False
+            Dim waiting As String
+            Do
+                SyncLock mPathLock
+                    waiting = mPathWaitingToBeSet
+                    mPathWaitingToBeSet = ""
+                    If waiting = "" Then ThreadIsRunning = False
+                End SyncLock
+                If Not waiting = "" Then FilesPanelSetFullPath(mFilesPanelInstance, waiting)
+            Loop Until waiting = ""
         Catch ex As Exception
             HandleError(True, ex, "", "Directory_Panel.SetInitialPath")
+        Finally
+            SyncLock mPathLock
+                ThreadIsRunning = False
+            End SyncLock
         End Try
     End Sub
 
@@ -1244,6 +1260,7 @@ LoopBottom1:
             Dim f As New FilePropertiesForm
             f.Tag = filelist(1)
             f.ShowDialog()
+            f.Dispose()
         End If
 
     End Sub
@@ -1287,6 +1304,7 @@ LoopBottom1:
                             isDone = True
                             Rename(oldname, newName)
                             RefreshFolderList()
+                            RefreshFileList()
                         Catch ex As Exception
                             MsgboxA("Cannot rename this folder!")
                         End Try
@@ -1297,6 +1315,8 @@ LoopBottom1:
             Loop
         Catch ex As Exception
             HandleError(True, ex, "", "Directory_Panel.RenameMenu_Clicked")
+        Finally
+            NameDialog.Dispose()
         End Try
     End Sub
 
@@ -1449,6 +1469,8 @@ LoopBottom1:
             Loop
         Catch ex As Exception
             HandleError(True, ex, "", "Directory_Panel.NewDirectoryMenu_Clicked")
+        Finally
+            frmNewFolder.Dispose()
         End Try
     End Sub
 
@@ -1534,6 +1556,8 @@ LoopBottom1:
             Loop
         Catch ex As Exception
             HandleError(True, ex, "", "Directory_Panel.RenameDirectoryMenu_Clicked")
+        Finally
+            frmNewFolder.Dispose()
         End Try
     End Sub
 

@@ -819,6 +819,23 @@ EXPORT void FilesPanelShow(void *p)
     if (pn) pn->visible = 1;
 }
 
+EXPORT void FilesPanelHide(void *p)
+{
+    Panel *pn = obj(p, K_PANEL);
+    if (pn) pn->visible = 0;
+}
+
+/* the panel stops being one: later calls on it do nothing, and it raises no more events */
+EXPORT void FilesPanelFree(void *p)
+{
+    Panel *pn = obj(p, K_PANEL);
+    if (!pn) return;
+    pthread_mutex_lock(&lock);
+    pn->h.magic = 0;
+    pn->cb = NULL;
+    pthread_mutex_unlock(&lock);
+}
+
 EXPORT void FilesPanelSetFocus(void *p)
 {
     Panel *pn = obj(p, K_PANEL);
