@@ -37,7 +37,7 @@ Public Class EasyHttp
                 request.Method = "POST"
                 'append the content type
                 If ContentType <> "" Then request.ContentType = ContentType
-                request.ContentLength = PostData.Length
+                request.ContentLength = System.Text.Encoding.UTF8.GetByteCount(PostData)
                 writer = New StreamWriter(request.GetRequestStream)  'this is IDisposable
                 writer.Write(PostData)
                 DebugOutput("after writing Post data")
