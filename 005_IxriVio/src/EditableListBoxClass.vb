@@ -53,7 +53,8 @@ Public Class EditableListBoxClass
         ' With an empty list e.Index is -1 and Items(-1) throws; drawing errors are swallowed
         ' here.
         Try
-            If (e.State = DrawItemState.Selected) Then
+            If ((e.State And DrawItemState.Selected) = DrawItemState.Selected) Then
+                e.DrawBackground()
                 e.DrawFocusRectangle()
                 e.Graphics.DrawString(Me.Items(e.Index).ToString, Me.Font, Brushes.White, e.Bounds.X, e.Bounds.Y)
             Else
@@ -61,8 +62,10 @@ Public Class EditableListBoxClass
                 e.Graphics.DrawString(Me.Items(e.Index).ToString, Me.Font, Brushes.Black, e.Bounds.X, e.Bounds.Y)
             End If
             'draw the border
-            e.Graphics.DrawRectangle(New Pen(mBorderColor), New Rectangle(0, 0, Me.Bounds.Width - 1,
-                Me.Bounds.Height - 1))
+            Using borderPen As New Pen(mBorderColor)
+                e.Graphics.DrawRectangle(borderPen, New Rectangle(0, 0, Me.Bounds.Width - 1,
+                    Me.Bounds.Height - 1))
+            End Using
         Catch ex As Exception
         End Try
 
