@@ -56,7 +56,7 @@ Public Class ExportForm
                     ' The label is lowercased before comparing, so LastExportType only matches
                     ' when stored in lowercase. Count - 1 is the index of the most recently added
                     ' item.
-                    If LCase(ItemArray(2)) = gVars.LastExportType Then
+                    If (mIsVector OrElse LCase(ItemArray(1)) = "toraster") AndAlso LCase(ItemArray(2)) = gVars.LastExportType Then
                         UseThisListIndex = ThisList.Items.Count - 1
                     End If
 
