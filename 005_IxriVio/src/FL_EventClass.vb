@@ -28,6 +28,7 @@ Public Class FL_EventClass
                 While Me.FL_EventQ.Count <> 0
                     NewEvent = Me.FL_EventQ.Peek()
                     Me.FL_EventQ.Dequeue()
+                    If NewEvent.DataPtr <> IntPtr.Zero Then Marshal.FreeHGlobal(NewEvent.DataPtr)
 
                 End While
             End If
