@@ -76,7 +76,7 @@ Partial Class FileDialog
         Me.Label2.Size = New System.Drawing.Size(76, 15)
         Me.Label2.Style = DevComponents.DotNetBar.eDotNetBarStyle.Office2007
         Me.Label2.TabIndex = 8
-        Me.Label2.Text = "Current Folder:"
+        Me.Label2.Text = "New Folder:"
         '
         'txtCurrent
         '
