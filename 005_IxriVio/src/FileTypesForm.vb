@@ -135,8 +135,9 @@ Public Class FileTypesForm
 
                         ' The ".*" entry cannot be combined with other types, so the other
                         ' selections are cleared when it is picked.
+                        Dim idx As Integer = lb.SelectedIndices(i)
                         lb.ClearSelected()
-                        lb.SetSelected(i, True)
+                        lb.SetSelected(idx, True)
                         Me.Label2.Enabled = True
                         Me.txtExtMask.Enabled = True
                         Me.txtExtMask.Text = ".*"
@@ -196,6 +197,7 @@ Public Class FileTypesForm
         f.chkSort.Checked = Me.chkSort.Checked
 
         Dim dr As System.Windows.Forms.DialogResult = f.ShowDialog()
+        f.Dispose()
 
         ' After a Cancel the list is left as it was. After OK it is reloaded, because the types
         ' may have changed.
