@@ -43,6 +43,7 @@ Public Class FileTypesManagerForm
                 fs = New FileStream(appsetupPath, FileMode.Open, FileAccess.Read)
 				sr = New StreamReader(fs, True)
                 strAll = sr.ReadToEnd()
+                sr.Close()
                 srTemp = New String_Buffer(strAll)
 				
 				lFilterLoc = InStr(strAll, "[filters]")
@@ -84,7 +85,7 @@ Public Class FileTypesManagerForm
                 If FLData.IsFLProfessional = 1 Then 'pro
                     ' The search starts where [filters] was found; 22 is the length of
                     ' "[filters.professional]".
-                    lFilterLoc = InStr(lFilterLoc, strAll, "[filters.professional]")
+                    lFilterLoc = InStr(Math.Max(lFilterLoc, 1), strAll, "[filters.professional]")
                     If lFilterLoc > 0 Then
                         srTemp.Position = lFilterLoc + 22
                         strTemp = srTemp.ReadLine
