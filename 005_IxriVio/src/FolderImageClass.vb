@@ -12,6 +12,9 @@ Public Class FolderImageClass
     <System.Runtime.InteropServices.DllImport("user32.dll", CharSet:=System.Runtime.InteropServices.CharSet.Ansi, SetLastError:=True, ExactSpelling:=True, EntryPoint:="LoadImageA")> _
     Private Shared Function LoadImage(ByVal Hinstance As System.IntPtr, ByVal ResourceID As Integer, ByVal type As Integer, ByVal width As Integer, ByVal height As Integer, ByVal load As Integer) As System.IntPtr
     End Function
+    <System.Runtime.InteropServices.DllImport("user32.dll", SetLastError:=True)> _
+    Private Shared Function DestroyIcon(ByVal hIcon As System.IntPtr) As Boolean
+    End Function
     ''' <summary>
     ''' FLToolsInstance must be the module handle whose resources hold the IDs in FLToolsID. All
     ''' adds share one Try, so an exception on any icon skips every icon after it.
@@ -26,36 +29,52 @@ Public Class FolderImageClass
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_DESKTOP, 1, iconwidth, iconheight, 0)
             ' The key is the enum member's name, which FolderImage uses for the lookup.
             Me.mImageList.Images.Add(FolderType.DESKTOP.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_HARDDRIVE, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.HARDDRIVE.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_FOLDEROPEN, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.FOLDEROPEN.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_FOLDERCLOSED, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.FOLDERCLOSED.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_CDROM, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.CDROM.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_FLOPPYDRIVE, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.FLOPPYDRIVE.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_MYDOCUMENTS, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.MYDOCUMENTS.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_MAPPEDDRIVE, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.MAPPEDDRIVE.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_MYNETWORKPLACES, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.MYNETWORKPLACES.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_SHARE, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.SHARE.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_REMOVEABLE, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.REMOVEABLE.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_RAMDISK, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.RAMDISK.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_MYCOMPUTER, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.MYCOMPUTER.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_NETWORKSERVER, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.NETWORKSERVER.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_NETWORKSERVERSHARE, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.NETWORKSERVERSHARE.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
             rtnPtr = LoadImage(FLToolsInstance, FLToolsID.IDI_FTPFOLDER, 1, iconwidth, iconheight, 0)
             Me.mImageList.Images.Add(FolderType.FTPFOLDER.ToString, System.Drawing.Icon.FromHandle(rtnPtr))
+            DestroyIcon(rtnPtr)
 
 
         Catch ex As Exception

@@ -359,6 +359,18 @@ EXPORT void *LoadImageA(void *inst, intptr_t id, int type, int cx, int cy, int f
 }
 EXPORT void *LoadImage(void *inst, intptr_t id, int type, int cx, int cy, int flags) { return LoadImageA(inst, id, type, cx, cy, flags); }
 
+/* Frees an icon LoadImage made: its libgdiplus bitmap (Mono's Icon.FromHandle keeps a copy). */
+EXPORT int DestroyIcon(void *icon)
+{
+    static int (*dispose)(void *);
+    if (!icon) { set_error(ERROR_INVALID_PARAMETER); return 0; }
+    if (!dispose) {
+        void *g = dlopen("libgdiplus.so.0", RTLD_LAZY);
+        if (g) dispose = (int (*)(void *))dlsym(g, "GdipDisposeImage");
+    }
+    return dispose && dispose(icon) == 0;
+}
+
 /* DDEML: instances, string handles and service names kept in this process. No other program's DDE
    reaches this desktop, so a conversation is made only with a server registered here. */
 #define DMLERR_NO_ERROR 0
