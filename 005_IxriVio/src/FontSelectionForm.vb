@@ -68,6 +68,7 @@ Public Class FontSelectionForm
             ' With no font set, the fifth family in the sorted list is picked.
             lstFont.SelectedIndex = 4
         Else
+            Dim WantedSize As Single = mSelectedFont.Size
             ' FindString is a prefix match; in the sorted list an exact name comes before longer
             ' names that start with it. If nothing matches, the current selection stays.
             Index = lstFont.FindString(mSelectedFont.FontFamily.Name)
@@ -86,7 +87,7 @@ Public Class FontSelectionForm
             End If
             ' Example: a size of 10 gives "10" and selects it; 9.75 matches nothing and the size
             ' is left as it was.
-            Index = lstSize.FindString(mSelectedFont.Size.ToString)
+            Index = lstSize.FindString(WantedSize.ToString)
             If Index >= 0 Then lstSize.SelectedIndex = Index
         End If
 
@@ -128,6 +129,13 @@ Public Class FontSelectionForm
             End If
 
             InLoad = False
+            If mStylesEnabled Then
+                If mSelectedFont Is Nothing Then
+                    ResizeExample()
+                Else
+                    txtExample.Font = mSelectedFont
+                End If
+            End If
         Catch ex As Exception
             HandleError(True, ex, "", "FontSelectionForm_Load")
         End Try
