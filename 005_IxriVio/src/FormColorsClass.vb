@@ -448,7 +448,11 @@ Public Class FormColorsClass
 
     ReadOnly Property ButtonPressedTopBackgroundEnd As System.Drawing.Color
         Get
-            ButtonPressedTopBackgroundEnd = mRenderer.ColorTable.ButtonItemColors("OrangeWithBackground").Pressed.TopBackground.End
+            If mRenderer.ColorTable.ButtonItemColors("OrangeWithBackground").Pressed.TopBackground.End = Color.Empty Then
+                ButtonPressedTopBackgroundEnd = mRenderer.ColorTable.ButtonItemColors("OrangeWithBackground").Pressed.TopBackground.Start
+            Else
+                ButtonPressedTopBackgroundEnd = mRenderer.ColorTable.ButtonItemColors("OrangeWithBackground").Pressed.TopBackground.End
+            End If
         End Get
     End Property
 
