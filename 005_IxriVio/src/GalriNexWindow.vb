@@ -265,8 +265,8 @@ Public Class GalriNexWindow
             Else
                 FLExtentY = mCurWindowExtents.Y1 - mCurWindowExtents.Y2
                 UnitsPerPixel = mFLWindowHeight / FLExtentY
-                rt.Y = CInt((mCurWindowExtents.Y1 - Y1) * UnitsPerPixel)
-                rt.Height = CInt((Y1 - Y2) * UnitsPerPixel)
+                rt.Y = CInt(Math.Min((mCurWindowExtents.Y1 - Y1) * UnitsPerPixel, (mCurWindowExtents.Y1 - Y2) * UnitsPerPixel))
+                rt.Height = CInt(Math.Abs((Y1 - Y2) * UnitsPerPixel))
             End If
 
             'Find the X
@@ -278,8 +278,8 @@ Public Class GalriNexWindow
             Else
                 FLExtentX = mCurWindowExtents.X1 - mCurWindowExtents.X2
                 UnitsPerPixel = mFLWindowWidth / FLExtentX
-                rt.X = CInt((mCurWindowExtents.X1 - X1) * UnitsPerPixel)
-                rt.Width = CInt((X1 - X2) * UnitsPerPixel)
+                rt.X = CInt(Math.Min((mCurWindowExtents.X1 - X1) * UnitsPerPixel, (mCurWindowExtents.X1 - X2) * UnitsPerPixel))
+                rt.Width = CInt(Math.Abs((X1 - X2) * UnitsPerPixel))
             End If
 
             Return rt
