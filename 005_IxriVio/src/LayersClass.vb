@@ -379,6 +379,7 @@ Public Class LayersClass
                 End If
                 Success = GetNextLayerName(gChannel, sB)
             End While
+            g.Dispose()
             If MaxWidth > 0 Then
                 ' Text is drawn from x 35 in mlayerlist_DrawItem, so the extra 38 px leave a 3 px
                 ' margin after the widest name. For example, a 120 px name gives an extent of 158.
@@ -651,16 +652,22 @@ Public Class LayersClass
                 Else
                     bkColor = System.Drawing.Color.White
                 End If
-                e.Graphics.FillRectangle(New SolidBrush(bkColor), sRect)
+                Using bkBrush As New SolidBrush(bkColor)
+                    e.Graphics.FillRectangle(bkBrush, sRect)
+                End Using
                 Dim f As Font = e.Font
-                e.Graphics.DrawString(mLayerList.Items(e.Index).ToString(), f, _
-                    New SolidBrush(e.ForeColor), e.Bounds.X + 35, e.Bounds.Y + 2)
+                Using fgBrush As New SolidBrush(e.ForeColor)
+                    e.Graphics.DrawString(mLayerList.Items(e.Index).ToString(), f, _
+                        fgBrush, e.Bounds.X + 35, e.Bounds.Y + 2)
+                End Using
                 ' With the 18 px item height this is (18 - 12) / 2 = 3, which centres the 12 px
                 ' swatch.
                 Dim yOffset As Integer = CInt((e.Bounds.Height - 12) / 2)
                 c = GetColorForThisFLColor(lI.Color)
-                e.Graphics.FillRectangle(New SolidBrush(c), 3, e.Bounds.Y + yOffset, 12, 12)
-                e.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.Black), _
+                Using swBrush As New SolidBrush(c)
+                    e.Graphics.FillRectangle(swBrush, 3, e.Bounds.Y + yOffset, 12, 12)
+                End Using
+                e.Graphics.DrawRectangle(System.Drawing.Pens.Black, _
                     3, e.Bounds.Y + yOffset, 12, 12)
                 ' The checkbox starts at x 17 and the text at x 35. mlayerlist_MouseUp hit-tests
                 ' the same x ranges.
