@@ -45,8 +45,8 @@ Public Class LayoutViewsClass
             Return mEnabled
         End Get
         Set(ByVal value As Boolean)
-            ' Only a real change is passed on to the tree control.
-            If value <> mEnabled Then
+            ' Passed on when it differs from the field or from the tree control.
+            If value <> mEnabled OrElse value <> mViewsList.Enabled Then
                 mEnabled = value
                 mViewsList.Enabled = mEnabled
             End If
@@ -74,6 +74,7 @@ Public Class LayoutViewsClass
             mCurDrawing = gVars.CurrentFile
 
             mViewsList.Nodes.Clear()
+            mCurLayout = Nothing
 
             ' LayCount decides whether views are nested under layout nodes or listed at the top
             ' level.
@@ -142,6 +143,7 @@ Skip:
                 Exit Sub
             End If
 
+            Enabled = True
             mViewsList.ExpandAll()
 
             'select the current layout in the treeview
