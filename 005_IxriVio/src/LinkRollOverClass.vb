@@ -159,7 +159,9 @@ Public Class LinkRollOverClass
 
                         With mPreviewPanel
                             .Location = origin
+                            Dim oldImage As Image = .Image
                             .Image = bmprec.Bitmap
+                            If oldImage IsNot Nothing AndAlso oldImage IsNot bmprec.Bitmap Then oldImage.Dispose()
                             ' The box is reparented on each hover, so it appears in whichever
                             ' window's panel is active.
                             .Parent = ParentPanel
@@ -216,7 +218,7 @@ Public Class LinkRollOverClass
     ''' <summary>
     ''' Strict comparisons, so an exact fit takes the other side. Example: main 800x600, child
     ''' 200x150, rect left 700, right 750, top 100, bottom 500. 800-700=100 is not greater than 200,
-    ''' so X=750; 600-500=100 is not greater than 150, so Y=100.
+    ''' so X=700-200=500; 600-500=100 is not greater than 150, so Y=100.
     ''' </summary>
     Public Function GetOptimumPlacementPoint(ByVal MainWindowRect As Rectangle, ByVal ChildWindowRect As Rectangle, ByVal RectToAttachTo As Rectangle) As Point
         Dim p As New Point(0, 0)
@@ -225,7 +227,7 @@ Public Class LinkRollOverClass
             'there is room to the right of the white structure
             p.X = RectToAttachTo.Left
         Else
-            p.X = RectToAttachTo.Right
+            p.X = RectToAttachTo.Left - ChildWindowRect.Width
         End If
 
         If (MainWindowRect.Height - RectToAttachTo.Bottom) > ChildWindowRect.Height Then
