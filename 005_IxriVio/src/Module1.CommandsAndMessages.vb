@@ -45,7 +45,7 @@ Partial Module Module1
                 ZipFile = Left(ZipFile, Len(ZipFile) - 3) & "zip"
             End If
             DebugOutput("ZipFile: " & ZipFile)
-            Dim objWriter As New Ionic.Zip.ZipFile(ZipFile)
+            Using objWriter As New Ionic.Zip.ZipFile(ZipFile)
             objWriter.CompressionLevel = Ionic.Zlib.CompressionLevel.Default
             objWriter.CompressionMethod = CompressionMethod.Deflate
             For Each File As String In FileList
@@ -56,7 +56,7 @@ Partial Module Module1
             DebugOutput("Before ZIP")
             objWriter.Save()
             DebugOutput("After Zip")
-            objWriter.Dispose()
+            End Using
             Return True
         Catch ex As Exception
             HandleError(True, ex, "", "CreateZipFile")
@@ -216,12 +216,16 @@ Partial Module Module1
                 End If
             Next
             DebugOutput("ubound(gListOfFiles) = " & UBound(gListOfFiles))
+            ' Cleared before printing: PrintListOfDrawings sets the flag again for its own run.
+            gVars.QueueIncomingPrintJobs = False
             If PrintNow = False Then
                 lpMutex.ReleaseMutex()
                 lpMutex.Close()
                 Exit Sub
             End If
             If gVars.FilesToPrint Then PrintListOfDrawings(0, Nothing)
+            lpMutex.ReleaseMutex()
+            lpMutex.Close()
         Catch ex As Exception
             If Not lpMutex Is Nothing Then
                 lpMutex.ReleaseMutex()
@@ -606,6 +610,7 @@ Partial Module Module1
             HandleError(True, ex, "", "DisplayFileTypesList")
         Finally
             gVars.ExtensionListIsActive = False
+            FTForm.Dispose()
         End Try
     End Sub
 
