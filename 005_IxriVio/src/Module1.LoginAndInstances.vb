@@ -584,6 +584,10 @@ Partial Module Module1
                 If FL_Wind_Collection.ConnectToForm(frmMain, frmMain.DotNetBarManager1, frmMain.DockSite9) = False Then
                     DebugOutput("RestoreFLFromStandby: FL_Wind_Collection.ConnectToForm = False")
                     HandleError(True, Nothing, "Could not connect to form!", "RestoreFLFromStandby")
+                    If gVars.UseStandbyMode Then
+                        EnterStandByMode()
+                    End If
+                    RestoringFromStandby = False
                     Exit Sub
                 End If
 
