@@ -291,13 +291,13 @@ Partial Module Module1
                     DebugOutput("ParseCommandLine: adding to Print list: " & CommandLineArgs(idx))
                 End If
 
-                ' With nothing queued, print mode is turned off so an empty /p request does
-                ' not start printing.
-                If UBound(gListOfFiles) = 0 Then
-                    gVars.FilesToPrint = False
-                End If
-
             Next
+
+            ' With nothing queued, print mode is turned off so an empty /p request does
+            ' not start printing.
+            If UBound(gListOfFiles) = 0 Then
+                gVars.FilesToPrint = False
+            End If
 
             ' A view is counted once per command line, not once per file.
             If UBound(gListOfFiles) >= 1 Then gVars.FLUseTracking.CL_View += 1
@@ -754,7 +754,7 @@ Partial Module Module1
                         FName = GetTempFile("", "FL_")
                         FileStream = New FileStream(FName, FileMode.CreateNew)
                         Dim bw As BinaryWriter = New BinaryWriter(FileStream)
-                        Dim ContentByte(ResourceStream.Length) As Byte
+                        Dim ContentByte(ResourceStream.Length - 1) As Byte
                         ResourceStream.Read(ContentByte, 0, ResourceStream.Length)
                         bw.Write(ContentByte)
                         gVars.FLCursors.PanMode = FName
@@ -779,7 +779,7 @@ Partial Module Module1
                         FName = GetTempFile("", "FL_")
                         FileStream = New FileStream(FName, FileMode.CreateNew)
                         Dim bw As BinaryWriter = New BinaryWriter(FileStream)
-                        Dim ContentByte(ResourceStream.Length) As Byte
+                        Dim ContentByte(ResourceStream.Length - 1) As Byte
                         ResourceStream.Read(ContentByte, 0, ResourceStream.Length)
                         bw.Write(ContentByte)
                         gVars.FLCursors.PanGrab = FName
