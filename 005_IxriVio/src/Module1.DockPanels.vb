@@ -442,14 +442,15 @@ Partial Module Module1
                             Dim ViewX As Double = Math.Abs(Right - Left)
                             Dim ViewY As Double = Math.Abs(Top - Bottom)
 
-                            ' The symbol is scaled so that it covers at least 3% of the view. The
-                            ' ratio is taken along the axis whose size differs more from the view.
+                            ' The symbol is scaled so that it covers at least 3% of the view. When
+                            ' too small, the larger of the two axis ratios is used; when too large,
+                            ' the ratio is taken along the axis whose size differs more from the view.
                             ' For example, a 10 x 10 symbol in a 1000 x 800 view is below 24 and
-                            ' below 30. Because 990 is greater than 790, the X branch is used,
+                            ' below 30. Because 3 is greater than 2.4, the X branch is used,
                             ' giving 30 / 10 = 3.
                             If SymbolSizeY < (ViewY * 0.03) Or SymbolSizeX < (ViewX * 0.03) Then
                                 'too small
-                                If Math.Abs(SymbolSizeY - ViewY) > Math.Abs(SymbolSizeX - ViewX) Then
+                                If (ViewY * 0.03) / SymbolSizeY > (ViewX * 0.03) / SymbolSizeX Then
                                     ScaleFactor = (ViewY * 0.03) / SymbolSizeY
                                 Else
                                     ScaleFactor = (ViewX * 0.03) / SymbolSizeX
@@ -562,9 +563,9 @@ Partial Module Module1
         End Try
     End Sub
     Public Sub CreatePreviewObject()
-        ' Guards against nested calls while the preview is being built. The flag is cleared only
-        ' at the end of a successful build, so an early exit or an error leaves it set and later
-        ' calls do nothing.
+        ' Guards against nested calls while the preview is being built. The flag is cleared when
+        ' the call ends, whether the build succeeded, exited early or failed, so a later call can
+        ' try again.
         If InCreatePreviewObject = False Then
             Try
                 InCreatePreviewObject = True
@@ -624,6 +625,8 @@ Partial Module Module1
                 End If
             Catch ex As Exception
                 HandleError(True, ex, , "CreatePreviewObject")
+            Finally
+                InCreatePreviewObject = False
             End Try
         End If
     End Sub
