@@ -245,25 +245,25 @@ Partial Module Module1
 
 
             'Make sure the right corner is inside the screen
-            If Left + Width > gVars.ScreenRect.Width Then
+            If Left + Width > gVars.ScreenRect.Right Then
                 'the Right side is offscreen
                 If Width > gVars.ScreenRect.Width Then
                     'the width is bigger than the screen
                     Left = gVars.ScreenRect.Left
                     Width = gVars.ScreenRect.Width
                 Else
-                    Left = gVars.ScreenRect.Width - Width
+                    Left = gVars.ScreenRect.Right - Width
                 End If
             End If
 
-            If Top + Height > gVars.ScreenRect.Height Then
+            If Top + Height > gVars.ScreenRect.Bottom Then
                 'the Bottom side is offscreen
                 If Height > gVars.ScreenRect.Height Then
                     'the height is greater than the height of the screen
                     Top = gVars.ScreenRect.Top
                     Height = gVars.ScreenRect.Height
                 Else
-                    Top = gVars.ScreenRect.Height - Height
+                    Top = gVars.ScreenRect.Bottom - Height
                 End If
             End If
 
@@ -673,6 +673,7 @@ Partial Module Module1
                     LoadingToolDefinition = False
                     GetSavedToolSettings = True
                 Catch ex As Exception
+                    LoadingToolDefinition = False
                     Call HandleError(True, ex, "", "GetSavedToolSettings")
                     GetSavedToolSettings = False
                 End Try
@@ -835,6 +836,7 @@ Partial Module Module1
                             End If
 
                         End If
+                        ExportForm.Dispose()
 
                     End If
 
