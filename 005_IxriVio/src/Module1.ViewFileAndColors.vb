@@ -135,7 +135,7 @@ Partial Module Module1
                 ' real draw comes after DoEvents has let pending window messages run.
                 thisresult = DrawDwgFile(gChannel, "")
 
-                If gVars.DisplayFileSize Then
+                If gVars.DisplayFileSize AndAlso File.Exists(FileToView) Then
                     Dim ds As New System.IO.FileInfo(FileToView)
                     ThisCaption = Path.GetFileName(FileToView) & ", Bytes: " & ds.Length.ToString
                 Else
