@@ -129,11 +129,12 @@ Partial Module Module1
         If Title = Nothing Then
             Title = gVars.AppTitle
         End If
-        Dim frm As New MessageBoxForm
-        frm.Text = Title
-        frm.Message = Msg
-        frm.Buttons = Buttons
-        Return frm.ShowDialog()
+        Using frm As New MessageBoxForm
+            frm.Text = Title
+            frm.Message = Msg
+            frm.Buttons = Buttons
+            Return frm.ShowDialog()
+        End Using
     End Function
 
     Public Sub MessageFilter_KeyDown(ByVal e As KeyEventArgs)
@@ -569,9 +570,11 @@ TryAppDataFolder:
                             Try
                                 key.SetValue("CurVer", gVars.Version.ToString)
                                 key.SetValue("Path", gVars.AppPath)
+                                key.Close()
                                 key = Registry.CurrentUser.CreateSubKey("Software\Dordevel Software\GalriNex" & gVars.Version.ToString)
                                 key.SetValue("Path", gVars.AppPath)
                                 key.SetValue("Is64Bit", "1")
+                                key.Close()
 
                                 key = Registry.CurrentUser.CreateSubKey("Software\Dordevel Software\GalriNex")
                                 key.SetValue("CurVer", gVars.Version.ToString)
@@ -579,6 +582,10 @@ TryAppDataFolder:
                                 key.SetValue("Is64Bit", "1")
                             Catch ex As Exception
                                 HandleError(False, ex, "", "Main - SetValue")
+                            Finally
+                                If key IsNot Nothing Then
+                                    key.Close()
+                                End If
                             End Try
                         End If
                     Catch ex As Exception
