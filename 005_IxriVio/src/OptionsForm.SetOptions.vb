@@ -70,7 +70,8 @@ Partial Public Class OptionsForm
                 PCPsettings.UsePCP = 0
                 PCPsettings.PcpFile = ""
                 Dim penWidth As Double = Val(txtPenWidth.Text)
-                If penWidth > 1 Then
+                ' 0 stays allowed: it is what GetOptions shows when no width is set.
+                If penWidth < 0 Or penWidth > 1 Then
                     MsgboxA("The pen width must be between .001 and 1!", Nothing, MsgBoxStyle.OkOnly)
                     SetOptions = False
                     Exit Function
@@ -297,15 +298,15 @@ Partial Public Class OptionsForm
                 MeasureState = Units.USER_DEFINED
                 Dim ok As Boolean = False
                 If txtMultiplier.Text <> "" Then
-                    If IsNumeric(txtMultiplier.Text) Then
+                    If IsNumeric(txtMultiplier.Text) AndAlso CDbl(txtMultiplier.Text) > 0 Then
                         ok = True
                         ' The multiplier goes to the engine as text in the string argument, with 0
                         ' as the numeric value. It is sent before DEFAULT_MEASURE_UNITS.
                         SetFLConfig(gChannel, CFGTYPE.MEASURE_MULTIPLIER, 0, txtMultiplier.Text)
                     End If
                 End If
-                ' An empty or non-numeric multiplier fails the whole save, but only when user
-                ' units are chosen.
+                ' An empty, non-numeric, zero or negative multiplier fails the whole save, but
+                ' only when user units are chosen.
                 If Not ok Then
                     MsgboxA("The Measure Command Multiplier must be greater than zero!", Nothing, MsgBoxStyle.OkOnly)
                     SetOptions = False
