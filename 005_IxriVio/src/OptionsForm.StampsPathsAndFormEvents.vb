@@ -505,8 +505,11 @@ Partial Public Class OptionsForm
             myGr.DrawLine(myPen, HalfWidth, myBottom, HalfWidth, BottomSide) 'bottom line
 
             ' The panel shows a freshly drawn bitmap each time the slider moves.
+            Dim oldImage As System.Drawing.Image = pnlPickBox.BackgroundImage
             pnlPickBox.BackgroundImage = myBitMap
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             myPen.Dispose()
+            myGr.Dispose()
 
         Catch ex As System.Exception
             Call HandleError(True, ex, "", "DrawPickBox")
