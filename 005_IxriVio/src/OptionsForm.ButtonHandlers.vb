@@ -553,7 +553,7 @@ Partial Public Class OptionsForm
                 fileForm.Filter = "AutoCAD PCP File (*.pcp)|*.pcp"
 
                 If txtPCPFile.Text <> "" Then
-                    fileForm.InitialDirectory = txtPCPFile.Text
+                    fileForm.InitialDirectory = Path.GetDirectoryName(txtPCPFile.Text)
                 End If
 
                 If fileForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -592,7 +592,7 @@ Partial Public Class OptionsForm
                 fileForm.Filter = "AutoCAD CTB File (*.ctb)|*.ctb"
 
                 If txtPCPFile.Text <> "" Then
-                    fileForm.InitialDirectory = txtPCPFile.Text
+                    fileForm.InitialDirectory = Path.GetDirectoryName(txtPCPFile.Text)
                 End If
 
                 If fileForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
