@@ -121,6 +121,8 @@ Partial Public Class OptionsForm
             HandleError(True, ex, "", "btnConfigureRightClick_Click")
         End Try
 
+        frm.Dispose()
+
     End Sub
 
     Private Sub chkRightClickNone_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkRightClickNone.CheckedChanged
@@ -536,6 +538,7 @@ Partial Public Class OptionsForm
         End If
 
         myForm.Close()
+        myForm.Dispose()
 
     End Sub
 
