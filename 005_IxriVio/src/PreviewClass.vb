@@ -233,20 +233,21 @@ Public Class PreviewClass
                 mBitmap.Dispose()
             End If
 
-            ' This compares the overflow in pixels on each axis. For example, 400x300 in a 200x200
-            ' box overflows by 200 versus 100, so it becomes 200 x CInt(200*0.75) = 200x150. A
+            ' This compares the scale ratio on each axis. For example, 400x300 in a 200x200
+            ' box gives ratios 2 versus 1.5, so it becomes 200 x CInt(200*0.75) = 200x150. A
             ' 300x400 original becomes 150x200.
             If mIsRealBitmap Then
 
                 'keep the aspect ratio
                 If (mOriginalBitmap.Width > mPictBox.Width Or mOriginalBitmap.Height > mPictBox.Height) Then
                     'It's bigger... scale it down uniformly
-                    If (mOriginalBitmap.Width - mPictBox.Width > mOriginalBitmap.Height - mPictBox.Height) Then
+                    If (mOriginalBitmap.Width / mPictBox.Width > mOriginalBitmap.Height / mPictBox.Height) Then
                         'Width is the limiting factor
                         Dim bmp As New Bitmap(mPictBox.Width, CInt(mPictBox.Width * (mOriginalBitmap.Height / mOriginalBitmap.Width)))
                         Dim graph As Graphics = Graphics.FromImage(bmp)
 
                         graph.DrawImage(mOriginalBitmap, 0, 0, bmp.Width, bmp.Height)
+                        graph.Dispose()
                         mBitmap = bmp
                     Else
                         'Height is the limiting factor
@@ -254,6 +255,7 @@ Public Class PreviewClass
                         Dim graph As Graphics = Graphics.FromImage(bmp)
 
                         graph.DrawImage(mOriginalBitmap, 0, 0, bmp.Width, bmp.Height)
+                        graph.Dispose()
                         mBitmap = bmp
                     End If
 
@@ -263,6 +265,7 @@ Public Class PreviewClass
                     Dim graph As Graphics = Graphics.FromImage(bmp)
 
                     graph.DrawImage(mOriginalBitmap, 0, 0, bmp.Width, bmp.Height)
+                    graph.Dispose()
                     mBitmap = bmp
                 End If
 
@@ -279,6 +282,9 @@ Public Class PreviewClass
                     tpy = CInt((mPictBox.Height - aFont.Height) / 2)
                     aBrush = New SolidBrush(Color.White)
                     .DrawString("No Preview", aFont, aBrush, tpx, tpy)
+                    aBrush.Dispose()
+                    aFont.Dispose()
+                    .Dispose()
                 End With
             End If
 
