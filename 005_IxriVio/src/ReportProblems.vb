@@ -17,6 +17,7 @@ Module ReportProblems
         thisForm = CreateForm()
         thisForm.ShowDialog()
         thisForm.Close()
+        thisForm.Dispose()
     End Sub
 
     Private Function CreateForm() As Form
@@ -181,11 +182,11 @@ Module ReportProblems
                     If thisForm IsNot Nothing Then thisForm.Hide()
 
                     Try
-                        ' A failure to start is swallowed. The dialog is already hidden, so the
-                        ' user sees no message.
+                        ' A failure to start is reported here, because the dialog is already hidden.
                         Call Process.Start(exeToStart, "ADMIN")
                     Catch ex As Exception
-                        ' We don't have to do anything here
+                        MsgboxA("Could not start the Maintenance Utility!", Nothing, MsgBoxStyle.OkOnly)
+                        DebugOutput("btnUpdates_Click: Could not start the Maintenance Utility!")
                     End Try
 
                 Else
@@ -218,6 +219,7 @@ Module ReportProblems
         ' The report form is modal, so the hide below runs only after it closes. That hide then
         ' ends this dialog as well.
         frm2.ShowDialog()
+        frm2.Dispose()
 
         ' Hide this window as the e-mail form will be shown now
         thisForm.Hide()
@@ -302,7 +304,7 @@ Module ReportProblems
                                 ReturnCode = 0
                                 GoTo ExitPoint
                             Case Else
-                                ErrorMsg = "Could not retrieve data from the server! (error No: " & CStr(ErrorNumber) & vbCrLf & vbCrLf & _
+                                ErrorMsg = "Could not retrieve data from the server! (error No: " & CStr(ErrorNumber) & ")" & vbCrLf & vbCrLf & _
                                     "Please try again later."
                                 MsgBox(ErrorMsg, MsgBoxStyle.Critical, gVars.AppTitle)
                                 HandleError(False, Nothing, ErrorMsg, "ReportAProblem.HasSubscription")
@@ -452,11 +454,11 @@ ExitPoint:
                     DebugOutput("UpdateSite = " & UpdateSite)
                     Return True
                 Else
-                    HandleError(True, Nothing, "Unable to interpret initial Update page!", GetUpdateSiteInfo.ToString)
+                    HandleError(True, Nothing, "Unable to interpret initial Update page!", "ReportAProblem.GetUpdateSiteInfo")
                     Return False
                 End If
             Else
-                HandleError(False, Nothing, "Unable to find initial Update page!", GetUpdateSiteInfo.ToString)
+                HandleError(False, Nothing, "Unable to find initial Update page!", "ReportAProblem.GetUpdateSiteInfo")
                 Return False
             End If
         Catch ex As Exception
@@ -469,7 +471,7 @@ ExitPoint:
             Msg &= "you may wish to try again in at a later time, in case there was either a temporary loss of "
             Msg &= "connection to our server or our server was temporarily down for service."
 
-            HandleError(False, Nothing, Msg, GetUpdateSiteInfo.ToString)
+            HandleError(False, Nothing, Msg, "ReportAProblem.GetUpdateSiteInfo")
 
             Return False
         End Try
