@@ -37,7 +37,7 @@ Public Class SoundClass
             str.Read(mydata, 0, CInt(str.Length))
 
             ' WaitToComplete blocks the caller until the sound has finished.
-            My.Computer.Audio.Play(mydata, Microsoft.VisualBasic.AudioPlayMode.WaitToComplete)
+            My.Computer.Audio.Play(mydata, If(Synchronous, Microsoft.VisualBasic.AudioPlayMode.WaitToComplete, Microsoft.VisualBasic.AudioPlayMode.Background))
         End If
 
     End Sub
