@@ -24,6 +24,7 @@ Partial Public Class StartupForm
         Catch Err1 As SecurityException
             MessageBox.Show("Your .NET Framework permissions will need to be adjusted before you can run this application." + vbCrLf + vbCrLf + "Please see your administrator to set these permisions.")
             Me.Close()
+            Exit Sub
         Catch ex As Exception
             MsgBox("StartupForm_Load: " + ex.Message)
         End Try
