@@ -39,14 +39,17 @@ Public Class StatusBarHandler
             Dim tmpBMP As New Bitmap(12, 12, Imaging.PixelFormat.Format24bppRgb)
             Dim tmpGR As Graphics = Graphics.FromImage(tmpBMP)
             tmpGR.Clear(Color.White)
+            tmpGR.Dispose()
             iList.Images.Add(tmpBMP)
             tmpBMP = New Bitmap(12, 12, Imaging.PixelFormat.Format24bppRgb)
             tmpGR = Graphics.FromImage(tmpBMP)
             tmpGR.Clear(Color.Green)
+            tmpGR.Dispose()
             iList.Images.Add(tmpBMP)
             tmpBMP = New Bitmap(12, 12, Imaging.PixelFormat.Format24bppRgb)
             tmpGR = Graphics.FromImage(tmpBMP)
             tmpGR.Clear(Color.Red)
+            tmpGR.Dispose()
             iList.Images.Add(tmpBMP)
 
             mStatusBar.Images = iList
