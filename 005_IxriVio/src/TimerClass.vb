@@ -30,10 +30,13 @@ Public Class TimerClass
     Public Sub ThreadStart()
         ' Due time 0 makes the callback come at once; the 1000 ms period never applies because the
         ' callback disposes the timer.
-        myTimer = New System.Threading.Timer(AddressOf Me.TimerCB, Nothing, 0, 1000)
+        Dim holder(0) As System.Threading.Timer
+        holder(0) = New System.Threading.Timer(AddressOf Me.TimerCB, holder, Timeout.Infinite, Timeout.Infinite)
+        myTimer = holder(0)
+        holder(0).Change(0, 1000)
     End Sub
     Public Sub TimerCB(ByVal state As Object)
-        myTimer.Dispose()
+        DirectCast(state, System.Threading.Timer())(0).Dispose()
         RaiseEvent TimerClassFired(Me, mReturnObj)
         ' Cleared after the event, so each arming needs ReturnObj set again.
         mReturnObj = Nothing
