@@ -299,6 +299,8 @@ Partial Friend Module Tools
 
         Catch ex As Exception
             HandleError(True, ex, "", "CTRL_V_Proc")
+        Finally
+            frm.Dispose()
         End Try
     End Sub
 
