@@ -592,13 +592,15 @@ Partial Module Tools
         Else
           cmb.ComboBoxEx.Text = "0.000"
         End If
-        aItem.Tag = Val(cmb.ComboBoxEx.Text)
+        cmb.Tag = Val(cmb.ComboBoxEx.Text)
       End If
 
       IsUpdatingTools = False
 
     Catch ex As Exception
       HandleError(True, ex, "", "FillLineWidthCombo")
+    Finally
+      IsUpdatingTools = False
     End Try
   End Sub
   Public Sub FillInterfaceStyleCombo()
