@@ -81,8 +81,11 @@ Partial Module Tools
                         ' LoadingToolDefinition stays True while LoadLayout runs, so cboThemes and
                         ' cboInterfaceStyle ignore any change events the layout load raises.
                         LoadingToolDefinition = True
-                        frmMain.DotNetBarManager1.LoadLayout(gVars.AppSettingsFolder & Tool.SelectedItem.ToString & ".fis")
-                        LoadingToolDefinition = False
+                        Try
+                            frmMain.DotNetBarManager1.LoadLayout(gVars.AppSettingsFolder & Tool.SelectedItem.ToString & ".fis")
+                        Finally
+                            LoadingToolDefinition = False
+                        End Try
                         SetOverLookButtonStatus()
                         Dim Bar As DevComponents.DotNetBar.Bar
                         Dim DockItem As DevComponents.DotNetBar.DockContainerItem
@@ -247,6 +250,9 @@ Partial Module Tools
                                 CBItem = CType(Tool.Items(j), DevComponents.Editors.ComboItem)
                                 If CInt(CBItem.Tag) = ColorNumInt Then
                                     AddNewColor = False
+                                    IsUpdatingTools = True
+                                    Tool.SelectedIndex = j
+                                    IsUpdatingTools = False
                                     Exit For
                                 End If
                             Next
@@ -425,6 +431,8 @@ Partial Module Tools
                 g.DrawLine(p, 0, LineCount, bmp.Width, LineCount)
                 LineCount = LineCount + 1
             Next
+            p.Dispose()
+            g.Dispose()
             GetLineThicknessBitmap = bmp
         Catch ex As Exception
             HandleError(True, ex, "", "GetLineThicknessBitmap")
@@ -447,6 +455,8 @@ Partial Module Tools
             MyRGB = New StringBuilder(20)
             ' A negative colour number gives Nothing, so the item has no image.
             If ColorNum < 0 Then
+                g.Dispose()
+                bmp.Dispose()
                 Return Nothing
             End If
             ' Empty RGB text is looked up from the colour number.
@@ -459,8 +469,11 @@ Partial Module Tools
             g.Clear(NewColor)
             With bmp
                 ' Width-1 and Height-1 keep the one-pixel black border inside the 14x12 image.
-                g.DrawRectangle(New Pen(Color.Black), 0, 0, .Width - 1, .Height - 1)
+                Using BorderPen As New Pen(Color.Black)
+                    g.DrawRectangle(BorderPen, 0, 0, .Width - 1, .Height - 1)
+                End Using
             End With
+            g.Dispose()
 
             GetColorBitmap = bmp
 
