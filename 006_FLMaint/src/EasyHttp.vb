@@ -88,6 +88,9 @@ Public Class EasyHttp
             ' at its default of False.
             HandleError(True, Nothing, "Error downloading: " & FileURL & ", " & Exp.Message, "FTPDownload")
         Finally
+            If Not Response Is Nothing Then
+                Response.Close()
+            End If
             ' The local file is closed on every path. FileMode.Create has already replaced any
             ' earlier file with that name.
             If Not targetStream Is Nothing Then
@@ -155,10 +158,16 @@ Public Class EasyHttp
                 HandleError(True, Nothing, "Error downloading: " & FileURL & ", " & Exp.Status.ToString & ": " & Exp.Message, "HTTPDownload")
             End If
             HTTPDownload = False
+            If Not Exp.Response Is Nothing Then
+                Exp.Response.Close()
+            End If
 
         Catch Exp As Exception
             HandleError(True, Nothing, "Error downloading: " & FileURL & ", " & Exp.Message, "HTTPDownload")
         Finally
+            If Not Response Is Nothing Then
+                Response.Close()
+            End If
             If Not targetStream Is Nothing Then
                 targetStream.Flush()
                 targetStream.Close()
@@ -200,10 +209,12 @@ Public Class EasyHttp
                 HttpReq = WebRequest.Create(URL)
                 CreateOK = True
                 HttpReq.Method = "POST"
-                ' ContentLength counts characters while the writer sends encoded bytes, so the two
-                ' agree only while PostData is plain ASCII; for example, "a=1&b=2" is 7 characters
-                ' and 7 bytes.
-                HttpReq.ContentLength = PostData.Length
+                ' ContentLength counts the UTF-8 bytes that the writer sends; for example, "a=1&b=2"
+                ' is 7 bytes.
+                HttpReq.ContentLength = Encoding.UTF8.GetByteCount(PostData)
+                If ContentType <> "" Then
+                    HttpReq.ContentType = ContentType
+                End If
                 OutStream = New System.IO.StreamWriter(HttpReq.GetRequestStream)
                 GetRequestOK = True
                 OutStream.Write(PostData)
@@ -211,6 +222,7 @@ Public Class EasyHttp
                 ' CreateOK and GetRequestOK show in the log which step of building the POST
                 ' failed.
                 HandleError(False, ex, "", "HTTP Send: create Post request, CreateOk=" & CreateOK.ToString & ", GetRequestOK=" & GetRequestOK)
+                Return False
             Finally
                 If Not OutStream Is Nothing Then
                     ' Closing the writer ends the request body. It must happen before GetResponse
@@ -234,7 +246,7 @@ Public Class EasyHttp
             Return False
         End If
 
-        If ContentType <> "" Then
+        If ContentType <> "" AndAlso thisMethod <> HTTPMethod.HTTP_POST Then
             HttpReq.ContentType = ContentType
         End If
 
@@ -310,6 +322,13 @@ Public Class EasyHttp
                 HttpReq = WebRequest.Create(URL)
                 HttpReq.Method = "POST"
                 HttpReq.ContentLength = PostData.Length
+                If UserName <> "" Then
+                    BasicAuth = UserName & ":" & PassWord
+                    HttpReq.Headers.Add("Authorization: Basic " & Base64_Encode(BasicAuth))
+                End If
+                If ContentType <> "" Then
+                    HttpReq.ContentType = ContentType
+                End If
                 outStream = New System.IO.StreamWriter(HttpReq.GetRequestStream)
                 outStream.Write(PostData)
             Catch ex As Exception
@@ -328,14 +347,14 @@ Public Class EasyHttp
         End If
         'End POST
 
-        If UserName <> "" Then
+        If UserName <> "" AndAlso thisMethod <> HTTPMethod.HTTP_POST Then
             ' For example, user "a" with password "b" becomes "a:b", which is sent as "Basic
             ' YTpi". The header is sent with the first request, without waiting for a challenge.
             BasicAuth = UserName & ":" & PassWord
             HttpReq.Headers.Add("Authorization: Basic " & Base64_Encode(BasicAuth))
         End If
 
-        If ContentType <> "" Then
+        If ContentType <> "" AndAlso thisMethod <> HTTPMethod.HTTP_POST Then
             HttpReq.ContentType = ContentType
         End If
 
