@@ -145,6 +145,7 @@ Public Class FLUserClass
             End If
             mFLKey.SetValue(ValueName, Value)
         Else
+            Directory.CreateDirectory(Path.GetDirectoryName(mIniFile))
             WritePrivateProfileString(mFieldSection, ValueName, Value, mIniFile)
         End If
     End Sub
