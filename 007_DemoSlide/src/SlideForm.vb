@@ -119,6 +119,10 @@ Public Class SlideForm
         Else
             lblBack.Enabled = True
         End If
+        If UBound(Slides) < 0 Then
+            lblForward.Enabled = False
+            Exit Sub
+        End If
         ' With a single slide, Back and Forward are both disabled and the run button shows at
         ' once.
         If curSlideIndex >= UBound(Slides) Then
@@ -131,7 +135,9 @@ Public Class SlideForm
         End If
         Timer1.Interval = Slides(curSlideIndex).ViewTime
         Timer1.Enabled = True
+        Dim oldImage As System.Drawing.Image = PictureBox1.Image
         PictureBox1.Image = Bitmap.FromFile(Slides(curSlideIndex).Image)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         ' Lets the new picture paint before the sound starts.
         Application.DoEvents()
         If Slides(curSlideIndex).Sound <> "" Then
