@@ -564,7 +564,10 @@ Public Class PictureClass
                             LogProgress("before bw.Write")
                             BW.Write(ThisBuff)
                             LogProgress("before create Bitmap.FromStream")
-                            Dim bmap As Bitmap = Bitmap.FromStream(MS)
+                            Dim bmap As Bitmap
+                            Using img As Image = Bitmap.FromStream(MS)
+                                bmap = New Bitmap(img)
+                            End Using
                             BW.Close()
                             MS.Close()
                             LogProgress("GetBitmapForThisFile returning Bitmap")
