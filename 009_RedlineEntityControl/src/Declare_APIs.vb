@@ -246,17 +246,17 @@ Module Declare_APIs
         End If
     End Function
 
-    Public Declare Function FreeLibrary Lib "kernel32" (ByVal LibHandle As Integer) As Integer
+    Public Declare Function FreeLibrary Lib "kernel32" (ByVal LibHandle As IntPtr) As Integer
     ''' <summary>
     ''' Returns the module handle as IntPtr, or zero when the DLL cannot be found or loaded. With
     ''' LoadLibraryW the path is passed as UTF-16.
     ''' </summary>
     Public Declare Unicode Function LoadLibrary Lib "kernel32" Alias "LoadLibraryW" (ByVal FLLib As String) As IntPtr
     Public Declare Unicode Function WinHelp Lib "user32.dll" Alias "WinHelpW" (ByVal hWndMain As IntPtr, ByVal lpszHelp As String, ByVal uCommand As Integer, ByVal dwData As Integer) As Integer
-    Public Declare Function EnableWindow Lib "kernel32.dll" Alias "EnableWindow" (ByVal hWndMain As IntPtr, ByVal Enable As Integer) As Integer
-    Public Declare Function SetParent Lib "kernel32.dll" Alias "SetParent" (ByVal WindToChange As IntPtr, ByVal NewParent As Integer) As Integer
-    Public Declare Function GetParent Lib "kernel32.dll" Alias "GetParent" (ByVal ChildWind As IntPtr) As IntPtr
-    Public Declare Function DeleteObject Lib "kernel32.dll" Alias "DeleteObject" (ByVal hObject As IntPtr) As Integer
+    Public Declare Function EnableWindow Lib "user32.dll" Alias "EnableWindow" (ByVal hWndMain As IntPtr, ByVal Enable As Integer) As Integer
+    Public Declare Function SetParent Lib "user32.dll" Alias "SetParent" (ByVal WindToChange As IntPtr, ByVal NewParent As Integer) As Integer
+    Public Declare Function GetParent Lib "user32.dll" Alias "GetParent" (ByVal ChildWind As IntPtr) As IntPtr
+    Public Declare Function DeleteObject Lib "gdi32.dll" Alias "DeleteObject" (ByVal hObject As IntPtr) As Integer
     ''' <summary>
     ''' Win32 GetTempFileName writes the path into lpTempFileName, which must hold at least MAX_PATH
     ''' (260) characters. With wUnique 0 it creates an empty file that the caller then owns and must
