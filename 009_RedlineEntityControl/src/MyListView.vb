@@ -21,7 +21,15 @@ Partial Public Class MyListView
         Me.BorderStyle = BorderStyle.None
         mRenderer = CType(GlobalManager.Renderer, Office2007Renderer)
         AddHandler mRenderer.ColorTableChanged, AddressOf mRenderer_ColorTableChanged
+        AddHandler Me.Disposed, AddressOf MyListView_Disposed
+        mRenderer_ColorTableChanged(mRenderer, EventArgs.Empty)
         DoubleBuffered = True
+    End Sub
+
+    Private Sub MyListView_Disposed(ByVal sender As Object, ByVal e As EventArgs)
+        If mRenderer IsNot Nothing Then
+            RemoveHandler mRenderer.ColorTableChanged, AddressOf mRenderer_ColorTableChanged
+        End If
     End Sub
 
     Private Sub mRenderer_ColorTableChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -44,6 +52,7 @@ Partial Public Class MyListView
                 If Not mLastBorderRect.IsEmpty Then
                     pen = New Pen(BackColor)
                     g.DrawRectangle(pen, mLastBorderRect)
+                    pen.Dispose()
                 End If
 
                 pen = New Pen(mBorderColor)
@@ -52,6 +61,7 @@ Partial Public Class MyListView
                 g.DrawRectangle(pen, 0, 0, Me.Width - 1, Me.Height - 1)
                 mLastBorderRect = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
                 pen.Dispose()
+                g.Dispose()
             End If
         Catch ex As Exception
 
