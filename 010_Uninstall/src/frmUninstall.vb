@@ -185,11 +185,12 @@ Public Class frmUninstall
         Dim l As Label = CType(sender, Label)
         ' Disabled labels are repainted gray on black. Enabled ones keep default painting.
         If l.Enabled = False Then
-            Dim format As New StringFormat(StringFormatFlags.NoClip)
-            format.Alignment = StringAlignment.Center
-            format.LineAlignment = StringAlignment.Center
-            e.Graphics.Clear(Color.Black)
-            e.Graphics.DrawString(l.Text, l.Font, Brushes.Gray, l.ClientRectangle, format)
+            Using format As New StringFormat(StringFormatFlags.NoClip)
+                format.Alignment = StringAlignment.Center
+                format.LineAlignment = StringAlignment.Center
+                e.Graphics.Clear(Color.Black)
+                e.Graphics.DrawString(l.Text, l.Font, Brushes.Gray, l.ClientRectangle, format)
+            End Using
         End If
     End Sub
 
