@@ -88,6 +88,7 @@ Public Class FLAssociation
             ThisValue = """" & PathToExe & """,1"
             ThisKey = ClassName & "\DefaultIcon"
             regObj.SaveStringValue(mRootPath & ThisKey, "", ThisValue)
+            Return True
 
         Catch ex As Exception
             Return False
@@ -307,8 +308,10 @@ Public Class FLAssociation
 
         ' An Explorer UserChoice for the extension takes precedence over the class mapping. It is
         ' removed so the new association takes effect.
-        If regObj.KeyExists("Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" & Extension & "\UserChoice") Then
-            regObj.DeleteKey("Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" & Extension & "\UserChoice", False)
+        Dim regCU As New RegistryClass
+        regCU.RootKey = RegistryClass.REG_KEY.HKEY_CURRENT_USER
+        If regCU.KeyExists("Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" & Extension & "\UserChoice") Then
+            regCU.DeleteKey("Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" & Extension & "\UserChoice", False)
         End If
     End Sub
 
