@@ -230,7 +230,7 @@ Public Class RegistryClass
         Try
 
             ' Open key with write access
-            rkResult = mRootKey.CreateSubKey(strPath, Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
+            rkResult = mRootKey.OpenSubKey(strPath, True)
 
             If Not rkResult Is Nothing Then
                 'delete value_name
