@@ -19,6 +19,12 @@ Public Class MyListView
         ' The global renderer must be an Office2007Renderer, or this cast throws.
         mRenderer = CType(GlobalManager.Renderer, Office2007Renderer)
         AddHandler mRenderer.ColorTableChanged, AddressOf mRenderer_ColorTableChanged
+        AddHandler Me.Disposed, AddressOf MyListView_Disposed
+        mRenderer_ColorTableChanged(mRenderer, System.EventArgs.Empty)
+    End Sub
+
+    Private Sub MyListView_Disposed(ByVal sender As Object, ByVal e As System.EventArgs)
+        RemoveHandler mRenderer.ColorTableChanged, AddressOf mRenderer_ColorTableChanged
     End Sub
 
     Private Sub mRenderer_ColorTableChanged(ByVal sender As Object, ByVal e As System.EventArgs)
