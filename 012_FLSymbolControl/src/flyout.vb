@@ -83,7 +83,9 @@ Public Class flyout
         If Me.txtScaleFactor.Text = "" Then
             mParentControl.SymbolScaleFactor = 1
         Else
-            mParentControl.SymbolScaleFactor = CSng(Me.txtScaleFactor.Text)
+            Dim factor As Single
+            If Not Single.TryParse(Me.txtScaleFactor.Text, factor) Then Return
+            mParentControl.SymbolScaleFactor = factor
         End If
         ' Ending with DialogResult keeps the form and its entered values for the next showing.
         Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -97,8 +99,9 @@ Public Class flyout
             ' LinearGradientBrush rejects.
             If Me.Width > 1 And Me.Height > 1 Then
                 Dim backBrushRect As Rectangle = New Rectangle(0, 0, Me.ClientRectangle.Width() - 1, Me.ClientRectangle.Height() - 1)
-                Dim backBrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(backBrushRect, mBackColor1, mBackColor2, mGradientAngle)
-                e.Graphics.FillRectangle(backBrush, backBrushRect)
+                Using backBrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(backBrushRect, mBackColor1, mBackColor2, mGradientAngle)
+                    e.Graphics.FillRectangle(backBrush, backBrushRect)
+                End Using
             End If
         Catch ex As Exception
             ' Exceptions are shown here instead of leaving the Paint handler.
