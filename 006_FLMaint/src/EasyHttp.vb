@@ -321,7 +321,7 @@ Public Class EasyHttp
             Try
                 HttpReq = WebRequest.Create(URL)
                 HttpReq.Method = "POST"
-                HttpReq.ContentLength = PostData.Length
+                HttpReq.ContentLength = Encoding.UTF8.GetByteCount(PostData)
                 If UserName <> "" Then
                     BasicAuth = UserName & ":" & PassWord
                     HttpReq.Headers.Add("Authorization: Basic " & Base64_Encode(BasicAuth))
