@@ -795,12 +795,13 @@ ByVal e As System.ComponentModel.DoWorkEventArgs)
         Dim lbl As Label = CType(sender, Label)
 
         If Not lbl.Enabled Then
-            Dim sf As New StringFormat(StringFormatFlags.NoClip)
-            sf.Alignment = StringAlignment.Center
-            sf.LineAlignment = StringAlignment.Center
-            e.Graphics.Clear(Color.Black)
-            e.Graphics.DrawString(lbl.Text, lbl.Font, _
-                Brushes.Gray, lbl.ClientRectangle, sf)
+            Using sf As New StringFormat(StringFormatFlags.NoClip)
+                sf.Alignment = StringAlignment.Center
+                sf.LineAlignment = StringAlignment.Center
+                e.Graphics.Clear(Color.Black)
+                e.Graphics.DrawString(lbl.Text, lbl.Font, _
+                    Brushes.Gray, lbl.ClientRectangle, sf)
+            End Using
         End If
 
     End Sub
