@@ -237,7 +237,7 @@ namespace GalriNexCsharp
                     }
                 }
 
-                if (Ret < 32)
+                if (Ret <= 32)
                 {
                         switch (Ret)
                         {
