@@ -126,4 +126,17 @@ Slide1=/a.png
             Assert.EndsWith("/fl1532.exe", s.Ran().Trim())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub WithNoSlideToShowTheFormStillOpensWithTheRunButton()
+        ' Slide1's file is missing, so there is no slide at all.
+        Using s As New Show("[General]
+Slide1=/gone.png
+")
+            s.Open()
+            Assert.False(s.Form.IsDisposed)
+            Assert.Empty(s.Slides())
+            Assert.Equal({False, False, True}, {Ctl(s, "lblBack").Enabled, Ctl(s, "lblForward").Enabled, Ctl(s, "btnRunGalriNex").Visible})
+        End Using
+    End Sub
 End Class
