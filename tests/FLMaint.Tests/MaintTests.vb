@@ -354,4 +354,25 @@ Public Class MaintTests
             File.Delete(Path.Combine(folder, "FLUser.ini"))
         End Try
     End Sub
+
+    ' The versioned settings folder need not exist yet: the first setting written makes it.
+    <Fact>
+    Public Sub IniModeSettings_MakeTheirFolder()
+        Dim exeDir = Path.Combine(Path.GetTempPath(), "FLMaintIni" & Guid.NewGuid().ToString("N"))
+        Dim oldArgs = Environment.GetCommandLineArgs()
+        Dim folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "dordevel software", "galrinex v14")
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Directory.CreateDirectory(exeDir)
+        File.WriteAllText(Path.Combine(exeDir, "galrinex.ini"), "[GALRINEX]" & vbCrLf & "UseRegistry=0" & vbCrLf)
+        ExePath.PointAt(Path.Combine(exeDir, "fl_maint.exe"))
+        Try
+            Dim user As New FLUserClass(14)
+            user.WriteIntValue("FLMaint_ReplaceFiles", 1)
+            Assert.Equal(1, New FLUserClass(14).ReadIntValue("FLMaint_ReplaceFiles", 0))
+        Finally
+            ExePath.Restore(oldArgs)
+            Directory.Delete(exeDir, True)
+            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        End Try
+    End Sub
 End Class
