@@ -176,4 +176,16 @@ Public Class AssociationTests
         Assert.Null(RegValue(home, Cls & "GalriNex.Application", "CurVer"))
     End Sub
 
+    ' With "All users" the class is written to the machine hive, while Explorer keeps a user's own
+    ' choice for the extension per user: that choice is removed, else it goes on opening the file.
+    <Fact>
+    Public Sub AllUsersAssociationRemovesTheUsersExplorerChoice()
+        ClearRegistry()
+        Const Choice As String = "Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\.dwg\UserChoice"
+        Registry.CurrentUser.CreateSubKey(Choice).Close()
+        Dim assoc As New Global.FL_Association.FLAssociation With {.RegistryLocation = "LOCAL_MACHINE"}
+        assoc.AddGalriNexAssossiation(".dwg", Path.Combine(NewFolder("fl15.exe"), "fl15.exe"))
+        Assert.Null(Registry.CurrentUser.OpenSubKey(Choice))
+    End Sub
+
 End Class
