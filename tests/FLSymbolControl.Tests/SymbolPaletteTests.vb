@@ -193,6 +193,30 @@ Public Class SymbolPaletteTests
     End Sub
 
     <Fact>
+    Public Sub FlyoutStaysOpenOnAScaleFactorThatIsNoNumber()
+        Using h As New Host()
+            Dim failed As Exception = Nothing, stayedOpen As Boolean
+            h.Dialogs.Answer(New Action(Of Form)(
+                Sub(f)
+                    Dim fo = CType(f, flyout)
+                    fo.txtScaleFactor.Text = "big"
+                    Try
+                        fo.btnOK.PerformClick()
+                    Catch ex As Exception
+                        failed = ex
+                    End Try
+                    stayedOpen = fo.DialogResult = DialogResult.None
+                    fo.txtScaleFactor.Text = "2"
+                    fo.btnOK.PerformClick()
+                End Sub))
+            Host.Raise(h.Ctl.mpnlOptions, "OnMouseUp", New MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, 8, 8, 0))
+            Assert.Null(failed)
+            Assert.True(stayedOpen)
+            Assert.Equal(2.0, h.Ctl.SymbolScaleFactor)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheViewersNamesWork()
         Using h As New Host(Symbol_Type.Link)
             ' Both lists the redline symbols the viewer places; None hides the settings bar.
