@@ -521,6 +521,34 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub BackgroundExceptionEditedThenCancelledKeepsItsColour()
+        Program("edit.dxf", {"BG_EXT1=.DXF=10,20,30"})
+        Dim colours = Function() Shown(Of BackgroundColorForm)()
+        Dim shownAfterEdit As String = Nothing
+        Assert.True(Answering(Sub() Click("mOptionsDlg"),
+            Modal(Of OptionsForm)(Sub(o) o.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Ctl(Of Button)(o, "btnBGExeptions"), {EventArgs.Empty})))),
+            Modal(Of BackgroundColorForm)(
+                Sub(b)
+                    b.ListBox1.SelectedIndex = 0
+                    b.BeginInvoke(New Action(AddressOf b.btnEdit.PerformClick))
+                End Sub),
+            Modal(Of AddBackgroundExceptionForm)(
+                Sub(x)
+                    x.cboBackgroundColor.SelectedIndex = BG_COLOR_ITEM.ColorName.White
+                    x.btnOK.PerformClick()
+                End Sub),
+            Upon(Function() Shown(Of AddBackgroundExceptionForm)() Is Nothing,
+                Sub()
+                    shownAfterEdit = colours().ListBox1.Items(0).ToString
+                    colours().btnCancel.PerformClick()
+                End Sub),
+            Upon(Function() colours() Is Nothing, Sub() Ctl(Of Button)(Shown(Of OptionsForm)(), "btnCancel").PerformClick())))
+        ' The list showed the edit, but Cancel leaves the stored exception as it was.
+        Assert.Equal("White", shownAfterEdit)
+        Assert.Equal("10,20,30", FL_BG_Exceptions(1).RGBString)
+    End Sub
+
+    <Fact>
     Public Sub OptionsSubDialogsSetABackgroundExceptionStampFontRightClickMenuAndWriteATemplate()
         Program("sub.dxf")
         Dim template As String = SubFolder("template")
