@@ -1692,11 +1692,12 @@ Module Module1
     Public Function MsgboxA(ByVal Msg As String, Optional ByVal Title As String = Nothing, Optional ByVal Buttons As MsgBoxStyle = MsgBoxStyle.OkOnly) As DialogResult
         'first, get the window style
         If Title = Nothing Then Title = AppTitle
-        Dim MessageBox As New MessageBoxForm
-        MessageBox.Text = Title
-        MessageBox.Message = Msg
-        MessageBox.Buttons = Buttons
-        Return (MessageBox.ShowDialog())
+        Using MessageBox As New MessageBoxForm
+            MessageBox.Text = Title
+            MessageBox.Message = Msg
+            MessageBox.Buttons = Buttons
+            Return (MessageBox.ShowDialog())
+        End Using
 
     End Function
 
