@@ -152,18 +152,18 @@ Partial Module Module1
         LeftTopLoc = New Point(ControlRect.Left, ControlRect.Bottom)
 
         Try
-            ' The form flips above the control only when its bottom would pass ScreenRect.Height -
-            ' 10 and the control's bottom is lower than Height - FormSize.Height. For example,
-            ' with a screen height of 1040, a form height of 300 and a control bottom of 900, the
+            ' The form flips above the control only when its bottom would pass ScreenRect.Bottom -
+            ' 10 and the control's bottom is lower than Bottom - FormSize.Height. For example,
+            ' with a screen bottom of 1040, a form height of 300 and a control bottom of 900, the
             ' new top is the control's top - 301.
-            If (LeftTopLoc.Y + FormSize.Height > gVars.ScreenRect.Height - 10) AndAlso LeftTopLoc.Y > gVars.ScreenRect.Height - FormSize.Height Then
+            If (LeftTopLoc.Y + FormSize.Height > gVars.ScreenRect.Bottom - 10) AndAlso LeftTopLoc.Y > gVars.ScreenRect.Bottom - FormSize.Height Then
                 'We need to display the form on the top of the button
                 LeftTopLoc.Y = ControlRect.Top - FormSize.Height - 1
             End If
 
             ' This aligns the form's right edge with the control's right edge when the form would
             ' run past the right side of the screen.
-            If (LeftTopLoc.X + FormSize.Width > gVars.ScreenRect.Width - 10) AndAlso (LeftTopLoc.X > gVars.ScreenRect.Width - FormSize.Width) Then
+            If (LeftTopLoc.X + FormSize.Width > gVars.ScreenRect.Right - 10) AndAlso (LeftTopLoc.X > gVars.ScreenRect.Right - FormSize.Width) Then
                 'the form CAN fit on the primary screen from the LEFT side of the button, but not from the 
                 ' RIGHT side of the button, so find the Left by subtracting the width of the form and the button from the Right coordinate..
                 LeftTopLoc.X = ControlRect.Right - FormSize.Width
