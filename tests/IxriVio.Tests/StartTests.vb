@@ -208,4 +208,48 @@ Public Class StartTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub APrintRequestWhoseFirstFileIsMissingPrintsTheRest()
+        Dim main As MainForm = Running.Start()
+        Try
+            Dim a As String = Running.WriteDxf("a.dxf")
+            Dim missing As String = Path.Combine(Running.Folder, "missing.dxf")
+            PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.FL_Another_App, New IntPtr(GlobalAddAtom("/pn """ & missing & """ """ & a & """")), IntPtr.Zero)
+            Assert.True(Running.WaitFor(Function() DemoHasPrinted))
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CommandsQueuedDuringTheStartLeaveLaterOnesToRunAtOnce()
+        Dim main As MainForm = Running.Start()
+        Try
+            Dim a As String = Running.WriteDxf("a.dxf")
+            Dim b As String = Running.WriteDxf("b.dxf")
+            ' A command line handed over while the start ran, processed as Main2 does.
+            ReDim CommandsToProcess(1)
+            CommandsToProcess(1).CommandString = """" & a & """"
+            ProcessCommands(True)
+            PostMessage(MsgWindow.Handle, MessageWindowClass.MSG_TYPE.FL_Another_App, New IntPtr(GlobalAddAtom("""" & b & """")), IntPtr.Zero)
+            Assert.True(Running.WaitForDrawing(b))
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AMissingFileShownWithItsSizeSaysItDoesNotExist()
+        Dim main As MainForm = Running.Start("", {"DisplayFileSize=1"})
+        Try
+            Assert.True(gVars.DisplayFileSize)
+            Dim missing As String = Path.Combine(Running.Folder, "missing.dxf")
+            ViewFile(missing, VT.OpenDialog, NEW_WINDOW.NW_Decide, "")
+            Assert.True(Running.WaitFor(Function() Running.Messages.Count > 0, 5000))
+            Assert.Equal({"File does not exist: " & missing}, Running.Messages)
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
 End Class
