@@ -470,6 +470,25 @@ Public Class PanelTests
     End Sub
 
     <Fact>
+    Public Sub PreviewWindowScalesAThumbnailToFitANarrowTallWindow()
+        Start()
+        Try
+            Dim dir As String = MakeFolder("fit", "a.dxf")
+            ShowTab("tbFiles")
+            DirPanel.CurrentPath = dir
+            DirPanel.SelectedIndex = 0
+            Run(DirPanel, "PreviewMenu_Clicked", Nothing, EventArgs.Empty)
+            ' A 240x400 thumbnail in a box about 100x200 is 2.4 times too wide but only 2 times too tall.
+            GetType(PreviewClass).GetField("mOriginalBitmap", Any).SetValue(ThumbNailObj, New Bitmap(240, 400))
+            Field(Of DummyForm)(ThumbNailObj, "mPrevForm").ClientSize = New Size(100, 200)
+            Dim box As PictureBox = Field(Of PictureBox)(ThumbNailObj, "mPictBox")
+            Assert.Equal(New Size(box.Width, CInt(box.Width * 400 / 240)), box.Image.Size)
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FolderTreeFollowsTheFilesTabAndTheFilesTabFollowsIt()
         Start()
         Try
