@@ -318,6 +318,20 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub CustomColourPickedThatIsListedSelectsItsEntry()
+        Program("custom.dxf", {"RedlineEditOn=1"})
+        FillEntityToobarInfo()
+        Dim colour As ComboBoxItem = CType(frmMain.DotNetBarManager1.GetItem("ID_RE_Color"), ComboBoxItem)
+        Dim tags = colour.Items.Cast(Of DevComponents.Editors.ComboItem)().Select(Function(i) CInt(i.Tag)).ToList()
+        colour.SelectedIndex = tags.IndexOf(1)
+        ' The palette comes up on the current colour 1, and that colour is picked.
+        colour.SelectedIndex = tags.IndexOf(-2)
+        Assert.Equal(1, CInt(CType(colour.SelectedItem, DevComponents.Editors.ComboItem).Tag))
+        Assert.Equal(tags.Count, colour.Items.Count)
+        Assert.Equal("1", RedProperty("", 2).Trim())
+    End Sub
+
+    <Fact>
     Public Sub AdditionalRedlineFilesAreCreatedShownMadeCurrentRemovedAndSaved()
         Dim dwg As String = Program("multi.dxf")
         Dim master As String = Path.ChangeExtension(dwg, ".red"), notes As String = Nothing
