@@ -868,6 +868,29 @@ Public Class DialogRuleTests
     End Sub
 
     <Fact>
+    Public Sub FontSelectionShowsThePresetFontAndOKWithoutAChangeGivesTheFontShown()
+        Running.Start()
+        Dim sample As Font = Nothing, shown As String = Nothing
+        Using f As New FontSelectionForm
+            f.SelectedFont = New Font(FontFamily.GenericSansSerif, 12)
+            Answering(Sub() f.ShowDialog(), Modal(Of FontSelectionForm)(Sub(x)
+                                                                           sample = x.txtExample.Font
+                                                                           x.btnOK.PerformClick()
+                                                                       End Sub))
+            Assert.Equal(12, sample.Size)
+            Assert.Equal(FontFamily.GenericSansSerif.Name, sample.FontFamily.Name)
+        End Using
+        Using f As New FontSelectionForm
+            Answering(Sub() f.ShowDialog(), Modal(Of FontSelectionForm)(Sub(x)
+                                                                           shown = x.lblFont.Text
+                                                                           x.btnOK.PerformClick()
+                                                                       End Sub))
+            Assert.NotNull(f.SelectedFont)
+            Assert.Equal(shown, f.SelectedFont.FontFamily.Name)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExportOffersARasterSourceOnlyRasterFormatsUpToTheFirstGap()
         Running.Start()
         FLUser.WriteString("export1", "Windows Bitmap,ToRaster,.bmp")
