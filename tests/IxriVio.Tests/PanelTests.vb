@@ -251,6 +251,31 @@ Public Class PanelTests
     End Sub
 
     <Fact>
+    Public Sub FileTypesManagerReadsTheProfessionalTypesOfASetupFileWithoutFilters()
+        Start()
+        Try
+            gVars.AppPath = Running.Folder
+            File.WriteAllText(Path.Combine(Running.Folder, "appsetup.inf"), String.Join(vbCrLf,
+                "[filters.professional]", "1,Plot File,0,0,0,""Plot File,.plt,pltin""", "[other]", ""))
+            FLUser.WriteString("import1", "Drawing Exchange,dxfin,.dxf")
+            Dim standard As String() = Nothing, current As Integer
+            Using f As New FileTypesManagerForm
+                Using OnDialog(Of FileTypesManagerForm)(Sub(x)
+                                                             standard = x.cboStdFileType.Items.Cast(Of FilterItem)().Select(Function(i) i.Ext).ToArray()
+                                                             current = x.ListBox1.Items.Count
+                                                             x.btnCancel.PerformClick()
+                                                         End Sub)
+                    f.ShowDialog()
+                End Using
+            End Using
+            Assert.Equal(New String() {".plt"}, standard)
+            Assert.Equal(1, current)
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FileTypeFilterMasksPickTheFilesListed()
         Start()
         Try
