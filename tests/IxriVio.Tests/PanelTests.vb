@@ -568,6 +568,24 @@ Public Class PanelTests
     End Sub
 
     <Fact>
+    Public Sub ViewsTabIsOffInAWindowWithoutADrawingAndOnWithTheNextOne()
+        Start()
+        Try
+            Assert.True(Running.OpenDrawing(WriteLayeredDxf()))
+            ShowTab("tbViews")
+            Dim tree As TreeView = Field(Of TreeView)(LayoutViewsObj, "mViewsList")
+            Running.ClickItem("ID_NewWindow")
+            Assert.False(tree.Enabled)
+            ' The next drawing's current layout has the same name as the first one's.
+            Assert.True(Running.OpenDrawing(Running.WriteDxf("b.dxf")))
+            Assert.True(tree.Enabled)
+            Assert.Equal("Model", tree.SelectedNode?.Text)
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LayersTabShowsColourAndStateTogglesAndKeepsConfigurations()
         Start()
         Try
