@@ -163,9 +163,9 @@ Public Class GalriNexWindow
 
             End If
 
-            ' Results from 1 to 31 are error codes and are kept in WindowOpenError. If all 100
+            ' Results from 1 to 32 are error codes and are kept in WindowOpenError. If all 100
             ' retries return 2, the code stored is 2.
-            If ChanHwnd.ToInt64 > 0 And ChanHwnd.ToInt64 < 32 Then
+            If ChanHwnd.ToInt64 > 0 And ChanHwnd.ToInt64 <= 32 Then
                 Module1.HandleError(False, Nothing, "Could not open a window, error code: " & ChanHwnd.ToString, "GalriNexWindowCollection.mOpenGalriNexWindow")
                 mWindowOpenError = ChanHwnd.ToInt32
 
