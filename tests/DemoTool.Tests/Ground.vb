@@ -36,8 +36,8 @@ Friend NotInheritable Class Ground
 
     Public Function Ran() As String
         Dim p = Path.Combine(Dir, "ran.log")
-        For i = 1 To 50
-            If File.Exists(p) Then Return File.ReadAllText(p)
+        For i = 1 To 250
+            If File.Exists(p) AndAlso New FileInfo(p).Length > 0 Then Return File.ReadAllText(p)
             Threading.Thread.Sleep(20)
         Next
         Return ""

@@ -308,6 +308,7 @@ namespace GalriNexCsharp.Tests
                     "The First Block Name is:  TITLE" + nl + "   Attribute List:" + nl + "     DWGNO = A-101" + nl +
                     "The Next Block Name is:  DOOR" + nl + "The total number of Blocks is:  2" + nl,
                     File.ReadAllText(Path.Combine(g.Dir, "BLOCKLST.TXT")));
+                Assert.True(Ground.Pump(() => g.Ran().Contains("BLOCKLST")));
                 f.btnListTextEntities.PerformClick();
                 Assert.Equal("Layer Name: NOTES" + nl + "Text: Pump room" + nl + nl + "Layer Name: DIMS" + nl + "Text: 12 ft" + nl + nl +
                     "The total number of Text entities is:  2",
