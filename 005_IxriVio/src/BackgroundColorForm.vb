@@ -71,14 +71,14 @@ Public Class BackgroundColorForm
 
             e.DrawBackground()
             fnt = e.Font
-            Using br As New SolidBrush(e.ForeColor), sw As New SolidBrush(bg.Color), pn As New System.Drawing.Pen(Color.Black)
-            e.Graphics.DrawString(bg.Extension, fnt, br, e.Bounds.X + 1, e.Bounds.Y + 2)
-            e.Graphics.DrawString(bg.ToString, fnt, br, e.Bounds.X + 100, e.Bounds.Y + 2)
-            ' Centres the 12 pixel swatch vertically, e.g. a 16 pixel item gives y = 2.
-            Dim y As Integer = ((e.Bounds.Height - 12) / 2)
-            ' The swatch x is fixed at 80 to sit under the Color label, not offset by e.Bounds.X.
-            e.Graphics.FillRectangle(sw, 80, e.Bounds.Y + y, 12, 12)
-            e.Graphics.DrawRectangle(pn, 80, e.Bounds.Y + y, 12, 12)
+            Using fgBrush As New SolidBrush(e.ForeColor), swBrush As New SolidBrush(bg.Color), borderPen As New System.Drawing.Pen(Color.Black)
+                e.Graphics.DrawString(bg.Extension, fnt, fgBrush, e.Bounds.X + 1, e.Bounds.Y + 2)
+                e.Graphics.DrawString(bg.ToString, fnt, fgBrush, e.Bounds.X + 100, e.Bounds.Y + 2)
+                ' Centres the 12 pixel swatch vertically, e.g. a 16 pixel item gives y = 2.
+                Dim y As Integer = ((e.Bounds.Height - 12) / 2)
+                ' The swatch x is fixed at 80 to sit under the Color label, not offset by e.Bounds.X.
+                e.Graphics.FillRectangle(swBrush, 80, e.Bounds.Y + y, 12, 12)
+                e.Graphics.DrawRectangle(borderPen, 80, e.Bounds.Y + y, 12, 12)
             End Using
 
             e.DrawFocusRectangle()
