@@ -595,8 +595,6 @@ Partial Module Tools
         cmb.Tag = Val(cmb.ComboBoxEx.Text)
       End If
 
-      IsUpdatingTools = False
-
     Catch ex As Exception
       HandleError(True, ex, "", "FillLineWidthCombo")
     Finally
