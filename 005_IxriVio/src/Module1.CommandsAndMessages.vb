@@ -46,16 +46,16 @@ Partial Module Module1
             End If
             DebugOutput("ZipFile: " & ZipFile)
             Using objWriter As New Ionic.Zip.ZipFile(ZipFile)
-            objWriter.CompressionLevel = Ionic.Zlib.CompressionLevel.Default
-            objWriter.CompressionMethod = CompressionMethod.Deflate
-            For Each File As String In FileList
-                ' Each file goes to the archive root with no folder path. Empty entries are
-                ' skipped.
-                If File <> "" Then objWriter.AddFile(File, "")
-            Next
-            DebugOutput("Before ZIP")
-            objWriter.Save()
-            DebugOutput("After Zip")
+                objWriter.CompressionLevel = Ionic.Zlib.CompressionLevel.Default
+                objWriter.CompressionMethod = CompressionMethod.Deflate
+                For Each File As String In FileList
+                    ' Each file goes to the archive root with no folder path. Empty entries are
+                    ' skipped.
+                    If File <> "" Then objWriter.AddFile(File, "")
+                Next
+                DebugOutput("Before ZIP")
+                objWriter.Save()
+                DebugOutput("After Zip")
             End Using
             Return True
         Catch ex As Exception
