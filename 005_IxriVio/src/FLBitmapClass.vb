@@ -363,8 +363,8 @@ Public Class FLBitmapClass
 
                 If m.NumFiles > UBound(mPictureArray) Then
 
-                    mScrollBar.Minimum = 1
-                    mScrollBar.Maximum = m.NumFiles
+                    mScrollBar.Minimum = 0
+                    mScrollBar.Maximum = CInt(m.NumFiles / m.NumCols) + 1
                     mScrollBar.Visible = True
 
                 Else
