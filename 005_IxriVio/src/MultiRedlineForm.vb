@@ -569,7 +569,7 @@ Public Class MultiRedlineForm
             ' The selection fill starts at mTextLeft so the bulb column keeps its normal
             ' background.
             If e.Item.Selected Then
-                e.Graphics.FillRectangle(New SolidBrush(Color.SteelBlue), Me.mTextLeft, e.Bounds.Y, Me.ListView1.Width - Me.mTextLeft, e.Bounds.Bottom)
+                e.Graphics.FillRectangle(New SolidBrush(Color.SteelBlue), Me.mTextLeft, e.Bounds.Y, Me.ListView1.Width - Me.mTextLeft, e.Bounds.Height)
             End If
 
             x = e.Bounds.X
