@@ -99,7 +99,7 @@ Public Class RightClickForm
 
     Private Sub lstSelected_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstSelected.DragEnter
         e.Effect = DragDropEffects.All
-        DraggingItem = True
+        DraggingItem = DroppedFrom Is lstSelected
     End Sub
 
     Private Sub lstSelected_DragLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstSelected.DragLeave
@@ -154,7 +154,7 @@ Public Class RightClickForm
                     End If
                 End If
             End If
-            If NewIndex <> DragIndex Then
+            If NewIndex <> DragIndex And lstSelected.Items.Count > 0 Then
                 'Draw a line where it will be dropped
                 g = lstSelected.CreateGraphics
                 DragIndex = NewIndex
