@@ -68,6 +68,7 @@ Partial Module Tools
 
         Dim cbo As DevComponents.DotNetBar.Controls.ComboBoxEx = CType(sender, DevComponents.DotNetBar.Controls.ComboBoxEx)
         e.DrawBackground()
+        If e.Index < 0 Then Exit Sub
         Dim bgItem As BG_COLOR_ITEM = CType(cbo.Items(e.Index), BG_COLOR_ITEM)
         e.DrawBackground()
         ' The text starts 20 pixels in, leaving room for the 12 pixel swatch plus an 8 pixel gap.
