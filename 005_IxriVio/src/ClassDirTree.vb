@@ -373,6 +373,7 @@ Public Class FilesFilterObject
         Dim Result As Integer
 
         Result = FF_FileTypeDlg(mFilterHandle, hWnd, X, Y)
+        Return Result
 
     End Function
 #End Region
