@@ -2984,9 +2984,9 @@ Public Class RedlineEntityControl
                         Else
                             DrawString = Node.CommentName
                         End If
-                        ' Dates not later than the cutoff parsed here are treated as unset and
+                        ' Dates not later than 1/1/2000 are treated as unset and
                         ' are not shown. This covers the default Date of the None group.
-                        If Node.DateCreated > Date.Parse("#1/1/2000#") Then
+                        If Node.DateCreated > #1/1/2000# Then
                             DrawString = DrawString & " " & Node.DateCreated.ToShortDateString
                         End If
 
@@ -3071,13 +3071,13 @@ Public Class RedlineEntityControl
                             End If
                         End If
                         If mDisplayDate Then
-                            If Node.DateCreated > Date.Parse("#1/1/2000#") Then
+                            If Node.DateCreated > #1/1/2000# Then
                                 DrawString = DrawString & ", " & Node.DateCreated.ToShortDateString
                             Else
                                 DrawString = DrawString & ", Date N/A"
                             End If
                         End If
-                        If mDisplayTime And Node.DateCreated > Date.Parse("#1/1/2000#") Then
+                        If mDisplayTime And Node.DateCreated > #1/1/2000# Then
                             DrawString = DrawString & ", " & Node.DateCreated.ToShortTimeString
                         End If
 
