@@ -254,7 +254,7 @@ Module Declare_APIs
     Public Declare Unicode Function LoadLibrary Lib "kernel32" Alias "LoadLibraryW" (ByVal FLLib As String) As IntPtr
     Public Declare Unicode Function WinHelp Lib "user32.dll" Alias "WinHelpW" (ByVal hWndMain As IntPtr, ByVal lpszHelp As String, ByVal uCommand As Integer, ByVal dwData As Integer) As Integer
     Public Declare Function EnableWindow Lib "user32.dll" Alias "EnableWindow" (ByVal hWndMain As IntPtr, ByVal Enable As Integer) As Integer
-    Public Declare Function SetParent Lib "user32.dll" Alias "SetParent" (ByVal WindToChange As IntPtr, ByVal NewParent As Integer) As Integer
+    Public Declare Function SetParent Lib "user32.dll" Alias "SetParent" (ByVal WindToChange As IntPtr, ByVal NewParent As IntPtr) As IntPtr
     Public Declare Function GetParent Lib "user32.dll" Alias "GetParent" (ByVal ChildWind As IntPtr) As IntPtr
     Public Declare Function DeleteObject Lib "gdi32.dll" Alias "DeleteObject" (ByVal hObject As IntPtr) As Integer
     ''' <summary>
