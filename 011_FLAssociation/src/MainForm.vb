@@ -34,9 +34,10 @@ Public Class MainForm
         ExtraExts = txtExtraFormats.Text.Split(","c)
 
         For Each ExtraExt As String In ExtraExts
+            ExtraExt = Trim(ExtraExt)
             ' Doubled or trailing commas give empty entries, which are skipped here.
             If ExtraExt <> "" Then 'Eliminates any zero length entries
-                ' Entries are used as typed, without trimming; "gtx" becomes ".gtx".
+                ' Spaces around an entry are trimmed; " gtx" becomes ".gtx".
                 If Not ExtraExt.StartsWith(".") Then ExtraExt = "." & ExtraExt
 
                 kndx = FindIndexInMainList(ExtraExt)
