@@ -324,7 +324,10 @@ namespace GalriNexCsharp {
             caption = Text2.Text;
             textHeight = 0.0;
 
-            captionColor = Convert.ToInt32(Text3.Text);
+            if (!int.TryParse(Text3.Text, out captionColor)) {
+                Text3.Focus();
+                return;
+            }
 
             LinkType = 0;
             switch (Combo1.Text) {
