@@ -54,6 +54,17 @@ Public Class AssociationTests
         Assert.Equal("GalriNex.Demo.15", UserValue(Cls & "GalriNex.Application", "CurVer"))
     End Sub
 
+    ' Extra extensions typed as a list with comma and space are each associated as typed.
+    <Fact>
+    Public Sub ExtraExtensionsTypedWithSpacesAreAssociated()
+        ClearRegistry()
+        OpenWindow(NewFolder("fl15.exe", "abc.dll"), True, "import1", "Drawing - AutoCAD drawings,abc,.dwg", "import2", "")
+        Module1.frmMain.txtExtraFormats.Text = "gtx, abc"
+        Assert.Null(ClickClosingBox(Module1.frmMain.btnOK))
+        Assert.Equal(".abc_auto_file", UserValue(Cls & ".abc", ""))
+        Assert.Equal("gtx,abc", UserValue(Cls & "GalriNex.Demo.15", "AssocList"))
+    End Sub
+
     <Fact>
     Public Sub CancelClosesWritingNothing()
         ClearRegistry()

@@ -249,6 +249,23 @@ namespace GalriNexCsharp.Tests
             }
         }
 
+        [Fact]
+        public void MakeLink_WithAColourThatIsNoNumber_KeepsTheDialogOpen()
+        {
+            using (Ground g = new Ground())
+            {
+                Assert.True(g.Start());
+                g.Open(g.Dxf("a.dxf", Drawing));
+                bool stillOpen = false;
+                g.Dialogs.Answer(
+                    Fill("http://plant/pump", "Pump", "", false, false, "Box"),
+                    form => { stillOpen = form.Visible; Fill("http://plant/pump", "Pump", "3", false, false, null)(form); });
+                Program.MainFrm.mMakeLinkAPI.PerformClick();
+                Assert.True(stillOpen);
+                Assert.Equal("http://plant/pump|Pump|3|0", LinkData(FLAPI.GetLinkHandle(Program.gChannel)));
+            }
+        }
+
         static Action<Form> Fill(string url, string caption, string color, bool hideOutline, bool hideCaption, string type)
         {
             return form =>
