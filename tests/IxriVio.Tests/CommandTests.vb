@@ -377,6 +377,29 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub SelectedRedlineFileRowIsFilledToItsOwnHeight()
+        Dim dwg As String = Program("rows.dxf")
+        AddRedlineReference(gChannel, Path.Combine(Path.GetDirectoryName(dwg), "notes.red"), 1)
+        Dim inRow, belowRow As Color
+        Answering(Sub() Click("ID_AdditionalRedlineFiles"),
+            Modal(Of MultiRedlineForm)(
+                Sub(f)
+                    f.ListView1.Items(1).Selected = True
+                    Dim row As Rectangle = f.ListView1.GetItemRect(1)
+                    ' The rows as the list's item area paints them.
+                    Dim items = CType(GetType(ListView).GetField("item_control", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f.ListView1), Control)
+                    Using b As New Bitmap(f.ListView1.Width, f.ListView1.Height)
+                        items.DrawToBitmap(b, New Rectangle(Point.Empty, b.Size))
+                        inRow = b.GetPixel(row.Right - 5, row.Top + 1)
+                        belowRow = b.GetPixel(row.Right - 5, row.Bottom + 2)
+                    End Using
+                    f.Close()
+                End Sub))
+        Assert.Equal(Color.SteelBlue.ToArgb(), inRow.ToArgb())
+        Assert.NotEqual(Color.SteelBlue.ToArgb(), belowRow.ToArgb())
+    End Sub
+
+    <Fact>
     Public Sub LinkCommandsTurnLinkingOnDrawALinkAndDeleteTheLinkFile()
         Program("link.dxf")
         ' Links are shown from the start: the command turns them off, then on.
