@@ -470,6 +470,27 @@ Public Class PanelTests
     End Sub
 
     <Fact>
+    Public Sub PreviewScrollRangeCountsRowsFromTheFirstAfterAResize()
+        Start()
+        Try
+            Dim names As String() = Enumerable.Range(1, 40).Select(Function(i) "p" & i & ".dxf").ToArray()
+            Dim dir As String = MakeFolder("many", names)
+            Catalog(LCase(dir) & "\", names)
+            ShowTab("tbFiles")
+            DirPanel.CurrentPath = dir
+            ShowTab("tbPreview")
+            Dim bar As VScrollBar = Field(Of VScrollBar)(PreviewObj, "mScrollBar")
+            Assert.True(Running.WaitFor(Function() bar.Visible))
+            Dim rows As Integer() = {bar.Minimum, bar.Maximum}
+            PreviewObj.Resize()
+            Assert.Equal(0, rows(0))
+            Assert.Equal(rows, {bar.Minimum, bar.Maximum})
+        Finally
+            Running.Finish()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PreviewWindowStepsThroughTheFilesTabWithF11AndF12()
         Start()
         Try
