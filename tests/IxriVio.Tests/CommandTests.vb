@@ -655,6 +655,48 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub RightClickMenuLosesNoEntryToADragFromTheFullListAndTakesADragOverItWhenEmpty()
+        Program("drag.dxf")
+        Dim raise = Sub(c As Control, method As String, e As EventArgs) GetType(Control).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {e})
+        Dim before As Integer = -1, after As Integer = -1
+        Assert.True(Answering(Sub() Click("mOptionsDlg"),
+            Modal(Of OptionsForm)(Sub(o) o.BeginInvoke(New Action(Sub() raise(Ctl(Of Button)(o, "btnConfigureRightClick"), "OnClick", EventArgs.Empty)))),
+            Modal(Of RightClickForm)(
+                Sub(r)
+                    GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(r, {EventArgs.Empty})
+                    r.btnResoreDefaults.PerformClick()
+                    before = r.lstSelected.Items.Count
+                    ' An entry of the full list dragged over the menu, back, and dropped on the full list;
+                    ' the drag runs until its button is let go.
+                    r.lstALL.SelectedIndex = 0
+                    r.lstSelected.SelectedIndex = 0
+                    Cursor.Position = r.lstALL.PointToScreen(New Point(5, 5))
+                    Dim drag As New DragEventArgs(New DataObject(r.lstALL.Items(0).ToString), 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
+                    r.BeginInvoke(New Action(
+                        Sub()
+                            raise(r.lstSelected, "OnDragEnter", drag)
+                            raise(r.lstSelected, "OnDragLeave", EventArgs.Empty)
+                            raise(r.lstALL, "OnDragEnter", drag)
+                            raise(r.lstALL, "OnDragDrop", drag)
+                            Dim msg = GetType(Form).Assembly.GetType("System.Windows.Forms.Msg")
+                            GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("PostMessage", BindingFlags.Static Or BindingFlags.NonPublic, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing).Invoke(Nothing, {r.lstALL.Handle, [Enum].ToObject(msg, &H202), IntPtr.Zero, IntPtr.Zero})
+                        End Sub))
+                    raise(r.lstALL, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                    after = r.lstSelected.Items.Count
+                    ' A drag over the second entry, then over the menu once it is cleared.
+                    Cursor.Position = r.lstSelected.PointToScreen(r.lstSelected.GetItemRectangle(1).Location + New Size(5, 5))
+                    raise(r.lstSelected, "OnDragOver", drag)
+                    raise(r.lstSelected, "OnDragLeave", EventArgs.Empty)
+                    r.btnClear.PerformClick()
+                    raise(r.lstSelected, "OnDragOver", drag)
+                    r.btnCancel.PerformClick()
+                End Sub),
+            Upon(Function() Shown(Of RightClickForm)() Is Nothing, Sub() Ctl(Of Button)(Shown(Of OptionsForm)(), "btnCancel").PerformClick())))
+        Assert.Equal(before, after)
+        Assert.DoesNotContain("lstSelected_DragOver", Running.ErrorLog())
+    End Sub
+
+    <Fact>
     Public Sub ThemeTintAndGlassFollowTheirCommands()
         Program("theme.dxf")
         Dim themes As ComboBoxItem = CType(frmMain.DotNetBarManager1.GetItem("cboThemes"), ComboBoxItem)
