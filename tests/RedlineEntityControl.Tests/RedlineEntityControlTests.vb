@@ -284,6 +284,28 @@ Public Class RedlineEntityControlTests
     End Sub
 
     <Fact>
+    Public Sub PaintsAGroupRowUnderAHijriCalendarCulture()
+        Using h As New Host(sort:=RedlineEntityControl.Sort_Type.ByCommentGroup)
+            Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+            ' An error box raised by the paint puts the culture back, so its own repaints do not raise more.
+            h.Dialogs.Answer(New Action(Of Form)(Sub(f)
+                                                     Threading.Thread.CurrentThread.CurrentCulture = culture
+                                                     f.DialogResult = DialogResult.Cancel
+                                                 End Sub))
+            Dim item = h.Row("Site Notes")
+            Using b As New Bitmap(h.List.Width, h.List.Height), g = Graphics.FromImage(b)
+                Try
+                    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ar-SA")
+                    Host.Raise(h.List, "OnDrawItem", New DrawListViewItemEventArgs(g, item, item.Bounds, item.Index, 0))
+                Finally
+                    Threading.Thread.CurrentThread.CurrentCulture = culture
+                End Try
+            End Using
+            Assert.Equal("", h.Errors)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EntityAndLayerPropertiesCommandsReachTheEngine()
         Using h As New Host()
             h.Click(h.Circle, button:=MouseButtons.Right)
