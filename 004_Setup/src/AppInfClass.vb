@@ -25,7 +25,7 @@ Public Class AppInfClass
     ''' </summary>
     Private mDataIndex As Integer
     Private mInstallDirectory As String
-    Private mFileTypesList() As FILTER_STRUCT
+    Private mFileTypesList(0) As FILTER_STRUCT
     Private INIentryArray() As INI_ENTRY_STRUCT
     Private mSectionList() As SECTION_STRUCT
     Private mLogFile As String
