@@ -494,9 +494,10 @@ Public Class DirTreeClass
                 Exit Sub
             End If
             If Not (mDirTreeInstance.Equals(IntPtr.Zero)) Then
-                ' The flag is cleared again by the next TreeEvent.
-                mSuppressPathChangeEvent = True
+                ' The flag holds only while the tree answers this call.
+                mSuppressPathChangeEvent = SuppressPathChangeEvent
                 DirTreeSetCurrentDir(mDirTreeInstance, CurrentPath)
+                mSuppressPathChangeEvent = False
             End If
         Catch ex As Exception
             HandleError(True, ex, "", "DirTreeClass.SetCurrentPath")
@@ -541,6 +542,7 @@ Public Class DirTreeClass
             ' WParam is one if item is selected, otherwise 0
             If (mSuppressPathChangeEvent = True) Then
                 mSuppressPathChangeEvent = False
+                Exit Sub
             End If
             Call DebugOutput("TreeEvent: " & WParam.ToString)
             Dim myString As New StringBuilder(256)
