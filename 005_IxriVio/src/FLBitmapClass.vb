@@ -1610,7 +1610,7 @@ Public Class FLBitmapClass
     End Sub
     Private Sub PictureObj_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If SelectedIndexes.Length > 0 Then
+            If SelectedIndexes.Length > 1 Then
                 LeftMouseDown = New Mouse_Down(True, e.X, e.Y)
             End If
         End If
@@ -1626,9 +1626,9 @@ Public Class FLBitmapClass
 
                 mSelectedIndexes = Me.SelectedIndexes
                 LeftMouseDown.MouseIsDown = False
-                If mSelectedIndexes.Length > 0 Then
+                If mSelectedIndexes.Length > 1 Then
                     Dim pictureboxData As New DataObject
-                    ReDim DraggedFileList(mSelectedIndexes.Length - 1)
+                    ReDim DraggedFileList(mSelectedIndexes.Length - 2)
                     If mFileCopyIsAllowed Then
                         For i As Integer = 1 To mSelectedIndexes.Length - 1
                             'We need to give specify a copy from instead of a move from (we aren't allowed to remove the drawing)
