@@ -369,6 +369,7 @@ Public Class MultiRedlineForm
                     Case Is > 0
                         TurnReferenceOnOff(openFile.FileName, On_Off_State.TurnOn)
                         RefreshList()
+                        NotifyRedStatusChange(False)
                     Case -4
                         MsgboxA("This file is already referenced!", Nothing, MsgBoxStyle.OkOnly)
                     Case -5
