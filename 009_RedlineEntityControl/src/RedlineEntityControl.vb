@@ -589,7 +589,7 @@ Public Class RedlineEntityControl
             Dim LItem As ListViewItem
             Dim nItem As ListTreeItem
             For Each CItem In CommentList
-                LItem = lstEntities.FindItemWithText(CItem.CommentName)
+                LItem = lstEntities.FindItemWithText(CItem.CommentName, True, 0, False)
                 If LItem IsNot Nothing Then
                     nItem = CType(LItem.Tag, ListTreeItem)
                     If nItem IsNot Nothing Then
@@ -628,7 +628,7 @@ Public Class RedlineEntityControl
             Dim LViewItem As ListViewItem
             Dim nItem As ListTreeItem
             For Each LItem In LayerList
-                LViewItem = lstEntities.FindItemWithText(LItem.LayerName)
+                LViewItem = lstEntities.FindItemWithText(LItem.LayerName, True, 0, False)
                 If LViewItem IsNot Nothing Then
                     nItem = CType(LViewItem.Tag, ListTreeItem)
                     If nItem IsNot Nothing Then
@@ -1568,7 +1568,7 @@ Public Class RedlineEntityControl
         Dim GroupItem As ListViewItem
 
         Try
-            GroupItem = ThisList.FindItemWithText(LayerName)
+            GroupItem = ThisList.FindItemWithText(LayerName, True, 0, False)
             If GroupItem Is Nothing Then Exit Sub
 
             Dim InsertAt As Integer
@@ -1619,7 +1619,7 @@ Public Class RedlineEntityControl
         Dim iLoop As Integer
 
         Try
-            ThisEntity = ThisList.FindItemWithText(LayerName)
+            ThisEntity = ThisList.FindItemWithText(LayerName, True, 0, False)
             If ThisEntity Is Nothing Then Exit Sub
             ReDim DelItems(-1)
             ' Relies on a layer's entity rows sitting directly after the layer row. The scan
@@ -1658,7 +1658,7 @@ Public Class RedlineEntityControl
         Dim GroupItem As ListViewItem
 
         Try
-            GroupItem = ThisList.FindItemWithText(CommentName)
+            GroupItem = ThisList.FindItemWithText(CommentName, True, 0, False)
             If GroupItem Is Nothing Then Exit Sub
             RowArr = EntDT.Select("[CommentName] = '" & Replace(CommentName, "'", "''") & "'")
             For Each EntityRow In RowArr
@@ -1705,7 +1705,7 @@ Public Class RedlineEntityControl
         Dim ThisEntity As ListViewItem
         Dim DelItems() As ListViewItem
         Try
-            ThisEntity = ThisList.FindItemWithText(CommentName)
+            ThisEntity = ThisList.FindItemWithText(CommentName, True, 0, False)
             If ThisEntity Is Nothing Then Exit Sub
             ReDim DelItems(-1)
             ' Relies on a group's entity rows sitting directly after the group row. The scan
@@ -3904,7 +3904,7 @@ Public Class RedlineEntityControl
             Me.RefreshList()
 
             Dim ThisLayer As System.Windows.Forms.ListViewItem
-            ThisLayer = lstEntities.FindItemWithText("New Layer")
+            ThisLayer = lstEntities.FindItemWithText("New Layer", True, 0, False)
 
             If ThisLayer Is Nothing = False Then
                 ThisLayer.Selected = True
