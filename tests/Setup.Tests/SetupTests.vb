@@ -223,11 +223,14 @@ Public Class SetupTests
             Dim file = "", section = "", name = "", value = "", once As Boolean
             Assert.Equal(0, inf.GetFirstIniEntry(file, section, name, value, once))
         End Using
-        Using p As New Pkg("[version]" & vbLf & "software=fldemo" & vbLf)
+        Using p As New Pkg("[version]" & vbLf & "software=fldemo" & vbLf & "[filters.professional]" & vbLf & "dxf, DXF, 1, a.ini, S, x" & vbLf)
             Dim inf As New AppInfClass
             inf.OpenFile(Path.Combine(p.Src, "appsetup.inf"))
             Dim files() As AppInfClass.FILE_STRUCT = Nothing
             Assert.False(inf.GetFileList(files, False))
+            ' A professional setup with no [filters] section still lists [filters.professional].
+            inf.IsProfessional = True
+            Assert.Equal("x", inf.GetFilterList()(1).IniEntry)
         End Using
     End Sub
 End Class
