@@ -538,14 +538,23 @@ Public Class PanelTests
     Public Sub FolderTreeFollowsTheFilesTabAndTheFilesTabFollowsIt()
         Start()
         Try
-            Dim one As String = MakeFolder("one", "a.dxf"), two As String = MakeFolder("two", "b.dxf")
+            Dim one As String = MakeFolder("one", "a.dxf"), two As String = MakeFolder("two", "b.dxf"), empty As String = MakeFolder("empty")
             ShowTab("tbFiles")
             DirPanel.CurrentPath = one
             ShowTab("tbPreview")
             Dim tree As DirTreeClass = Field(Of DirTreeClass)(PreviewObj, "mDirTreeObj")
             Assert.Equal(LCase(one) & "\", tree.CurrentPath)
+            Dim reported As Integer = 0
+            AddHandler tree.DirectoryChanged, Sub(sender) reported += 1
+            ' The Preview tab moves the tree to the Files tab's folder without the tree reporting it,
+            ' also when it is there already (shown again).
+            DirPanel.CurrentPath = empty
+            ShowTab("tbPreview")
+            Assert.Equal(LCase(empty) & "\", tree.CurrentPath)
+            Assert.Equal(0, reported)
             ' A folder picked in the tree (the tree reports it): the Files tab goes there.
             tree.CurrentPath = two
+            Assert.Equal(1, reported)
             Assert.Equal(two, DirPanel.CurrentPath)
             Assert.Equal(New String() {"b.dxf"}, Listed())
             Assert.Equal(LCase(two) & "\", PreviewObj.CurrentFolder)
