@@ -400,6 +400,29 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub AddingAnExistingRedlineFileRefreshesTheRedlineToolbarOnClose()
+        Dim dwg As String = Program("addref.dxf", {"RedlineEditOn=1"})
+        FillEntityToobarInfo()
+        Dim notes As String = Path.Combine(Path.GetDirectoryName(dwg), "notes.red")
+        File.WriteAllText(notes, "")
+        ' A layer the engine holds (as an added file's would be) that the toolbar has not listed yet.
+        AddRedLayer("Review")
+        Dim chooser = Function() Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Text = "Add Redline Reference File")
+        Dim hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Answering(Sub() Click("ID_AdditionalRedlineFiles"),
+            Modal(Of MultiRedlineForm)(Sub(f) f.BeginInvoke(New Action(Sub() f.btnAdd.PerformClick()))),
+            Upon(Function() chooser() IsNot Nothing,
+                Sub()
+                    Dim dlg = CType(chooser().GetType().GetField("owner", hidden).GetValue(chooser()), OpenFileDialog)
+                    CType(GetType(Windows.Forms.FileDialog).GetField("fileNameComboBox", hidden).GetValue(dlg), ComboBox).Text = notes
+                    CType(GetType(Windows.Forms.FileDialog).GetField("openSaveButton", hidden).GetValue(dlg), Button).PerformClick()
+                End Sub),
+            Upon(Function() Shown(Of MultiRedlineForm)().ListView1.Items.Count = 2, Sub() Shown(Of MultiRedlineForm)().btnClose.PerformClick()))
+        Dim layer As ComboBoxItem = CType(frmMain.DotNetBarManager1.GetItem("ID_RE_Layer"), ComboBoxItem)
+        Assert.Contains("Review", layer.Items.Cast(Of DevComponents.Editors.ComboItem)().Select(Function(i) i.Text))
+    End Sub
+
+    <Fact>
     Public Sub LinkCommandsTurnLinkingOnDrawALinkAndDeleteTheLinkFile()
         Program("link.dxf")
         ' Links are shown from the start: the command turns them off, then on.
