@@ -95,6 +95,24 @@ Public Class RedlineEntityControlTests
     End Sub
 
     <Fact>
+    Public Sub ExpandsALayerWhoseNameBeginsAnEarlierRowUnderItsOwnRow()
+        Using h As New Host()
+            ' A refresh lists Markup's "Line" row, whose text begins with "L", above layer L.
+            CreateRedLayer(h.Channel, "L", 1, 3)
+            SetRedLayerSettings(h.Channel, "L", 0, "L")
+            h.Draw(95)
+            h.Ctl.RefreshList()
+            h.Click("Markup", x:=5)
+            h.Click("L", x:=5)
+            h.Click("Markup", x:=5)
+            h.Ctl.RefreshList()
+            Assert.Equal("+Default +Markup -Line -Box +Review -Circle -Note +L", h.Outline())
+            h.Click("L", x:=5)
+            Assert.Equal("+Default +Markup -Line -Box +Review -Circle -Note +L -Box", h.Outline())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SelectsInTheDrawingOrFlashesAndFollowsTheDrawingSelection()
         Using h As New Host()
             Dim modeChanges As New List(Of Boolean)
