@@ -1610,7 +1610,7 @@ Public Class FLBitmapClass
     End Sub
     Private Sub PictureObj_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If SelectedIndexes.Length > 1 Then
+            If SelectedIndexes.Length > 0 Then
                 LeftMouseDown = New Mouse_Down(True, e.X, e.Y)
             End If
         End If
