@@ -54,7 +54,7 @@ Public Class AssociationTests
         Assert.Equal("GalriNex.Demo.15", UserValue(Cls & "GalriNex.Application", "CurVer"))
     End Sub
 
-    ' Extra extensions typed as a list with comma and space are each associated as typed.
+    ' Extra extensions typed with a space after the comma are associated without it.
     <Fact>
     Public Sub ExtraExtensionsTypedWithSpacesAreAssociated()
         ClearRegistry()
